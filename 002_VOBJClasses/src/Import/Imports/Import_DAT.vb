@@ -1,0 +1,116 @@
+Imports VOBJClasses.Support
+Imports VOBJClasses.Structures
+Imports VOBJClasses.Lists
+Imports VOBJClasses.Dynamic
+Imports VOBJClasses.Import.Definitions
+
+Namespace Import.Imports
+
+    ''' <summary>
+    ''' Reader for Techplot ASCII data, recognised by content rather than by extension, and hidden
+    ''' from editor browsing.
+    ''' </summary>
+    <Serializable(), System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+Friend Class Import_DAT
+        Inherits ImportBase
+
+        <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+        Private m_Defaults As ImportDefaults
+
+        <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+        Private m_isFormat As Boolean
+
+        Public Overrides ReadOnly Property FormatName() As String
+            Get
+                Return "Techplot ASCII"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Extensions() As String
+            Get
+                Return "DAT|TP|PLT"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Myself() As ImportBase
+            Get
+                Return Me
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property VOBJList() As VOBJList
+            Get
+                Return m_VOBJList
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property isBinary() As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Priority() As Integer
+            Get
+                Return 100
+            End Get
+        End Property
+
+
+        ''' <summary>
+        ''' Returns FormatName on a match and Nothing otherwise, so callers test with Is Nothing. A
+        ''' match is remembered in m_isFormat, and a later non-matching call returns Nothing without
+        ''' clearing it.
+        ''' </summary>
+        Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
+            Get
+                Dim ret As Boolean = False
+                Dim s As String = FormatName
+
+                ' Nothing compares equal to "" in Visual Basic, so a null argument also just
+                ' reports the remembered result.
+                If str = "" Then
+                    ret = m_isFormat
+                ElseIf InStr(str, "TITLE=", CompareMethod.Text) > 0 And _
+                InStr(str, "ZONE ", CompareMethod.Text) > 0 And _
+                InStr(str, "VARIABLES=", CompareMethod.Text) > 0 Then
+                    ' All three markers must appear, anywhere and in any case. "ZONE " needs its
+                    ' trailing space, so ZONE followed by a tab or a line end does not count.
+                    ret = True
+                End If
+
+                If ret Then
+                    m_isFormat = True
+                    Return s
+                Else
+                    Return Nothing
+                End If
+            End Get
+        End Property
+
+        Public Sub New()
+            m_isFormat = False
+            ObjDev = New Definition
+            m_VOBJList = New VOBJList
+        End Sub
+
+        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+            m_Defaults = Def
+            If Me.isFormat(m_Defaults.ImportData) Is Nothing = False Then
+                m_isFormat = True
+            End If
+            If m_isFormat = True Then
+            Else
+                ' Without a match the caller gets Nothing, and VOBJList keeps reading Nothing
+                ' afterwards.
+                m_VOBJList = Nothing
+            End If
+            Return m_VOBJList
+        End Function
+
+        <Serializable(), System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+Friend Class Definition
+            Inherits InputFormatDefinition
+        End Class
+    End Class
+End Namespace

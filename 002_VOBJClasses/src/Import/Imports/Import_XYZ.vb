@@ -1,0 +1,118 @@
+Imports System.Text.RegularExpressions
+Imports VOBJClasses.Support
+Imports VOBJClasses.Structures
+Imports VOBJClasses.Lists
+Imports VOBJClasses.Dynamic
+Imports VOBJClasses.Import.Definitions
+
+Namespace Import.Imports
+
+    ''' <summary>
+    ''' Reader for Graph Coordinates text, recognised by content.
+    ''' </summary>
+    <Serializable(), System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+Friend Class Import_XYZ
+        Inherits ImportBase
+
+        <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+        Private m_isFormat As Boolean
+
+        <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+        Private m_Defaults As ImportDefaults
+
+        Public Overrides ReadOnly Property FormatName() As String
+            Get
+                Return "Graph Coordinates"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Extensions() As String
+            Get
+                Return "XYZ"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Myself() As ImportBase
+            Get
+                Return Me
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property VOBJList() As VOBJList
+            Get
+                Return m_VOBJList
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property isBinary() As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Priority() As Integer
+            Get
+                Return 100
+            End Get
+        End Property
+
+
+        ''' <summary>
+        ''' Returns FormatName on a match and Nothing otherwise. An empty or Nothing argument
+        ''' returns the remembered result, and a failed test never clears an earlier match.
+        ''' </summary>
+        Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
+            Get
+                Dim ret As Boolean = False
+                Dim s As String = FormatName
+
+                If str = "" Then
+                    ret = m_isFormat
+                ElseIf InStr(str, "AT3D_XYZ", CompareMethod.Text) > 0 And _
+                RegExTest(str, "^Rows\s", RegexOptions.Multiline) And _
+                RegExTest(str, "^Columns\s", RegexOptions.Multiline) And _
+                RegExTest(str, "^Order\s", RegexOptions.Multiline) And _
+                RegExTest(str, "^Data", RegexOptions.Multiline) Then
+                    ' Needs the AT3D_XYZ marker anywhere in any case, plus lines starting with
+                    ' Rows, Columns and Order, each followed by whitespace, and a line starting
+                    ' with Data. Multiline lets ^ match after every newline, so these may sit on
+                    ' any line but not indented. Data needs no following whitespace.
+                    ret = True
+                End If
+
+                If ret Then
+                    m_isFormat = True
+                    Return s
+                Else
+                    Return Nothing
+                End If
+            End Get
+        End Property
+
+        Public Sub New()
+            m_isFormat = False
+            ObjDev = New Definition
+            m_VOBJList = New VOBJList
+        End Sub
+
+        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+            m_Defaults = Def
+            ' The flag may already be True from an earlier isFormat call, and then this data does
+            ' not decide the result.
+            If Me.isFormat(m_Defaults.ImportData) Is Nothing = False Then
+                m_isFormat = True
+            End If
+            If m_isFormat = True Then
+            Else
+                ' Without a match the caller gets Nothing, and VOBJList stays Nothing afterwards.
+                m_VOBJList = Nothing
+            End If
+            Return m_VOBJList
+        End Function
+
+        <Serializable(), System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+Friend Class Definition
+            Inherits InputFormatDefinition
+        End Class
+    End Class
+End Namespace
