@@ -16,6 +16,23 @@ Public Module Globals
         FileName
         Directory
         Anything
+        Text
+        UnsignedNormal
+        UnsignedByte
+        Suffix
+        Path
+        Angle
+        Percent
+        [Double]
+        UnsignedDouble
+        IntegerValue
+        FloatValue
+        Int
+        [Decimal]
+        NonNegativeDouble
+        d_double
+        d_single
+        d_string
     End Enum
 
     Public Enum ExtendedCheck
@@ -25,6 +42,16 @@ Public Module Globals
         CheckInputFile
         CheckOutputFile
         CheckDirectory
+        MustBeLargerThanZero
+        boundary
+        numeric
+        OnlyIfEnabled
+        ' Other names for the checks above, kept last so the members above keep their values.
+        FileExistsNoEmpty = CheckInputFile
+        PathExists = CheckOutputFile
+        FolderExists = CheckDirectory
+        NonZero = NoZero
+        NoSpecialChecks = None
     End Enum
 
     ''' <summary>
@@ -37,11 +64,18 @@ Public Module Globals
         ColorRGBInt
         Shadow
         Alpha
+        Any
+        Int
+        Int_255
+        d_byte_integer
+        d_sbyte_integer
     End Enum
 
     Public Enum intExtendedCheck
         None
         NoZero
+        NotZero = NoZero
+        Standard = None
     End Enum
 
 End Module

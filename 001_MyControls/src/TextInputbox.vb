@@ -60,20 +60,38 @@ Partial Public Class TextInputbox
     ''' <summary>
     ''' The array is indexed by the integer value of Globals.DataTypes in the datatype setter, so
     ''' the order of the entries must follow the order of that enum. A value with no entry here
-    ''' raises an exception there.
+    ''' raises an exception there. Long and Integer types take whole numbers only, Double, Float,
+    ''' Decimal, single and Angle types decimal numbers, and Unsigned types no sign.
     ''' </summary>
     Private m_RegExVerify() As String = _
-    {"^(([+|-]?\d+(\.\d*)?)|([+|-]?(\d*\.)?\d+))$", _
-     "^((\d+(\.\d*)?)|((\d*\.)?\d+))$", _
+    {"^[-+]?\d+$", _
+     "^\d+$", _
      "^[-+]?\b\d+\b$", _
      "^(?<!\S)\d+(?!\S)$", _
      "^((3[0-5][0-9])|(2[0-9][0-9])|(1[0-9][0-9])|([0-9][0-9])|([0-9]))$", _
      "^((2[5][0-5])|(2[0-4][0-9])|(1[0-9][0-9])|(1[0-9][0-9])|([0-9][0-9])|([0-9]))$", _
-     "^((1)|(1\.0+)|(((0\.)|(\.))\d*))$", _
+     "^((1(\.0*)?)|(0(\.\d*)?)|(\.\d+))$", _
      "^((100)|(1[0-9][0-9])|([0-9][0-9])|([0-9]))$", _
      "^[^/?*<>|]+$", _
+     "^[^?*<>|]+$", _
+     "^[^?*<>|]+$", _
+     "^.*$", _
+     "^.*$", _
+     "^((1(\.0*)?)|(0(\.\d*)?)|(\.\d+))$", _
+     "^((25[0-5])|(2[0-4][0-9])|(1[0-9][0-9])|([1-9]?[0-9]))$", _
      "^[^/?*<>|]+$", _
-     "^[^/?*<>|]+$", _
+     "^[^?*<>|]+$", _
+     "^[-+]?((\d+(\.\d*)?)|(\.\d+))$", _
+     "^((100)|([1-9]?[0-9]))$", _
+     "^[-+]?((\d+(\.\d*)?)|(\.\d+))$", _
+     "^((\d+(\.\d*)?)|(\.\d+))$", _
+     "^[-+]?\d+$", _
+     "^[-+]?((\d+(\.\d*)?)|(\.\d+))$", _
+     "^[-+]?\d+$", _
+     "^[-+]?((\d+(\.\d*)?)|(\.\d+))$", _
+     "^((\d+(\.\d*)?)|(\.\d+))$", _
+     "^[-+]?((\d+(\.\d*)?)|(\.\d+))$", _
+     "^[-+]?((\d+(\.\d*)?)|(\.\d+))$", _
      "^.*$"}
 
     Private m_DataType As Globals.DataTypes = Globals.DataTypes.SignedLong
@@ -134,7 +152,7 @@ Partial Public Class TextInputbox
                 Case Globals.Datatypes.Double
                     Me.BaseType = TypeCode.Double
                 Case Globals.Datatypes.UnsignedLong
-                    Me.BaseType = TypeCode.Int64
+                    Me.BaseType = TypeCode.UInt64
                 Case Globals.Datatypes.UnsignedDouble
                     Me.BaseType = TypeCode.Double
             End Select
@@ -270,9 +288,14 @@ Partial Public Class TextInputbox
                 Case Globals.ExtendedCheck.PathExists
                     ' Only the parent folder must exist, so a file that does not exist yet passes.
                     ' For "C:\data\out.txt" only "C:\data" is checked.
-                    If Not (System.IO.Directory.Exists(My.Computer.FileSystem.GetParentPath(Me.Text))) Then
+                    Try
+                        If Not (System.IO.Directory.Exists(My.Computer.FileSystem.GetParentPath(Me.Text))) Then
+                            isValid = False
+                        End If
+                    Catch e As Exception
+                        ' Empty text, a root or a malformed path has no parent folder to check.
                         isValid = False
-                    End If
+                    End Try
                 Case Globals.ExtendedCheck.FolderExists
                     If Not (System.IO.Directory.Exists(Me.Text)) Then
                         isValid = False
@@ -288,6 +311,14 @@ Partial Public Class TextInputbox
                     Catch e As Exception
                         isValid = False
                     End Try
+                Case Globals.ExtendedCheck.MustBeLargerThanZero
+                    If Not IsNumeric(Me.Text) OrElse CDbl(Me.Text) <= 0 Then
+                        isValid = False
+                    End If
+                Case Globals.ExtendedCheck.numeric
+                    If Not IsNumeric(Me.Text) Then
+                        isValid = False
+                    End If
                 Case Else
                     'do nothing
             End Select

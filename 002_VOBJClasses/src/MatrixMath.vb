@@ -1,3 +1,4 @@
+Namespace Support
 <Serializable()>
 Public Module MatrixMath
 #Region "Transformation"
@@ -164,3 +165,4 @@ Public Module MatrixMath
         Return New Structures.Matrix(a, b, c, d)
     End Function
 End Module
+End Namespace

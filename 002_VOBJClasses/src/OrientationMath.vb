@@ -1,3 +1,4 @@
+Namespace Support
 <Serializable()>
 Public Module OrientationMath
     ''' <summary>
@@ -61,3 +62,4 @@ Public Module OrientationMath
         Return False
     End Function
 End Module
+End Namespace

@@ -49,4 +49,13 @@ Namespace Enums
         CustomAlpha = 8
     End Enum
 
+    ''' <summary>
+    ''' PrimitivesCreatorBase.ColorSchema values: 0 is one solid colour, 1 to 4 the colour schemas
+    ''' of the ColorSchema control.
+    ''' </summary>
+    <Serializable()> _
+    Public Enum createColorSchema
+        Solid = 0
+    End Enum
+
 End Namespace

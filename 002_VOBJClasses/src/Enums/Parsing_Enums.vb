@@ -107,6 +107,20 @@ Namespace Enums
         Hex3ByteCStyle = 12
         Hex6ByteCStyle = 13
         ''' <summary>
+        ''' Names the importers use for the checks above. TypeTest indexes its checks by value, so
+        ''' each name shares the value of the check it stands for.
+        ''' </summary>
+        SignedDouble = ScientificFloat
+        Vertex = ScientificFloat
+        RGBSingle = ScientificFloat
+        FloatRGB = RGBFloat
+        FloatRGBA = RGBFloat
+        IntRGB = RGBByte
+        IntRGBA = RGBByte
+        Group = UnsignedInt
+        StringWhite = StringWSpc
+        ObjectName = StringWSpc
+        ''' <summary>
         ''' None is -1, so an unset field reads as ScientificFloat, not None.
         ''' </summary>
         None = -1

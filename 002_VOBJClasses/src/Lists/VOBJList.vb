@@ -1005,7 +1005,7 @@ Namespace Lists
         ''' <param name="overw">Specifies how to deal with an existing file: overwrite, increment or request (user prompt)</param>
         ''' <param name="forceoverw">Set to true to disable overwrite warning and manually force overwrite of existing file</param>
         ''' <remarks></remarks>
-        Public Sub SaveAsMultiObject(ByVal sFileName As String, Optional ByVal overw As VOBJClasses.Enums.OverwriteOptions = VOBJClasses.Enums.OverwriteOptions.OVER_REQUEST, Optional ByVal forceoverw As Boolean = False)
+        Public Sub SaveAsMultiObject(ByVal sFileName As String, Optional ByVal overw As VOBJClasses.Enums.OverwriteOptions = VOBJClasses.Enums.OverwriteOptions.Ask, Optional ByVal forceoverw As Boolean = False)
             Dim bfs As FileStream
             Dim aBuffer() As Byte
             Dim aWorkBuffer() As Byte

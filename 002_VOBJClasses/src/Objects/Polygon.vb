@@ -1775,27 +1775,6 @@ ByVal bIsTriangle As Boolean)
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private eventshandlers As New System.Collections.ArrayList
 
 
-        <Serializable()> Friend Class Point2d
-            <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private m_X As Double
-            <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private m_Y As Double
-
-            Public Property x() As Double
-                Get
-                    Return m_X
-                End Get
-                Set(ByVal value As Double)
-                    m_X = value
-                End Set
-            End Property
-            Public Property Y() As Double
-                Get
-                    Return m_Y
-                End Get
-                Set(ByVal value As Double)
-                    m_Y = value
-                End Set
-            End Property
-        End Class
         ''' <summary>
         ''' The event is declared by hand so that its handlers live in eventshandlers rather than in
         ''' a compiler-generated delegate field.

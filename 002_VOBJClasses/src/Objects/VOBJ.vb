@@ -737,7 +737,7 @@ Namespace Objects
       ''' </summary>
       Public Sub MeshInputCompleted()
          If Not m_MeshCompleted Then
-            If AnimationsEnabled() Then
+            If AnimationsEnabled Then
                m_Animations = New AnimList(m_Points, m_AnimX, m_AnimY, m_AnimZ)
             End If
             ' We can now clear a few things
@@ -1528,7 +1528,7 @@ Namespace Objects
             iP = m_Points(i, False)
             If iP.PolyUsage = 0 And iP.AnimUsage = 0 Then
                If Not m_NoInfoMessages Then
-                  sysMessages.AddInfo(String.Format("Unused {0} Removed.", iP(True)))
+                  sysMessages.AddInfo(String.Format("Unused {0} Removed.", iP.VOBJDataDef(True)))
                End If
                m_Points.Remove(iP)
                j = j + 1
@@ -1626,7 +1626,7 @@ Namespace Objects
          Dim sPV As VVertex
          For Each sPV In m_Points.Items
             If StrComp(FX, "Vector", CompareMethod.Text) = 0 Then
-               out += sPV.VOBJVectorDef(m_NoComments) & vbCrLf
+               out += sPV.VOBJDataDef(m_NoComments) & vbCrLf
             Else
                out += sPV.VOBJBallDef(m_NoComments) & vbCrLf
             End If
@@ -1637,7 +1637,7 @@ Namespace Objects
          If StrComp(FX, "Vector", CompareMethod.Text) = 0 Then
             out = out + vbCrLf
             For Each sP In m_Polygons.Items
-               out += sP.VOBJPolygonDef(m_NoComments) & vbCrLf
+               out += sP.VOBJPolyDef(m_NoComments) & vbCrLf
                Application.DoEvents()
             Next
          End If

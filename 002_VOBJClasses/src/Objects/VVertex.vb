@@ -350,6 +350,22 @@ Namespace Objects
                 End If
             End Get
         End Property
+        ''' <summary>
+        ''' ID and coordinates joined by sep, for debug lines.
+        ''' </summary>
+        Public ReadOnly Property toStringList(Optional ByVal sep As String = ",") As String
+            Get
+                Return m_ID & sep & VertexString(sep)
+            End Get
+        End Property
+        ''' <summary>
+        ''' The coordinates as text, so equal points give equal hashes.
+        ''' </summary>
+        Public ReadOnly Property Hash() As String
+            Get
+                Return VertexString(",")
+            End Get
+        End Property
 #End Region
 
 #Region "Methods"

@@ -38,7 +38,7 @@ Namespace Outputs
 #End Region
 
 #Region "Properties"
-        Public ReadOnly Property Mesh(ByVal objectname As String) As String
+        Default Public ReadOnly Property Mesh(ByVal objectname As String) As String
             Get
                 ' CompareMethod.Text makes the placeholder match in any letter case. Lines are
                 ' joined with CRLF, and a final CRLF is added below.

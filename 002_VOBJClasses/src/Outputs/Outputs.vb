@@ -23,7 +23,7 @@ Namespace Outputs
             If sysMessages Is Nothing Then sysMessages = New Support.Messages
             Generate(poly, points, objectname)
         End Sub
-        Public ReadOnly Property Mesh(Optional ByVal objectname As String = "object") As Byte()
+        Default Public ReadOnly Property Mesh(ByVal objectname As String) As Byte()
             Get
                 Return bte
             End Get
@@ -106,7 +106,7 @@ Namespace Outputs
         ''' <summary>
         ''' Get the Mesh code of the object [internal datas]
         ''' </summary>
-        Public ReadOnly Property Mesh(ByVal objectname As String) As String
+        Default Public ReadOnly Property Mesh(ByVal objectname As String) As String
             Get
                 ' The object name is put in when the text is read, so the same generated lines can
                 ' be labelled with any name.
@@ -206,7 +206,7 @@ Namespace Outputs
         ''' <summary>
         ''' Get the Mesh code of the object [internal datas]
         ''' </summary>
-        Public ReadOnly Property Mesh(ByVal objectname As String) As String
+        Default Public ReadOnly Property Mesh(ByVal objectname As String) As String
             Get
                 Dim b As String = Replace(Join(m_Mesh.ToArray, vbNewLine), "%MyObject%", objectname)
                 Return b & vbNewLine

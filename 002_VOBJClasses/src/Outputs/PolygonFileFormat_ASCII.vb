@@ -33,7 +33,7 @@ Namespace Outputs
 #End Region
 
 #Region "Properties"
-        Public ReadOnly Property Mesh(ByVal objectname As String) As String
+        Default Public ReadOnly Property Mesh(ByVal objectname As String) As String
             Get
                 ' Letter case of the placeholder is ignored. Lines are joined with CRLF, and a
                 ' trailing CRLF is added.

@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 Imports VOBJClasses.Base
 Imports VOBJClasses.Objects
 Imports VOBJClasses.Lists

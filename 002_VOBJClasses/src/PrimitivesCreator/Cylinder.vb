@@ -3,6 +3,7 @@
 Imports System.ComponentModel
 Imports System.Math
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 Imports VOBJClasses.Objects
 Imports VOBJClasses.Structures
 Imports VOBJClasses.Support

@@ -2,6 +2,7 @@
 
 Imports System.ComponentModel
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 Imports VOBJClasses.Objects
 Imports VOBJClasses.Structures
 Imports VOBJClasses.Support

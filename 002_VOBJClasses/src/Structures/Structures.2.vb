@@ -492,4 +492,59 @@ Namespace Structures
         End Function
 
     End Class
+    <Serializable()> Public Class Point2d
+        <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private m_X As Double
+        <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private m_Y As Double
+
+        Public Property x() As Double
+            Get
+                Return m_X
+            End Get
+            Set(ByVal value As Double)
+                m_X = value
+            End Set
+        End Property
+        Public Property Y() As Double
+            Get
+                Return m_Y
+            End Get
+            Set(ByVal value As Double)
+                m_Y = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' One row of a Structures.Matrix: X, Y, Z and the fourth (homogeneous) component s.
+    ''' </summary>
+    <Serializable()> Public Class Vectrix
+        Public X As Single
+        Public Y As Single
+        Public Z As Single
+        Public s As Single
+        Public Sub New(ByVal X As Single, ByVal Y As Single, ByVal Z As Single, ByVal s As Single)
+            Me.X = X : Me.Y = Y : Me.Z = Z : Me.s = s
+        End Sub
+    End Class
+
+    <Serializable()> Public Class Vector
+        Public X As Single
+        Public Y As Single
+        Public Z As Single
+        Public Sub New(ByVal X As Single, ByVal Y As Single, ByVal Z As Single)
+            Me.X = X : Me.Y = Y : Me.Z = Z
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Angles in radians, as OrientationMath uses them.
+    ''' </summary>
+    <Serializable()> Public Class Orientation
+        Public Roll As Single
+        Public Pitch As Single
+        Public Yaw As Single
+        Public Sub New(ByVal Roll As Single, ByVal Pitch As Single, ByVal Yaw As Single)
+            Me.Roll = Roll : Me.Pitch = Pitch : Me.Yaw = Yaw
+        End Sub
+    End Class
 End Namespace

@@ -7,7 +7,7 @@ Imports VOBJClasses.Import.Definitions
 
 Namespace Import.Imports
     <Serializable()> Public Class Import_LWO
-        Inherits VOBJClasses.Import.ImportBase
+        Inherits VOBJClasses.Import.Imports.ImportBase
 
         Private oV As New VOBJ
         Private oBin As BinaryParser
@@ -46,7 +46,7 @@ Namespace Import.Imports
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.ImportBase
+        Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
             Get
                 Return Me
             End Get
@@ -147,7 +147,7 @@ Namespace Import.Imports
         End Sub
 
 
-        Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             If Not isFormat(m_Defaults.ImportData) Is Nothing Then
                 m_isFormat = True

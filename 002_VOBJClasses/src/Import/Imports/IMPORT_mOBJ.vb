@@ -23,7 +23,7 @@ Namespace Import.Imports
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Myself() As Import.ImportBase
+        Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
             Get
                 Return Me
             End Get
@@ -81,7 +81,7 @@ Namespace Import.Imports
         End Property
 
 
-        Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             If Not isFormat(m_Defaults.ImportData) Is Nothing Then
                 m_isFormat = True

@@ -6,7 +6,7 @@ Imports VOBJClasses.Import.Definitions
 Namespace Import.Imports
     <Serializable()> Public Class Import_mVOBJ
 
-        Inherits VOBJClasses.Import.ImportBase
+        Inherits VOBJClasses.Import.Imports.ImportBase
 
         Private m_Defaults As ImportDefaults
         Private m_InFileName As String = ""
@@ -26,7 +26,7 @@ Namespace Import.Imports
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Myself() As Import.ImportBase
+        Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
             Get
                 Return Me
             End Get
@@ -74,7 +74,7 @@ Namespace Import.Imports
         End Sub
 
 
-        Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             If Not isFormat(m_Defaults.ImportData) Is Nothing Then
                 m_isFormat = True
@@ -114,7 +114,7 @@ Namespace Import.Imports
                 i += 4
                 If ChunkSize < 0 OrElse ChunkSize > FileSize - i Then Exit While
                 Txt = ByteArrayToStr(GetByteArraySection(byt, i, ChunkSize), "ascii")
-                Txt = Support.StringFn.GeneralCleanUp(Txt)
+                Txt = VOBJClasses.Support.StringFn.GeneralCleanUp(Txt)
 
                 Dim VOBJObject As New VOBJClasses.Objects.VOBJ(Split(Txt & Chr(13) & Chr(10), Chr(13) & Chr(10)), Enums.VOBJOrigin.Unknown_Origin)
                 VOBJObject.VOBJOrigin = Enums.VOBJOrigin.From_VOBJ_File

@@ -99,7 +99,7 @@ Namespace Import.Imports
   'This function is the only necessary method outside of Properties and size
   'Returns: List(of VOBJ)
   'Parameters: Defaults
-  Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+  Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
     ' Objects are built from Def.ImportData; the file name supplies default object names.
     m_Defaults = Def                                  'Store for later as needed
     ' A positive check stays cached in m_isFormat for later calls on this instance.

@@ -26,6 +26,8 @@ Partial Public Class ImportBase
     End Class
     <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
     Private m_ObjDev As InputFormatDefinition
+    <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
+    Protected Friend m_VOBJList As VOBJClasses.Lists.VOBJList
 
 
     <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
@@ -105,7 +107,7 @@ Partial Public Class ImportBase
     ''' This version never recognises content. It returns the format name only for an empty string
     ''' after m_isFormat was set, so each format must override it.
     ''' </summary>
-    Default Public Overridable ReadOnly Property isFormat(ByVal str As String) As Object
+    Public Overridable ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
         Get
             Dim result As Boolean = False
             Dim retval As String = FormatName
@@ -126,9 +128,9 @@ Partial Public Class ImportBase
     ''' <summary>
     ''' Parses nothing: returns the current list once the format flag is set, else Nothing.
     ''' </summary>
-    Public Overloads Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overridable Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
-        If Me(m_Defaults.ImportData) IsNot Nothing Then
+        If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
             m_isFormat = True
         End If
         If m_isFormat Then

@@ -120,7 +120,7 @@ Namespace Import.Imports
             m_VOBJList = New VOBJClasses.Lists.VOBJList
         End Sub
 
-        Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             debugName = "Import"
             debugType = "Method"

@@ -5,7 +5,7 @@ Namespace Import.Imports
 ''' to the VOBJ constructor as an array of lines.
 ''' </summary>
 <Serializable()> Public Class Import_3DBall
-    Inherits Import.Support.ImportBase
+    Inherits VOBJClasses.Import.Imports.ImportBase
     Public Sub New()
         ObjDev = New Definition
         m_VOBJList = New VOBJClasses.Lists.VOBJList
@@ -35,7 +35,7 @@ Namespace Import.Imports
 
     <System.ComponentModel.EditorBrowsableAttribute(ComponentModel.EditorBrowsableState.Never)> Private m_Defaults As VOBJClasses.Import.Definitions.ImportDefaults
 
-    Public Overrides ReadOnly Property Myself() As Import.Support.ImportBase
+    Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
         Get
             Return Me
         End Get
@@ -104,7 +104,7 @@ Namespace Import.Imports
         End Get
     End Property
 
-    Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         Me.m_Defaults = Def
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then

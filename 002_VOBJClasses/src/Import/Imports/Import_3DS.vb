@@ -5,7 +5,7 @@ Namespace Import.Imports
 '//////////////////////////////////////////////////////////////////////////////////////////////////////
 <Serializable()> _
 Public Class Import_3DS
-    Inherits VOBJClasses.Import.ImportBase
+    Inherits VOBJClasses.Import.Imports.ImportBase
 
     '/////////////////////////////////////////////help information///////////////////////////////////
     '1. The unit is meter. So hit can occur easily. Scale down the model when exporting to 3ds.
@@ -58,7 +58,7 @@ Public Class Import_3DS
             Return "3DS"
         End Get
     End Property
-    Public Overrides ReadOnly Property Myself As VOBJClasses.Import.ImportBase
+    Public Overrides ReadOnly Property Myself As VOBJClasses.Import.Imports.ImportBase
         Get
             Return Me
         End Get
@@ -82,7 +82,7 @@ Public Class Import_3DS
     End Property
     Private m_InFileName As String = ""
     Private m_isFormat As Boolean = False
-    Default Public Overrides ReadOnly Property isFormat(ByVal str As String) As Object
+    Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
         Get
             'Formatformat erkennen
             Dim b As Boolean = False
@@ -135,7 +135,7 @@ Public Class Import_3DS
         End If
         m_Defaults.ImportFileName = in3
         m_VOBJList = New VOBJClasses.Lists.VOBJList
-        If Not Me(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
+        If Not Me.isFormat(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
         ' Converts at once, but without the post-processing that Import applies.
         If m_isFormat Then Convert()
     End Sub
@@ -146,9 +146,9 @@ Public Class Import_3DS
 
     End Sub
 
-    Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
-        If Not Me(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
+        If Not Me.isFormat(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
         If m_isFormat Then
             Convert()
             If m_VOBJList.Count > 0 Then

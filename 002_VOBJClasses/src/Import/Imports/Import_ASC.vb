@@ -70,7 +70,7 @@ Namespace Import.Imports
         ''' returns the cached result of an earlier check instead of testing again. All six markers
         ''' must appear, compared without case, and order is not checked.
         ''' </summary>
-        Default Public Overrides ReadOnly Property isFormat(ByVal str As String) As Object
+        Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
             Get
                 Dim result As Boolean = False  'Value, if the file format is found
                 Dim sName As String = Me.FormatName
@@ -110,13 +110,13 @@ Namespace Import.Imports
         ''' Returns Nothing when the text is not recognised. Returns an empty list, with an info
         ''' message, when it is recognised but no faces were read.
         ''' </summary>
-        Public Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
             Dim ln() As String 'Array with each line
 
             m_Defaults = Def
             ' Uses the default isFormat property, which also sets m_isFormat. A True left over
             ' from an earlier check still lets the import run.
-            If Me(CStr(m_Defaults.ImportData)) IsNot Nothing Then
+            If Me.isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then
                 m_isFormat = True
             End If
 

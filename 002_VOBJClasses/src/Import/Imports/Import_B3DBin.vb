@@ -181,7 +181,7 @@ Namespace Import.Imports
             m_VOBJList = New VOBJClasses.Lists.VOBJList
         End Sub
 
-        Public Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then

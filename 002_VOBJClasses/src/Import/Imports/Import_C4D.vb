@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 
 Namespace Import.Imports
 ''' <summary>
@@ -7,7 +8,7 @@ Namespace Import.Imports
 ''' face becomes a VOBJ in m_VOBJList.
 ''' </summary>
 <Serializable()> Public Class Import_C4D
-	Inherits VOBJClasses.Import.ImportBase
+	Inherits VOBJClasses.Import.Imports.ImportBase
 
 
     Private oV As New VOBJClasses.Objects.VOBJ
@@ -176,7 +177,7 @@ Namespace Import.Imports
     ''' <summary>
     ''' Returns Nothing when the data is not recognised, and a list (possibly empty) when it is.
     ''' </summary>
-    Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
         If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then

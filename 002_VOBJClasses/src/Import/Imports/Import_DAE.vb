@@ -99,7 +99,7 @@ Namespace Import.Imports
         ObjDev = New Definition
         m_VOBJList = New VOBJClasses.Lists.VOBJList
     End Sub
-    Public Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
         ' The import runs only if this sniff, or an earlier one, recognised the data. Otherwise
         ' the function returns Nothing rather than an empty list.

@@ -94,7 +94,7 @@ Friend Class Import_DAT
             m_VOBJList = New VOBJList
         End Sub
 
-        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             If Me.isFormat(m_Defaults.ImportData) Is Nothing = False Then
                 m_isFormat = True

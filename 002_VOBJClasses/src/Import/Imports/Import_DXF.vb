@@ -3,7 +3,7 @@ Namespace Import.Imports
 ''' Detects ASCII DXF drawings by the keywords they contain.
 ''' </summary>
 <System.ComponentModel.EditorBrowsableAttribute(ComponentModel.EditorBrowsableState.Never), Serializable()> Friend Class Import_DXF
-    Inherits Support.ImportBase
+    Inherits VOBJClasses.Import.Imports.ImportBase
     Public Sub New()
         ObjDev = New Definition
         m_VOBJList = New VOBJClasses.Lists.VOBJList
@@ -20,7 +20,7 @@ Namespace Import.Imports
             Return "DXF"
         End Get
     End Property
-    Public Overrides ReadOnly Property Myself() As Support.ImportBase
+    Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
         Get
             Return Me
         End Get
@@ -79,7 +79,7 @@ Namespace Import.Imports
         End Get
     End Property
 
-    Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         Me.m_Defaults = Def
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then

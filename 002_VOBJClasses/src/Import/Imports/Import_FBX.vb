@@ -177,7 +177,7 @@ Namespace Import.Imports
 
 #Region "Class Functions"
         ''' <summary>Imports data into the list</summary>
-        Public Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
             m_Defaults = Def
 
             ' Recognition is checked again on the data itself, so Import also works when isFormat

@@ -126,7 +126,7 @@ Namespace Import.Imports
             Me.m_VOBJList = New VOBJList
         End Sub
 
-        Public Function Import(ByVal Def As ImportDefaults) As VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJList
             Me.m_Defaults = Def
             If Not Me.isFormat(Me.m_Defaults.ImportData) Is Nothing Then
                 Me.m_isFormat = True

@@ -170,7 +170,7 @@ Namespace Import.Imports
 
         '=======================================================================================
         '   Name:                   Import
-        Public Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
             '   Parameters:  Def   = The default data
             '   Result:      the resulting VOBJList
             '=======================================================================================
@@ -897,7 +897,7 @@ Namespace Import.Imports
         <Serializable()> _
         <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> _
         Friend Class Definition
-            Inherits InputFormatDefinition
+            Inherits Structures.InputFormatDefinition
             Public Sub New()
                 Me.FormatType = FormatType.Binary
             End Sub

@@ -155,7 +155,7 @@ Namespace Import.Imports
             MyBase.ObjDev = New Definition()
             m_VOBJList = New VOBJClasses.Lists.VOBJList()
         End Sub
-        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             ' Detection runs on the raw data because the Inventor header line starts with "#", and
             ' the comment stripper below removes it. After that step only the keyword test could

@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 
 Namespace Import.Imports
     <Serializable()> <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
@@ -65,7 +66,7 @@ Namespace Import.Imports
             m_VOBJList = New VOBJClasses.Lists.VOBJList
         End Sub
         <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> Private m_Defaults As VOBJClasses.Import.Definitions.ImportDefaults
-        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             Dim aStr, aStrL As String
             Dim line() As String
             Dim sstr, ObjName, ParentName As String

@@ -96,7 +96,7 @@ Namespace Import.Imports
             m_VOBJList = New VOBJClasses.Lists.VOBJList
         End Sub
 
-        Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             ' The detector sets m_isFormat; without a match, Import returns Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True

@@ -42,7 +42,7 @@ Public Class Import_OBJ
         End Get
     End Property
 
-    Public Overrides ReadOnly Property Myself() As Base.ImportBase
+    Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
         Get
             Return Me
         End Get
@@ -201,7 +201,7 @@ Public Class Import_OBJ
     ''' <summary>
     ''' Import the data of the given defaults into the VOBJ list.
     ''' </summary>
-    Public Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
 
         'Set Defaults
         'they need to be set here, because the fallthrough functions

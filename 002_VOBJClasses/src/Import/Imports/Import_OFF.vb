@@ -465,7 +465,7 @@ Namespace Import.Imports
     ' Import Function
     ' bringst data into temporary format and then starts transfer into drawing Format.
 
-    Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As Lists.VOBJList
 
       ' Debug Vars
       debugName = "Import"

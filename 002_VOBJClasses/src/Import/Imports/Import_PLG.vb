@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 Imports VOBJClasses.Support
 Imports VOBJClasses.Objects
 Imports VOBJClasses.Import
@@ -101,7 +102,7 @@ Namespace Import.Imports
             m_VOBJList = New VOBJList()
         End Sub
 
-        Public Overloads Function Import(ByVal Def As ImportDefaults) As VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJList
             m_Defaults = Def
 
             If isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then m_isFormat = True

@@ -93,7 +93,7 @@ Namespace Import.Imports
             MyBase.ObjDev = New Definition
             m_VOBJList = New Lists.VOBJList
         End Sub
-        Public Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
             m_Defaults = Def
             ' The import data is checked again, so Import works without an earlier isFormat call.
             If isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then

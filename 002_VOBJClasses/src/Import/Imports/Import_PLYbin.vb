@@ -12,7 +12,7 @@ Namespace Import.Imports
 
         <Serializable(), System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> _
         Friend Class Definition
-            Inherits InputFormatDefinition
+            Inherits Structures.InputFormatDefinition
 
             Public Sub New()
                 MyBase.new()
@@ -71,9 +71,9 @@ Namespace Import.Imports
             End If
             m_Defaults.ImportFileName = in3
             m_VOBJList = New Lists.VOBJList
-            ' Me(...) calls the default isFormat property. This constructor converts right away
+            ' Me.isFormat(...) checks the content. This constructor converts right away
             ' but skips the post-processing that Import runs.
-            If Me(m_Defaults.ImportData) IsNot Nothing Then
+            If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 m_isFormat = True
             End If
             If m_isFormat Then
@@ -90,10 +90,10 @@ Namespace Import.Imports
             ObjDev = New Import_PLY.Definition()
             m_VOBJList = New Lists.VOBJList
         End Sub
-        Public Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
 
             m_Defaults = Def
-            If Me(m_Defaults.ImportData) IsNot Nothing Then
+            If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 m_isFormat = True
             End If
             If m_isFormat Then
@@ -122,7 +122,7 @@ Namespace Import.Imports
         ''' text must start with "ply", ignoring case, and contain a binary format line in either
         ''' byte order. A match returns FormatName, anything else returns Nothing.
         ''' </summary>
-        Default Public Overrides ReadOnly Property isFormat(ByVal str As String) As Object
+        Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
             Get
                 Dim retb As Boolean = False
                 Dim name As String = Me.FormatName

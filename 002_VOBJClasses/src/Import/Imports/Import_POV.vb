@@ -9,7 +9,7 @@ Imports VOBJClasses.Import.Parsing.Matches
 Imports VOBJClasses.Import.Parsing.Cleaners
 Imports VOBJClasses.Import.Definitions
 Imports VOBJClasses.Lists
-Imports VOBJClasses.Import.ImportBase
+Imports VOBJClasses.Import.Imports.ImportBase
 Imports VOBJClasses.Objects
 
 Namespace Import.Imports
@@ -68,7 +68,7 @@ Namespace Import.Imports
         Return "POV"
       End Get
     End Property
-    Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.ImportBase
+    Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
       Get
         Return Me
       End Get
@@ -122,7 +122,7 @@ Namespace Import.Imports
 #End Region
 
 #Region "Import"
-    Public Function Import(ByVal [Def] As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal [Def] As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
       m_Defaults = [Def]
 
       If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True

@@ -165,7 +165,7 @@ Namespace Import.Imports
         ''' Returns Nothing when the data is not R3D4. Returns an empty list when it is R3D4 but no
         ''' object had both points and faces.
         ''' </summary>
-        Public Function Import(ByVal Def As ImportDefaults) As VOBJList
+        Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJList
             m_Defaults = Def
             If isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 m_isFormat = True

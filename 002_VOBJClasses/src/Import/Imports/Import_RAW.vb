@@ -100,7 +100,7 @@ Public Class Import_RAW
             m_VOBJList = New VOBJList
         End Sub
 
-        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             Dim str() As String
             Dim i, i2 As Integer
             m_Defaults = Def

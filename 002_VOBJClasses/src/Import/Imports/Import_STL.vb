@@ -64,7 +64,7 @@ Public Class Import_STL
         End Get
     End Property
 
-    Default Public Overrides ReadOnly Property isFormat(ByVal str As String) As Object
+    Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
         Get
             Dim b As Boolean = False
 
@@ -123,7 +123,7 @@ Public Class Import_STL
         Me.m_VOBJList = New Lists.VOBJList
         ' This invokes the default isFormat property. An empty ImportData reuses the earlier
         ' result, and text starting with "VCG" is accepted.
-        If Me(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
+        If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
             Convert()
             If Me.m_VOBJList.Count > 0 Then
@@ -148,9 +148,9 @@ Public Class Import_STL
         m_VOBJList = New Lists.VOBJList
     End Sub
 
-    Public Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
-        If Me(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
+        If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
             Convert()
             If Me.m_VOBJList.Count > 0 Then

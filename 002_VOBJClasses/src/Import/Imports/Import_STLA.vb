@@ -90,7 +90,7 @@ Namespace Import.Imports
       ''' <summary>
       ''' Builds one mesh per solid from Def.ImportData, with one polygon per vertex loop.
       ''' </summary>
-      Public Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
+      Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
 
          m_Defaults = Def
          ' m_isFormat is never reset here, so a match from an earlier call still lets this import

@@ -75,7 +75,7 @@ Namespace Import.Imports
     ''' both patterns test each line. An empty string reports an earlier match, because m_isFormat
     ''' is never cleared here. Returns the format name or Nothing.
     ''' </summary>
-    Default Public Overrides ReadOnly Property isFormat(ByVal str As String) As Object
+    Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
         Get
             Dim result As Boolean = False
             Dim retval As String = FormatName
@@ -106,9 +106,9 @@ Namespace Import.Imports
     ''' Overloads with the same signature hides ImportBase.Import rather than overriding it. A call
     ''' through an ImportBase reference runs the base version, which parses nothing.
     ''' </summary>
-    Public Overloads Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
-        If Me(m_Defaults.ImportData) IsNot Nothing Then
+        If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
             m_isFormat = True
         End If
         If m_isFormat Then

@@ -4,7 +4,7 @@ Namespace Import.Imports
 ''' validation.
 ''' </summary>
 <Serializable()> Public Class Import_VOBJ
-Inherits Import.Support.ImportBase
+Inherits VOBJClasses.Import.Imports.ImportBase
 
     Public Sub New()
         ObjDev = New Definition()
@@ -33,7 +33,7 @@ Inherits Import.Support.ImportBase
 
     <System.ComponentModel.EditorBrowsableAttribute(ComponentModel.EditorBrowsableState.Never)> Private m_Defaults As VOBJClasses.Import.Definitions.ImportDefaults
 
-    Public Overrides ReadOnly Property Myself() As Import.Support.ImportBase
+    Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
         Get
             Return Me
         End Get
@@ -92,7 +92,7 @@ Inherits Import.Support.ImportBase
         End Get
     End Property
 
-    Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         Me.m_Defaults = Def
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 
 Namespace Import.Imports
 <Serializable>
@@ -92,7 +93,7 @@ Public Class Import_WRL
         m_VOBJList = New Lists.VOBJList()
     End Sub
 
-    Public Function Import(ByVal Def As Definitions.ImportDefaults) As Lists.VOBJList
+    Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As Lists.VOBJList
         m_Defaults = Def
         ' Format detection must see the raw text, because the "#VRML" header starts with "#" and
         ' the comment stripper below treats "#" as a comment marker.
@@ -105,9 +106,9 @@ Public Class Import_WRL
 
             Try
                 'GENERAL
-                sImportStr = Support.StringFn.CommentStripper(sImportStr, "#", "", "")
+                sImportStr = VOBJClasses.Support.StringFn.CommentStripper(sImportStr, "#", "", "")
 
-                sImportStr = Support.StringFn.GeneralCleanUp(sImportStr)
+                sImportStr = VOBJClasses.Support.StringFn.GeneralCleanUp(sImportStr)
 
                 ' The cleaners put line breaks after "[" and "{" and around "]" and "}". The
                 ' section rewrites below look for "]" to end each block.
@@ -121,7 +122,7 @@ Public Class Import_WRL
                 sImportStr = WRLSection(sImportStr, "materialIndex")
                 sImportStr = WRLSection2(sImportStr, "point[")
                 sImportStr = WRLSection2(sImportStr, "color[")
-                sImportStr = Support.StringFn.GeneralCleanUp(sImportStr)
+                sImportStr = VOBJClasses.Support.StringFn.GeneralCleanUp(sImportStr)
             Catch ex As Exception
                 Main.sysMessages.AddError("WRL Import. Error During Cleanup/Preproc.")
             End Try

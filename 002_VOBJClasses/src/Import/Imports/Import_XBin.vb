@@ -10,7 +10,7 @@ Imports VOBJClasses.Support
 Namespace Import.Imports
     <Serializable()> _
     Public Class Import_XBin
-        Inherits VOBJClasses.Import.ImportBase
+        Inherits VOBJClasses.Import.Imports.ImportBase
 
 #Region " Definitions "
         <Serializable(), System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Friend Class Definition
@@ -129,7 +129,7 @@ Namespace Import.Imports
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.ImportBase
+        Public Overrides ReadOnly Property Myself() As VOBJClasses.Import.Imports.ImportBase
             Get
                 Return Me
             End Get
@@ -215,7 +215,7 @@ Namespace Import.Imports
 #End Region
 
 #Region "Import New"
-        Public Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             ' Set our values
             m_Defaults = Def ' pass settings data
 

@@ -95,7 +95,7 @@ Friend Class Import_XYZ
             m_VOBJList = New VOBJList
         End Sub
 
-        Public Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             ' The flag may already be True from an earlier isFormat call, and then this data does
             ' not decide the result.

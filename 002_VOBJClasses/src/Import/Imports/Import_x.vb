@@ -2,6 +2,7 @@ Imports System.Text.RegularExpressions
 Imports System.Drawing
 Imports System.IO
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 Imports VOBJClasses.Enums
 Imports VOBJClasses.Objects
 Imports VOBJClasses.Import.Parsing
@@ -254,7 +255,7 @@ Namespace Import.Imports
 
 #Region "Import Function Overrides"
         ''' Import Routine for X Format
-        Public Overloads Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
+        Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             ' isFormat returns the format name or Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then

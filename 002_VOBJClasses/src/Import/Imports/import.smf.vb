@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
+Imports ComponentModel = System.ComponentModel
 Imports VOBJClasses.Import.Definitions
 Imports VOBJClasses.Import.Parsing.ImportFunctions
 Imports VOBJClasses.Import.Parsing
@@ -83,7 +84,7 @@ Namespace Import.Imports
 			m_VOBJList = New VOBJList
 		End Sub
 
-        Public Overloads Function Import(Def As ImportDefaults) As Lists.VOBJList
+        Public Overrides Function Import(Def As ImportDefaults) As Lists.VOBJList
             m_Defaults = Def
 
             If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
@@ -237,7 +238,7 @@ Namespace Import.Imports
                             With curObj
                                 ' Each index may be followed by /n/n, and only the first number is
                                 ' used, so "3/1/2" refers to vertex 3. Negative indices are kept.
-                                Poly = PolyParser(cmd, .Points, P4 - 1, anyp, False, 0, False, False, "(?:^|[\s|,|:|;|=])([-]?\d+)/*\d*/*\d*")
+                                Poly = ImportFunctions.PolyParser(cmd, .Points, P4 - 1, anyp, False, 0, False, False, "(?:^|[\s|,|:|;|=])([-]?\d+)/*\d*/*\d*")
                             End With
 
                             If Poly IsNot Nothing Then
@@ -259,7 +260,7 @@ Namespace Import.Imports
                             With curObj
                                 ' This differs from the f branch only in the 3 passed to
                                 ' PolyParser.
-                                Poly = PolyParser(cmd, .Points, P4 - 1, anyp, False, 3, False, False, "(?:^|[\s|,|:|;|=])([-]?\d+)/*\d*/*\d*")
+                                Poly = ImportFunctions.PolyParser(cmd, .Points, P4 - 1, anyp, False, 3, False, False, "(?:^|[\s|,|:|;|=])([-]?\d+)/*\d*/*\d*")
                             End With
 
                             If Poly IsNot Nothing Then

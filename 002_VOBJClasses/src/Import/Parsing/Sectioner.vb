@@ -79,7 +79,7 @@ Namespace Import.Parsing
             ' False. The Cleaners still run whenever any are set.
             If PreCleanedData = False Then
                 'early section elimination
-                str = Support.StringFn.GeneralCleanUp(str)
+                str = VOBJClasses.Support.StringFn.GeneralCleanUp(str)
             End If
             'clean it
             If m_cleaners.count > 0 Then
