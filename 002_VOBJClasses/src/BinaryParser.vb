@@ -366,7 +366,7 @@ Imports System.IO
         ConvertBinary2Integer = Res
     End Function
 
-    Public Function ConvertBooleanToInteger(ByVal Bool As Boolean) As Integer
+    Public Shared Function ConvertBooleanToInteger(ByVal Bool As Boolean) As Integer
         If Bool Then
             ConvertBooleanToInteger = 1
         Else
@@ -391,7 +391,7 @@ Imports System.IO
     ''' Two uppercase digits per byte in array order: {&amp;H0A, &amp;HFF} gives "0AFF". An
     ''' empty array gives "".
     ''' </summary>
-    Public Function ConvertByteArrayToHex(ByVal dByte() As Byte) As String
+    Public Shared Function ConvertByteArrayToHex(ByVal dByte() As Byte) As String
         Dim retVal As String = ""
         Dim dcnt As Integer = 0
         For dcnt = 0 To UBound(dByte)
@@ -442,7 +442,7 @@ Imports System.IO
     ''' The name is lowercased with hyphens and spaces removed, so "UTF-8" matches "utf8".
     ''' Unknown names fall back to ASCII, and "utf16" is little-endian.
     ''' </summary>
-    Public Function ConvertByteArrayToString(ByVal ByteArray() As Byte, Optional ByVal enc As String = "ascii") As String
+    Public Shared Function ConvertByteArrayToString(ByVal ByteArray() As Byte, Optional ByVal enc As String = "ascii") As String
         Select Case Replace(Replace(LCase(enc), "-", ""), " ", "")
             Case "ascii"
                 Dim myAscii As New System.Text.ASCIIEncoding()
@@ -478,7 +478,7 @@ Imports System.IO
         Next A1
     End Function
 
-    Public Function GetByteArraySection(ByVal dByte() As Byte, ByVal Start As Integer, ByVal Length As Integer) As Byte()
+    Public Shared Function GetByteArraySection(ByVal dByte() As Byte, ByVal Start As Integer, ByVal Length As Integer) As Byte()
         Dim A1 As Integer = 0
         Dim retArr() As Byte
         If UBound(dByte) >= (Start + Length - 1) Then
@@ -499,7 +499,7 @@ Imports System.IO
     ''' Concatenates the two arrays. An empty array has UBound -1, so it adds nothing to the
     ''' total length.
     ''' </summary>
-    Public Function MergeByteArrays(ByVal bArr1() As Byte, ByVal bArr2() As Byte) As Byte()
+    Public Shared Function MergeByteArrays(ByVal bArr1() As Byte, ByVal bArr2() As Byte) As Byte()
         Dim lng1 As Integer = 0
         Dim lng2 As Integer = 0
         Dim lng3 As Integer = 0
@@ -517,7 +517,7 @@ Imports System.IO
         Return retarr
     End Function
 
-    Public Function ConvertHexToByteArray(ByVal sHexStr As String) As Byte()
+    Public Shared Function ConvertHexToByteArray(ByVal sHexStr As String) As Byte()
         ' An odd number of digits gives Nothing.
         If Not ((sHexStr.Length Mod 2) = 0) Then
             Return Nothing
@@ -542,7 +542,7 @@ Imports System.IO
     ''' Any character outside 0-9 and A-F, including an "&amp;H" prefix, makes the whole result
     ''' 0. "1A" gives 26 and "" gives 0.
     ''' </summary>
-    Public Function ConvertHexToDec(ByVal strHex As String) As Long
+    Public Shared Function ConvertHexToDec(ByVal strHex As String) As Long
         Dim pos As Integer, straux As String
         Dim aux As Long
         Dim auxValue As Long, decSum As Long
@@ -587,7 +587,7 @@ Imports System.IO
     ''' Byte-swaps an 8-digit size, then parses it: "00010000" gives 256. Any other length gives
     ''' 0.
     ''' </summary>
-    Public Function ConvertChunkSize2Dec(ByVal HexStr As String) As Integer
+    Public Shared Function ConvertChunkSize2Dec(ByVal HexStr As String) As Integer
         'takes a 8 characters hex string and convert it to 
         'decimal LittleEndian - BigEndian and vice versa
         ConvertChunkSize2Dec = 0
@@ -601,7 +601,7 @@ Imports System.IO
     ''' Reverses the order of two-digit byte pairs, not of characters: "12345678" gives
     ''' "78563412". An odd-length string is returned unchanged.
     ''' </summary>
-    Public Function FlipHex(ByVal sHexStr As String) As String
+    Public Shared Function FlipHex(ByVal sHexStr As String) As String
         Dim retval As String = ""
         Dim ctr As Integer
         If Not ((sHexStr.Length Mod 2) = 0) Then Return sHexStr
@@ -614,7 +614,7 @@ Imports System.IO
     ''' <summary>
     ''' Inverse of ConvertChunkSize2Dec: 256 gives "00010000". A negative size gives "00000000".
     ''' </summary>
-    Public Function ConvertDec2ChunkSize(ByVal intSize As Integer) As String
+    Public Shared Function ConvertDec2ChunkSize(ByVal intSize As Integer) As String
         ConvertDec2ChunkSize = "00000000"
         If IsNumeric(intSize) And intSize >= 0 Then
             Dim retval As String = Right("00000000" & Hex(intSize), 8)
@@ -638,7 +638,7 @@ Imports System.IO
         ConvertInteger2Binary = BinaryNumber
     End Function
 
-    Public Function ConvertIntegerToBoolean(ByVal Inte As Integer) As Boolean
+    Public Shared Function ConvertIntegerToBoolean(ByVal Inte As Integer) As Boolean
         If Inte = 0 Then
             ConvertIntegerToBoolean = False
         Else
@@ -687,7 +687,7 @@ Imports System.IO
     ''' <summary>
     ''' Most significant byte first, the inverse of ConvertHexToSingle: 1.0 gives "3F800000".
     ''' </summary>
-    Public Function ConvertSingleToHex(ByVal SngValue As Single) As String
+    Public Shared Function ConvertSingleToHex(ByVal SngValue As Single) As String
         Dim bytes() As Byte
         Dim ctr As Integer
         Dim retHex As String
@@ -756,7 +756,7 @@ Imports System.IO
     ''' <summary>
     ''' Encoding names are matched as in ConvertByteArrayToString.
     ''' </summary>
-    Public Function ConvertStringToByteArray(ByVal str As String, Optional ByVal enc As String = "ascii") As Byte()
+    Public Shared Function ConvertStringToByteArray(ByVal str As String, Optional ByVal enc As String = "ascii") As Byte()
 
         Select Case Replace(Replace(LCase(enc), "-", ""), " ", "")
             Case "ascii"

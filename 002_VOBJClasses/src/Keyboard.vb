@@ -1,6 +1,6 @@
 Imports Microsoft.DirectX.DirectInput
 
-Friend Class Keyboard
+Public Class Keyboard
     Implements IDisposable
 
     Private _disposed As Boolean

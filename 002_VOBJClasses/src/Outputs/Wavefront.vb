@@ -340,7 +340,7 @@ Namespace Outputs
                     matcount += 1 ' increment counter
 
                 End If
-                sysMessages.AddDebug(item.Item(True))
+                sysMessages.AddDebug(item.VOBJPolyDef(True))
                 ' OBJ vertex numbers start at 1, so point index 0 is written as 1. Four indexes
                 ' are always written.
                 m_Mesh.Add("f " & (item.P1 + 1).ToString & " " & (item.P2 + 1).ToString & " " & (item.P3 + 1).ToString & " " & (item.P4 + 1).ToString)

@@ -343,7 +343,7 @@ Namespace Import.Imports
                             ' added, but the line still counts as handled.
                             If line.Length = VCount * 3 Then
                                 For j = 0 To line.Length - 3 Step 3
-                                    vc = New VOBJClasses.Objects.VVertex(hmp.DataCount, line(j), line(j + 1), line(j + 2))
+                                    vc = New VOBJClasses.Objects.VVertex(hmp.DataCount, CDbl(line(j)), CDbl(line(j + 1)), CDbl(line(j + 2)))
                                     hmp.Points.AddByRef(vc)
                                     w += 1
                                     ' Runs once per vertex, edge and face so the form stays
@@ -369,7 +369,7 @@ Namespace Import.Imports
                             ' ".ed[0:23]" therefore expects 72 numbers.
                             If line.Length = ECount * 3 Then
                                 For j = 0 To line.Length - 3 Step 3
-                                    Ec = New Objects.Edge(hmp.EdgeCount, line(j), line(j + 1), line(j + 2))
+                                    Ec = New Objects.Edge(hmp.EdgeCount, CInt(line(j)), CInt(line(j + 1)), line(j + 2))
                                     hmp.Edges.AddByRef(Ec)
                                     Ed += 1
                                     Application.DoEvents()

@@ -179,8 +179,8 @@ Namespace Import.Imports
             ''' </summary>
             Sub New()
 
-                Dim IgnoreCase As Integer = Text.RegularExpressions.RegexOptions.IgnoreCase
-                Dim Multiline As Integer = Text.RegularExpressions.RegexOptions.Multiline
+                Dim IgnoreCase As Text.RegularExpressions.RegexOptions = Text.RegularExpressions.RegexOptions.IgnoreCase
+                Dim Multiline As Text.RegularExpressions.RegexOptions = Text.RegularExpressions.RegexOptions.Multiline
 
 
                 Dim UseStrings As New Parsing.Matches
@@ -240,14 +240,14 @@ Namespace Import.Imports
                 ' define the Regex Match for the vertex defs
                 VertexStrings = New Parsing.Matches
                 VertexStrings.Add(New Parsing.Matches.Match("^[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?$|\s[norm|uv]", IgnoreCase Or Multiline))
-                VertexStrings.AddParser(New Parsing.Matches.Parser("^(?'VERTX'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTY'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTZ'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)", VOBJClasses.Enums.CheckTypes.RGBSingle, Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline, , , , , , New List(Of String) From {"VERTX", "VERTY", "VERTZ"}))
+                VertexStrings.AddParser(New Parsing.Matches.Parser("^(?'VERTX'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTY'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTZ'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)", VOBJClasses.Enums.CheckTypes.RGBSingle, Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline, -1, False, -1, False, True, New List(Of String) From {"VERTX", "VERTY", "VERTZ"}))
                 VertexMatches.Add(VertexStrings)
 
                 VertexStrings = New Parsing.Matches
                 ' This copy has no end anchor, so it also accepts lines with further values after
                 ' the three coordinates. The parser keeps only the first three.
                 VertexStrings.Add(New Parsing.Matches.Match("^[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?", IgnoreCase Or Multiline))
-                VertexStrings.AddParser(New Parsing.Matches.Parser("^(?'VERTX'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTY'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTZ'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)", VOBJClasses.Enums.CheckTypes.RGBSingle, Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline, , , , , , New List(Of String) From {"VERTX", "VERTY", "VERTZ"}))
+                VertexStrings.AddParser(New Parsing.Matches.Parser("^(?'VERTX'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTY'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTZ'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)", VOBJClasses.Enums.CheckTypes.RGBSingle, Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline, -1, False, -1, False, True, New List(Of String) From {"VERTX", "VERTY", "VERTZ"}))
                 VertexMatches.Add(VertexStrings)
 
                 'define the Regex Match for the poly defs
@@ -309,7 +309,7 @@ Namespace Import.Imports
                 'Define Vertex Count
                 UseStrings = New Parsing.Matches
                 UseStrings.Add(New Parsing.Matches.Match("^\d+$", IgnoreCase Or Multiline))
-                UseStrings.AddParser(New VOBJClasses.Import.Parsing.Matches.Parser("(^(?'GVCNT'\d+)$)", VOBJClasses.Enums.CheckTypes.Group, IgnoreCase Or Multiline, , , , , , New List(Of String) From {"GVCNT"}))
+                UseStrings.AddParser(New VOBJClasses.Import.Parsing.Matches.Parser("(^(?'GVCNT'\d+)$)", VOBJClasses.Enums.CheckTypes.Group, IgnoreCase Or Multiline, -1, False, -1, False, True, New List(Of String) From {"GVCNT"}))
                 VertexCountMatches.Add(UseStrings)
 
                 'if Object-Count is 0 and Global-Vertex-Count != 0 then 
@@ -321,14 +321,14 @@ Namespace Import.Imports
                 ' This pattern is identical to the vertex count, so a bare integer line alone
                 ' cannot tell the two counts apart.
                 UseStrings.Add(New Parsing.Matches.Match("^\d+$", IgnoreCase Or Multiline))
-                UseStrings.AddParser(New VOBJClasses.Import.Parsing.Matches.Parser("(^(?'GPCNT'\d+)$)", VOBJClasses.Enums.CheckTypes.Group, IgnoreCase Or Multiline, , , , , , New List(Of String) From {"GPCNT"}))
+                UseStrings.AddParser(New VOBJClasses.Import.Parsing.Matches.Parser("(^(?'GPCNT'\d+)$)", VOBJClasses.Enums.CheckTypes.Group, IgnoreCase Or Multiline, -1, False, -1, False, True, New List(Of String) From {"GPCNT"}))
                 PolyCountMatches.Add(UseStrings)
 
                 'Define Object Name
                 UseStrings = New Parsing.Matches
                 ' Any non-empty line matches, since hasObjectName is only Maybe.
                 UseStrings.Add(New Parsing.Matches.Match("^.+$", IgnoreCase Or Multiline))
-                UseStrings.AddParser(New VOBJClasses.Import.Parsing.Matches.Parser("(^(?'NAME'.*)$)", VOBJClasses.Enums.CheckTypes.ObjectName, IgnoreCase Or Multiline, , , , , , New List(Of String) From {"NAME"}))
+                UseStrings.AddParser(New VOBJClasses.Import.Parsing.Matches.Parser("(^(?'NAME'.*)$)", VOBJClasses.Enums.CheckTypes.ObjectName, IgnoreCase Or Multiline, -1, False, -1, False, True, New List(Of String) From {"NAME"}))
                 ObjectNameMatches.Add(UseStrings)
 
                 'this is from form like Sense8 

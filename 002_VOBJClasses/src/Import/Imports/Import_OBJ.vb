@@ -155,7 +155,7 @@ Public Class Import_OBJ
             m = New Parsing.Matches
             m.Add(New Matches.Match("v\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?", options))
             m.AddParser(New Parsing.Matches.Parser("^v\s(?'VERTX'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTY'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)\s(?'VERTZ'[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?)", _
-                                         CheckTypes.SignedDouble, options, , , , , , New List(Of String)(New String() {"VERX", "VERTY", "VERTZ"})))
+                                         CheckTypes.SignedDouble, options, -1, False, -1, False, True, New List(Of String)(New String() {"VERX", "VERTY", "VERTZ"})))
             VertexMatches.Add(m)
 
             PolyRecSep = New BlockMarker(vbCrLf, BlockMarkerTypes.LiteralText)
@@ -176,7 +176,7 @@ Public Class Import_OBJ
             m = New Parsing.Matches
             m.Add(New Matches.Match("^usemtl\s.+$", options))
             m.AddParser(New Parsing.Matches.Parser("^usemtl\s(?'COLID'.+)$", _
-                                         CheckTypes.StringWhite, options, , , , , , _
+                                         CheckTypes.StringWhite, options, -1, False, -1, False, True, _
                                          New List(Of String)(New String() {"COLID"})))
             CustomMatMatches.Add(m)
             hasCustomMatDef = hasDef.Yes

@@ -13,15 +13,15 @@ Namespace Import.Imports
                 Dim vc As New Matches(Nothing, Nothing, Nothing)
 
                 vc = New Matches(Nothing, Nothing, Nothing)
-                vc.Add(New Matches.Match("^#\$vertices\s+\d+", Text.RegularExpressions.RegexOptions.IgnoreCase + Text.RegularExpressions.RegexOptions.Multiline))
+                vc.Add(New Matches.Match("^#\$vertices\s+\d+", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline))
                 ' The group names and patterns here must stay in step with the regular expressions
                 ' in Import, which read the same headers directly.
-                vc.AddParser(New Matches.Parser("(^#\$vertices\s+(?'GVCNT'\d+))", 4, Text.RegularExpressions.RegexOptions.IgnoreCase + Text.RegularExpressions.RegexOptions.Multiline, -1, False, -1, False, True, New List(Of String)(New String() {"GVCNT"}), Nothing))
+                vc.AddParser(New Matches.Parser("(^#\$vertices\s+(?'GVCNT'\d+))", CheckTypes.UnsignedInt, Text.RegularExpressions.RegexOptions.IgnoreCase + Text.RegularExpressions.RegexOptions.Multiline, -1, False, -1, False, True, New List(Of String)(New String() {"GVCNT"}), Nothing))
                 VertexCountMatches.Add(vc)
 
                 vc = New Matches(Nothing, Nothing, Nothing)
-                vc.Add(New Matches.Match("^#\$faces\s+\d+", Text.RegularExpressions.RegexOptions.IgnoreCase + Text.RegularExpressions.RegexOptions.Multiline))
-                vc.AddParser(New Matches.Parser("(^#\$faces\s+(?'GPCNT'\d+))", 4, Text.RegularExpressions.RegexOptions.IgnoreCase + Text.RegularExpressions.RegexOptions.Multiline, -1, False, -1, False, True, New List(Of String)(New String() {"GPCNT"}), Nothing))
+                vc.Add(New Matches.Match("^#\$faces\s+\d+", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline))
+                vc.AddParser(New Matches.Parser("(^#\$faces\s+(?'GPCNT'\d+))", CheckTypes.UnsignedInt, Text.RegularExpressions.RegexOptions.IgnoreCase + Text.RegularExpressions.RegexOptions.Multiline, -1, False, -1, False, True, New List(Of String)(New String() {"GPCNT"}), Nothing))
                 PolyCountMatches.Add(vc)
 
                 hasVertexCountDef = hasDef.Maybe

@@ -1030,8 +1030,8 @@ Namespace Import.Parsing
             End Sub
 
             Public Sub New(ByVal parser As String, ByVal OutputFormat As CheckTypes, ByVal RegExOpt As RegexOptions, _
-                           ByVal splitfrom As Int32, ByVal SplitFromIsArrayDimension As Boolean, _
-                           ByVal splitto As Int32, ByVal SplitToIsArrayDimension As Boolean, _
+                           Optional ByVal splitfrom As Int32 = -1, Optional ByVal SplitFromIsArrayDimension As Boolean = False, _
+                           Optional ByVal splitto As Int32 = -1, Optional ByVal SplitToIsArrayDimension As Boolean = False, _
                            Optional ByVal SubParser As Parser = Nothing)
                 m_ParserType = ParserTypes.RegEx
                 m_OutputFormat = OutputFormat

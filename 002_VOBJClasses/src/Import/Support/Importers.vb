@@ -299,7 +299,7 @@ Public Module Importers
                                     If ColResult.Success = True Then
                                         ' Only R, G and B are taken from the match; the custom
                                         ' material path below copies the current alpha explicitly.
-                                        Mats = New Objects.VColor(tobj.Colors.Count + 1, ColResult.mat.R, ColResult.mat.G, ColResult.mat.B)
+                                        Mats = New Objects.VColor(tobj.Colors.Count + 1, CInt(ColResult.mat.R), CInt(ColResult.mat.G), CInt(ColResult.mat.B))
                                         Dim LMats As New Objects.VColor(1, 255, 255, 255)
                                         LMats = tobj.Colors.Find(Mats)
 
