@@ -27,7 +27,7 @@ Partial Class BatchProcessing
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.btnMiniM = New System.Windows.Forms.Button
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
-        Me.btnCancelBatchFrm = New SampleApp.GButton
+        Me.btnCancelBatchFrm = New MyControls.GButton
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
@@ -139,7 +139,7 @@ Partial Class BatchProcessing
 
     End Sub
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents btnCancelBatchFrm As SampleApp.GButton
+    Friend WithEvents btnCancelBatchFrm As MyControls.GButton
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents btnMiniM As System.Windows.Forms.Button
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip

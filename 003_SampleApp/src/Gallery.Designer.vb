@@ -65,7 +65,7 @@ Partial Class Gallery
         Me.btnChangeGalleryPath = New MyControls.GButton
         Me.lblLoadQueueCount = New System.Windows.Forms.Label
         Me.txtLoadQueue = New System.Windows.Forms.Label
-        Me.btnClose = New GButton
+        Me.btnClose = New MyControls.GButton
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GalleryContextMenuStrip1.SuspendLayout()
         Me.nfoMinMax.SuspendLayout()
@@ -597,7 +597,7 @@ Partial Class Gallery
     End Sub
     Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents btnClose As GButton
+    Friend WithEvents btnClose As MyControls.GButton
     Friend WithEvents IconList As System.Windows.Forms.ImageList
     Friend WithEvents GalleryContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents LoadIntoMainToolToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -40,8 +40,8 @@ Partial Class Sample
     Friend WithEvents TabsImgs As System.Windows.Forms.ImageList
     Friend WithEvents TabColorBox As System.Windows.Forms.PictureBox
     Friend WithEvents TabInfoBox As System.Windows.Forms.PictureBox
-    Friend WithEvents btnEditMode As SampleApp.GButton
-    Friend WithEvents btnViewMode As SampleApp.GButton
+    Friend WithEvents btnEditMode As MyControls.GButton
+    Friend WithEvents btnViewMode As MyControls.GButton
     Friend WithEvents ColorListControl1 As MyControls.ColorListControl
     Friend WithEvents pAdjEffectClone As System.Windows.Forms.Panel
     Friend WithEvents btnClone As System.Windows.Forms.Button

@@ -402,8 +402,8 @@ Partial Public Class Sample
         Me.cursorYellowCross = New System.Windows.Forms.PictureBox
         Me.cursorWhiteCross = New System.Windows.Forms.PictureBox
         Me.picVOBJGridBack = New System.Windows.Forms.Label
-        Me.btnViewMode = New SampleApp.GButton
-        Me.btnEditMode = New SampleApp.GButton
+        Me.btnViewMode = New MyControls.GButton
+        Me.btnEditMode = New MyControls.GButton
         Me.ppreview = New SampleApp.CustomPanel
         Me.pSecret = New SampleApp.CustomPanel
         Me.inps3 = New MyControls.TextInputbox

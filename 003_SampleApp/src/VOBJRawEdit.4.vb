@@ -32,7 +32,7 @@ Partial Class VOBJRawEdit
 #End Region
 
 #Region "Edit Objects Variables"
-  Dim btnSave As GButton
+  Dim btnSave As MyControls.GButton
   Dim objChanged As Boolean
   Dim bGridBuild As Boolean
 #End Region
