@@ -2,7 +2,7 @@
 # Builds every project, runs the xunit tests under Mono (Xvfb for the forms) and ends with
 # one line "N passed, N failed"; exits non-zero when a test fails or the build breaks.
 cd "$(dirname "$0")/.." || exit 1
-dotnet build VOBJTool.sln -nologo -v q || exit 1
+dotnet build VOBJTool.slnx -nologo -v q || exit 1
 pkgs=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$pkgs/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
