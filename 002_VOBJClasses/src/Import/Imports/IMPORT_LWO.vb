@@ -270,7 +270,6 @@ Namespace Import.Imports
                             oColor = Nothing
                             Transp = -1
                             iColorID = -1
-                            oBin.CurrentPosition += 4
                             Dim SurfaceName As String = oBin.ReadString(True)
                             iMatCount += 1
                             ReadSubChunks(SeekStop + ChunkSize)

@@ -217,6 +217,7 @@ Namespace Import.Imports
     Dim iNumC As Integer
     Dim iNumP As Integer
     Dim iIndexCount As Integer
+    Dim m_node2 As XmlNode          'per call: the recursive calls below must not move the caller's node
     For index As Integer = 0 To n.ChildNodes.Count - 1
       m_node2 = n.ChildNodes.Item(index)
       If m_node2.Name = "WorldInfo" Then
@@ -239,7 +240,7 @@ Namespace Import.Imports
       ' first, and only then are this Transform's values read. TransformObject clears the pending
       ' move, scale and rotation, so reading them earlier would apply them to the previous object.
       If (m_node2.Name = "Transform" Or m_node2.Name = "Shape") And m_node2.ChildNodes.Count > 0 Then
-        If ov.PolyCount > 0 And ov.DataCount > 0 Then   'get rid of Starter/Placeholder ?
+        If (ov.PolyCount > 0 Or ov.AnyPolygonCount > 0) And ov.DataCount > 0 Then   'get rid of Starter/Placeholder ?
           TransformObject(ov)
           If ov.Name = "" Then ov.Name = sDefaultName & CStr(VOBJList.Count + 1)
           VOBJList.AddByRef(ov)
@@ -265,7 +266,7 @@ Namespace Import.Imports
           ObjectTransformationSetting(m_node2)
         End If
         TraverseSubNodes(m_node2)
-        If ov.PolyCount > 0 And ov.DataCount > 0 Then   'get rid of Starter/Placeholder ?
+        If (ov.PolyCount > 0 Or ov.AnyPolygonCount > 0) And ov.DataCount > 0 Then   'get rid of Starter/Placeholder ?
           TransformObject(ov)
           If ov.Name = "" Then ov.Name = sDefaultName & CStr(VOBJList.Count + 1)
           VOBJList.AddByRef(ov)

@@ -277,8 +277,15 @@ Namespace Import.Imports
 
 
                                 ' Once any ambient light line has been seen, a named object line
-                                ' only renames the object that line created.
-                                If HasAmbientLight = False Then 'Found Layer
+                                ' only renames the object that line created, until that object has
+                                ' faces. A previous object with faces is stored first, together
+                                ' with its held-back triangle.
+                                If HasAmbientLight = False Or FaceCnt > 0 Then 'Found Layer
+                                    If FaceCnt > 0 Then
+                                        If A1 <> -1 Then LWO.Surfaces.AddByRef(New VOBJClasses.Objects.Polygon(LWO.PolyCount, LWO.Points(A1, True), LWO.Points(B1, True), LWO.Points(C1, True), LWO.Points(A1, True), CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung))
+                                        If LWO.Name() = "" Then LWO.Name() = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
+                                        m_VOBJList.Add(LWO)
+                                    End If
                                     LWO = New VOBJClasses.Objects.VOBJ
                                     LWO.VOBJOrigin = VOBJClasses.Enums.VOBJOrigin.From_Other_Mesh
                                     LWO.FX = "Vector"
@@ -301,6 +308,7 @@ Namespace Import.Imports
                                     A1 = -1
                                     B1 = -1
                                     C1 = -1
+                                    tmpVertexA = -1
 
                                 Else
                                     LWO.Name() = ObjName
@@ -312,8 +320,9 @@ Namespace Import.Imports
                                 FoundFace = False
                                 tmpID = ""
                                 ' A fresh default colour is made current but not added to Colors
-                                ' here. It gets the next free ID.
-                                CurrentColor = New VOBJClasses.Objects.VColor(LWO.ColorCount + 1, Def.Color, "")
+                                ' here. It takes the ID of the last stored colour, so a new face
+                                ' colour (next free ID) is told apart from it.
+                                CurrentColor = New VOBJClasses.Objects.VColor(LWO.ColorCount, Def.Color, "")
                                 CurrentColor.Alpha = m_Defaults.Alpha
                                 ObjName = ""
 
@@ -526,7 +535,7 @@ Namespace Import.Imports
                                                     ' leaves the current colour unchanged.
                                                     If R <> -1 And G <> -1 And B <> -1 Then
                                                         sysMessages.AddDebug("Color: R=" & CStr(R) & ", G:" & CStr(G) & ", B:" & CStr(B))
-                                                        NextSurface = New VOBJClasses.Objects.VColor(LWO.ColorCount, CInt(R), CInt(G), CInt(B), "")
+                                                        NextSurface = New VOBJClasses.Objects.VColor(LWO.ColorCount + 1, CInt(R), CInt(G), CInt(B), "")
                                                         NewSurface = New VOBJClasses.Objects.VColor(1, 255, 255, 255, "")
                                                         NewSurface = LWO.Colors.Find(NextSurface)
 
@@ -542,8 +551,8 @@ Namespace Import.Imports
                                                         CurrentColor.Alpha = 255 - A
                                                         sysMessages.AddDebug("Alpha: " & CStr(255 - A))
                                                     End If
+                                                    LineNo += 1
                                                 End If
-                                                LineNo += 1
                                             End If
                                             ' Each face is first built as a triangle, with D
                                             ' repeating A. It is kept as PolyNew so the next face
@@ -637,7 +646,8 @@ Namespace Import.Imports
                     Anweisung = ""
 
                 End If
-                If tmpVertexA <> -1 And tmpVertexB <> -1 And tmpVertexC <> -1 And IsQuad = False Then
+                ' Runs only if nothing was written: the last face is written above or joined in the loop.
+                If tmpVertexA <> -1 And tmpVertexB <> -1 And tmpVertexC <> -1 And LastPolygonNeededFor = 0 Then
                     pVertexA = LWO.Points(tmpVertexA, True)
                     pVertexB = LWO.Points(tmpVertexB, True)
                     pVertexC = LWO.Points(tmpVertexC, True)

@@ -535,9 +535,12 @@ Namespace Import.Imports
                             w = oBin.ReadSingle
                             nx = oBin.ReadSingle
                             ny = oBin.ReadSingle
-                            ' Only the exact values 2 and 3 add four colour singles per vertex,
-                            ' and only 1 and 3 add twelve bytes (three singles) that are skipped.
+                            ' Only the exact values 1 and 3 add twelve bytes (the normal, three singles)
+                            ' that are skipped, and only 2 and 3 add four colour singles after them.
                             ' Any other flag value reads position and texture data only.
+                            If Flags = 1 Or Flags = 3 Then
+                                oBin.CurrentPosition += 12
+                            End If
                             If Flags = 2 Or Flags = 3 Then
 
                                 r = oBin.ReadSingle
@@ -551,16 +554,13 @@ Namespace Import.Imports
                                 Dim NewColor As New VColor(oV.ColorCount + 1, r, g, b)
                                 NewColor.dAlpha = a
                                 oV.Colors.AddByRef(NewColor)
-                                OurColor = New VColor(1, 255, 255, 255)
+                                OurColor = NewColor
                                 If iColCount = oV.ColorCount Then
                                     OurColor = oV.Colors.Find(NewColor)
                                 ElseIf (OurColor.ID(False) <> WorkColor.ID(False)) Then
                                     WorkColor = OurColor
 
                                 End If
-                            End If
-                            If Flags = 1 Or Flags = 3 Then
-                                oBin.CurrentPosition += 12
                             End If
                             ' Texture coordinates are skipped as sets times floats per set times
                             ' four bytes; 2 sets of 2 floats skip 16 bytes.

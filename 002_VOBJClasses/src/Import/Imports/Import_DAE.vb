@@ -447,7 +447,7 @@ Namespace Import.Imports
                                                                                                         sFloatDiffuse = xPos.ChildNodes.Item(ii).ChildNodes.Item(l).ChildNodes.Item(0).InnerText
                                                                                                     End If
                                                                                                 End If
-                                                                                                If xPos.ChildNodes.Item(ii).ChildNodes.Item(l).Name = "trancparency" Then
+                                                                                                If xPos.ChildNodes.Item(ii).ChildNodes.Item(l).Name = "transparency" Then
                                                                                                     If xPos.ChildNodes.Item(ii).ChildNodes.Item(l).ChildNodes.Item(0).Name = "float" Then
                                                                                                         sFloatTransparentExt = xPos.ChildNodes.Item(ii).ChildNodes.Item(l).ChildNodes.Item(0).InnerText
                                                                                                     End If
@@ -499,6 +499,7 @@ Namespace Import.Imports
                                     col1.ID(False) = iColorID + 2
                                     cCurrentColor = vobj.ColorCount
                                     vobj.Colors.AddByRef(col1)
+                                    c3 = col1
                                     ' If ColorCount is unchanged, the list already held an equal
                                     ' colour. The stored instance is then looked up and used for
                                     ' the polygons instead.
@@ -518,7 +519,7 @@ Namespace Import.Imports
                                         col1.dR = CDbl(sFarben(0))
                                         col1.dG = CDbl(sFarben(1))
                                         col1.dB = CDbl(sFarben(2))
-                                        col1.Alpha = CInt(sFarben(3))
+                                        col1.Alpha = CInt(CDbl(sFarben(3)) * 255)
                                     End If
                                     If sFloatTransparent <> "" Then
                                         col1 = New VColor(1, 255, 255, 255, "")
@@ -530,6 +531,7 @@ Namespace Import.Imports
                                     col1.ID(False) = iColorID + 2
                                     cCurrentColor = vobj.ColorCount
                                     vobj.Colors.AddByRef(col1)
+                                    c3 = col1
                                     If cCurrentColor = vobj.ColorCount Then
                                         col2 = New VColor(1, 255, 255, 255, "")
                                         col2 = vobj.Colors.Find(col1)

@@ -144,7 +144,7 @@ Namespace Import.Imports
                     ' line that starts with three numbers, and a line of at least four integers
                     ' (point count plus three indices, e.g. "3 0 1 2"). A header like "nff2" fails
                     ' the first test.
-                    If (StringFn.RegExTest(str, "^NFF$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline) Or StringFn.RegExTest(str, "^s8$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline)) And StringFn.RegExTest(str, "^[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?$|\s[norm|uv]", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline) And StringFn.RegExTest(str, "^([-]?\d+\s){3,}[-]?\d+", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline) Then
+                    If (StringFn.RegExTest(str, "^NFF\r?$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline) Or StringFn.RegExTest(str, "^s8\r?$", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline)) And StringFn.RegExTest(str, "^[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\s[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?\r?$|\s[norm|uv]", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline) And StringFn.RegExTest(str, "^([-]?\d+\s){3,}[-]?\d+", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Multiline) Then
                         Result = True
                     End If
 
@@ -375,7 +375,7 @@ Namespace Import.Imports
         ''' <param name="Def">Import-Manager Defaults</param>
         ''' <returns>VOBJList with Objects contained in the Import-File</returns>
         ''' <remarks>Has to be here for direct access to Import-Classes</remarks>
-        Public Function [Import](ByVal [Def] As Definitions.ImportDefaults) As Lists.VOBJList
+        Public Overrides Function [Import](ByVal [Def] As Definitions.ImportDefaults) As Lists.VOBJList
 
 
             ' remember values.

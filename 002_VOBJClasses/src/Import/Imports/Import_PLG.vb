@@ -244,6 +244,9 @@ Namespace Import.Imports
                                     vobjnm = dataarr(0)
                                     vertTotal = CInt(dataarr(1))
                                     colorcount = CInt(dataarr(2))
+                                    m_VOBJList.Add(_vobj)
+                                    vertcount = 0
+                                    elementCount = 0
                                     _vobj = New VOBJ
                                     _vobj.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
                                     _vobj.FX = "Vector"

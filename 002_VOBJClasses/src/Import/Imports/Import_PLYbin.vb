@@ -745,25 +745,29 @@ Namespace Import.Imports
 
         ''' <summary>
         ''' Signed and unsigned types of the same width share a reader, for example int8 and uint8
-        ''' both become "byte". "short" alone is read as signed 16-bit. Names not in this list, such
-        ''' as double, return "list".
+        ''' both become "byte". "short" alone is read as signed 16-bit. Names not in this list return
+        ''' "list".
         ''' </summary>
         Private Function plytypetovb(ByVal sType As Object) As String
 
 
             Select Case sType
                 Case "uchar" : Return "byte"
+                Case "char" : Return "byte"
                 Case "int8" : Return "byte"
                 Case "uint8" : Return "byte"
                 Case "int16" : Return "word"
                 Case "uint16" : Return "word"
+                Case "ushort" : Return "word"
                 Case "short" : Return "short"
                 Case "int" : Return "dword"
                 Case "int32" : Return "dword"
                 Case "uint32" : Return "dword"
+                Case "uint" : Return "dword"
                 Case "float" : Return "float"
                 Case "float32" : Return "float"
                 Case "float64" : Return "float64"
+                Case "double" : Return "float64"
 
             End Select
             Return "list"

@@ -81,7 +81,7 @@ Namespace Import.Imports
             Dim retval As String = FormatName
             If str = "" Then
                 result = m_isFormat
-            ElseIf StringFn.RegExTest(str, "^v\s(.*);$", RegexOptions.IgnoreCase Or RegexOptions.Multiline) And StringFn.RegExTest(str, "^f.*\((.*)\).*$", RegexOptions.IgnoreCase Or RegexOptions.Multiline) Then
+            ElseIf StringFn.RegExTest(str, "^v\s(.*);\r?$", RegexOptions.IgnoreCase Or RegexOptions.Multiline) And StringFn.RegExTest(str, "^f.*\((.*)\).*$", RegexOptions.IgnoreCase Or RegexOptions.Multiline) Then
                 result = True
             End If
 
@@ -102,10 +102,6 @@ Namespace Import.Imports
 
 
 
-    ''' <summary>
-    ''' Overloads with the same signature hides ImportBase.Import rather than overriding it. A call
-    ''' through an ImportBase reference runs the base version, which parses nothing.
-    ''' </summary>
     Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
         If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
@@ -266,6 +262,7 @@ Namespace Import.Imports
                             VOBJ1.Colors.AddByRef(VColor)
                             Vert = 0
                             FacesCount = 0
+                            VertexKeys = New List(Of String)
                         End If
 
                         Ignore = True

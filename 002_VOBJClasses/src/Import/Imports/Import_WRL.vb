@@ -356,10 +356,11 @@ Public Class Import_WRL
                             If CurProc = WRLProc.NewObject Then
                                 Try
                                     ' The first trigger only replaces the starting object and does
-                                    ' not add it to the list. Later triggers triangulate the
-                                    ' finished object and add it when it has both vertices and
-                                    ' polygons.
-                                    If Not bFirst Then
+                                    ' not add it to the list, unless that object already holds
+                                    ' vertices and polygons (e.g. top-level DEF shapes). Other
+                                    ' triggers triangulate the finished object and add it when it
+                                    ' has both vertices and polygons.
+                                    If Not bFirst Or (iVertexCount > 0 And iPolyCount > 0) Then
                                         oV.Name = sObjName
                                         If oV.Name = "" Then oV.Name = IO.Path.GetFileNameWithoutExtension(m_Defaults.ImportFileName) & (m_VOBJList.Count + 1)
                                         If iVertexCount > 0 And iPolyCount > 0 Then
@@ -887,6 +888,7 @@ ccont:
             ' matched line by line. Blank-line runs and leading line breaks are removed
             ' afterwards.
             Sections.Cleaners.add(New Import.Parsing.Cleaners.Cleaner("]", vbCrLf & "]" & vbCrLf, 1, -1, CompareMethod.Text, False))
+            Sections.Cleaners.add(New Import.Parsing.Cleaners.Cleaner(" [", "[", 1, -1, CompareMethod.Text, True))
             Sections.Cleaners.add(New Import.Parsing.Cleaners.Cleaner("[", "[" & vbCrLf, 1, -1, CompareMethod.Text, False))
             Sections.Cleaners.add(New Import.Parsing.Cleaners.Cleaner("}", vbCrLf & "}" & vbCrLf, 1, -1, CompareMethod.Text, False))
             Sections.Cleaners.add(New Import.Parsing.Cleaners.Cleaner("{", "{" & vbCrLf, 1, -1, CompareMethod.Text, False))

@@ -1,0 +1,66 @@
+Imports VOBJClasses.Objects
+Imports VOBJClasses.Lists
+
+''' <summary>
+''' Text importers, family A: one small hand-written file per importer (tests/data), loaded as
+''' File > Load does (LibraryTests.Load: ImportDefaults with the file name, VOBJ.AutoLoad), checking
+''' the importer AutoLoad chose and the objects, points and polygons the file implies. Objects of
+''' one file are merged into one by the import defaults.
+''' </summary>
+Public Class ImportTextATests
+    Private Shared Function Load(ByVal file As String, ByRef importer As String) As VOBJList
+        Dim l As New VOBJList
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = LibraryTests.Data(file)
+        Dim imp = New VOBJ().AutoLoad(defs, l, 0)
+        importer = If(imp Is Nothing, Nothing, imp.GetType().Name)
+        Return l
+    End Function
+
+    ' Grouped by family: counted blocks (3D, MESH, NFF, OFF), prefixed lines (ASC, OBJ, 3D Ball),
+    ' bracketed sections (FBX, IV, MA), XML (DAE). DAT and DXF only recognise their format; they
+    ' have no parser and give no object.
+    <Theory>
+    <InlineData("3d_pyramid.3d", "Import_3D", 1, 5, 5)>
+    <InlineData("mesh_tetra.mesh", "Import_MESH", 1, 4, 4)>
+    <InlineData("nff_cube.nff", "Import_NFF", 1, 8, 6)>
+    <InlineData("nff_tetra.wtk", "Import_NFF", 1, 4, 4)>
+    <InlineData("off_cube.off", "Import_OFF", 1, 8, 6)>
+    <InlineData("off_tetra.geo", "Import_OFF", 1, 4, 4)>
+    <InlineData("off_pyramid.gem", "Import_OFF", 1, 5, 5)>
+    <InlineData("asc_cube.asc", "Import_ASC", 1, 8, 6)>
+    <InlineData("asc_tetra.ase", "Import_ASC", 1, 8, 8)>
+    <InlineData("obj_cube_mtl.obj", "Import_OBJ", 1, 8, 6)>
+    <InlineData("obj_tetra.obj", "Import_OBJ", 1, 4, 4)>
+    <InlineData("3dball_balls.obj", "Import_3DBall", 1, 4, 0)>
+    <InlineData("fbx_cube.fbx", "Import_FBX", 1, 8, 6)>
+    <InlineData("iv_cube.iv", "Import_IV", 1, 8, 6)>
+    <InlineData("ma_cube.ma", "Import_MA", 1, 8, 6)>
+    <InlineData("dae_cube.dae", "Import_DAE", 1, 8, 6)>
+    <InlineData("dae_tetra.xml", "Import_DAE", 1, 4, 4)>
+    <InlineData("dat_tetra.dat", "Import_DAT", 0, 0, 0)>
+    <InlineData("dxf_faces.dxf", "Import_DXF", 0, 0, 0)>
+    Public Sub AutoLoadPicksImporterAndCounts(ByVal file As String, ByVal importer As String, ByVal objects As Integer, ByVal points As Integer, ByVal polys As Integer)
+        Dim chosen As String = Nothing
+        Dim l = Load(file, chosen)
+        Assert.Equal(importer, chosen)
+        Assert.Equal(objects, l.Count)
+        If objects > 0 Then
+            Assert.Equal(points, l(0).DataCount)
+            Assert.Equal(polys, l(0).PolyCount)
+        End If
+    End Sub
+
+    ' An empty file and a text no importer takes end in the library's own message: AutoLoad
+    ' returns no importer and no object, and throws nothing.
+    <Theory>
+    <InlineData("empty.obj")>
+    <InlineData("unknown_note.off")>
+    Public Sub UnknownOrEmptyFileEndsInMessage(ByVal file As String)
+        Dim chosen As String = "?"
+        Dim l = Load(file, chosen)
+        Assert.Null(chosen)
+        Assert.Equal(0, l.Count)
+        Assert.Contains("Unknown or unsupported file format: " & LibraryTests.Data(file), VOBJClasses.Main.sysMessages.Errors.Cast(Of String)())
+    End Sub
+End Class

@@ -1,0 +1,46 @@
+Imports VOBJClasses.Objects
+Imports VOBJClasses.Lists
+
+''' <summary>
+''' Text importers PLG to XYZ through VOBJ.AutoLoad, as File > Load calls it: each small file in
+''' tests/data is read by the importer named and gives known object, point and polygon counts
+''' (the default import merges a file's objects into one).
+''' </summary>
+Public Class ImportTextBTests
+    Private Shared Function Load(ByVal file As String, ByRef importer As String) As VOBJList
+        Dim l As New VOBJList
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = file
+        Dim imp = New VOBJ().AutoLoad(defs, l, 0)
+        importer = If(imp Is Nothing, "", imp.FormatName)
+        Return l
+    End Function
+
+    <Theory>
+    <InlineData("plg_two_objects.plg", "Render386", 1, 7, 5)>
+    <InlineData("raw_tetra.raw", "Aldus Super 3D (Mac)", 1, 4, 4)>
+    <InlineData("smf_tetra.smf", "Simple Mesh Format", 1, 4, 4)>
+    <InlineData("ug_two_objects.ug", "Unigrafix", 1, 7, 3)>
+    <InlineData("vobj_tetra.vobj", "OSDM Vector Object", 1, 4, 4)>
+    <InlineData("ply_cube_ascii.ply", "Standford Polygon File Format (ASCII)", 1, 8, 6)>
+    <InlineData("stla_tetra.stl", "Stereolithography ASCII", 1, 12, 4)>
+    <InlineData("x_tetra_ascii.x", "DirectX Mesh (ASCII)", 1, 4, 4)>
+    <InlineData("wrl_tetra_v1.wrl", "VRML 1.0 WRL", 1, 4, 4)>
+    <InlineData("wrl_two_shapes_v2.wrl", "VRML 2.0 WRL", 1, 7, 5)>
+    <InlineData("x3d_two_shapes.x3d", "Extensible 3D (X3D) XML", 1, 7, 5)>
+    <InlineData("x3d_cube.xml", "Extensible 3D (X3D) XML", 1, 8, 6)>
+    <InlineData("poly_tetra.poly", "Polygon Def", 0, 0, 0)>
+    <InlineData("pov_tetra.pov", "Persistance of Vision", 0, 0, 0)>
+    <InlineData("rib_tetra.rib", "RenderMan", 0, 0, 0)>
+    <InlineData("xyz_grid.xyz", "Graph Coordinates", 0, 0, 0)>
+    Public Sub TextFileLoadsWithItsCounts(ByVal file As String, ByVal format As String, ByVal objects As Integer, ByVal points As Integer, ByVal polys As Integer)
+        ' POLY, POV, RIB and XYZ only recognise their files: their Import builds no object.
+        Dim importer As String = ""
+        Dim l = Load(LibraryTests.Data(file), importer)
+        Assert.Equal(format, importer)
+        Assert.Equal(objects, l.Count)
+        If objects = 0 Then Return
+        Assert.Equal(points, l(0).DataCount)
+        Assert.Equal(polys, l(0).PolyCount)
+    End Sub
+End Class
