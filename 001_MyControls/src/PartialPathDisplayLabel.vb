@@ -20,20 +20,23 @@ Public Class PartialPathDisplayLabel
 #Region " Enumerations "
     ''' <summary>
     ''' Member order must stay Top, Middle, Bottom, because the paint handler casts it to
-    ''' StringAlignment, where 0 is Near, 1 Center and 2 Far.
+    ''' StringAlignment, where 0 is Near, 1 Center and 2 Far. Center is another name for Middle.
     ''' </summary>
     Public Enum VAlign
         Top
         Middle
         Bottom
+        Center = Middle
     End Enum
     ''' <summary>
-    ''' Same rule: Left, Center and Right cast to Near, Center and Far.
+    ''' Same rule: Left, Center and Right cast to Near, Center and Far. Near is another name for
+    ''' Left.
     ''' </summary>
     Public Enum Align
         Left
         Center
         Right
+        Near = Left
     End Enum
 #End Region
 

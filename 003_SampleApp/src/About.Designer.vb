@@ -47,7 +47,7 @@ Partial Class About
         '
         Me.PictureBox3.BackColor = System.Drawing.Color.Transparent
         Me.PictureBox3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.PictureBox3.Image = My.Resources.Resources.Zendedex_50x50_ID3
+        Me.PictureBox3.Image = My.Resources.Resources.Zendedex50x50_ID3
         Me.PictureBox3.Location = New System.Drawing.Point(366, 222)
         Me.PictureBox3.Name = "PictureBox3"
         Me.PictureBox3.Size = New System.Drawing.Size(50, 50)
@@ -58,7 +58,7 @@ Partial Class About
         'PictureBox2
         '
         Me.PictureBox2.BackColor = System.Drawing.Color.Transparent
-        Me.PictureBox2.Image = My.Resources.Resources.ZendedexAvt6faster1
+        Me.PictureBox2.Image = My.Resources.Resources.IxnoVel6faster1
         Me.PictureBox2.Location = New System.Drawing.Point(310, 227)
         Me.PictureBox2.Name = "PictureBox2"
         Me.PictureBox2.Size = New System.Drawing.Size(50, 50)

@@ -116,7 +116,7 @@ Module LoadAndSave
 
             Dim filterString = ""
             If OkinoImporters.Count > 0 Then
-                filterString = il.ExtensionList(True, dType, OkinoImporters(True))
+                filterString = il.ExtensionList(True, dType, OkinoImporters.Extensions(True))
             Else
                 filterString = il.ExtensionList(True, dType, "")
             End If
@@ -205,14 +205,8 @@ Module LoadAndSave
                     iNumVecsAfter = VOBJList.Count
 
                     If iNumVecsAfter > iNumVecs And oCurrSet.AutoApply Then
-                        ' Worked example: 3 objects before and 5 after gives a loop over indexes 2
-                        ' to 4. With 0 before and 2 after, it runs over 0 to 1.
-                        If iNumVecs > 0 Then
-
-                            iNumVecs -= 1
-                        End If
-                        iNumVecsAfter -= 1
-                        For idef = iNumVecs To iNumVecsAfter
+                        ' Only the new objects: 3 before and 5 after gives indexes 3 and 4.
+                        For idef = iNumVecs To iNumVecsAfter - 1
                             AdjustObject(VOBJList(idef), oCurrSet)
                         Next
                     End If
@@ -235,8 +229,7 @@ Module LoadAndSave
                             Else
                                 PointModeToggleInterFace(False)
                             End If
-                            ' iNumVecs and iNumVecsAfter hold the decremented values here when the
-                            ' auto-apply block ran, and the raw counts otherwise.
+                            ' The last new object is selected; the new ones are reported.
                             BuildListOfVOBJ(iNumVecsAfter - 1, iNumVecs, iNumVecsAfter)
                         End If
                         FadeActivePanel()
@@ -762,7 +755,7 @@ Module LoadAndSave
                             ' A load or save failure skips only that file. The count still goes
                             ' up, and the batch continues.
                             Try
-                                pV = New VOBJ(oFile, VOBJOrigin.File)
+                                pV = New VOBJ(oFile, VOBJOrigin.From_VOBJ_File)
                                 sOutFile = Path.Combine(sOutPath, Path.GetFileNameWithoutExtension(oFile) & "." & expExt)
                                 ' In Skip mode an existing output file is left untouched and
                                 ' counted as processed.
@@ -871,7 +864,7 @@ Module LoadAndSave
                 ' extension. VOBJ files are never counted as input.
                 If InStr(il.ExtensionList(False, 0, ""), "|" & sExt & "|", CompareMethod.Text) > 0 And sExt <> "VOBJ" Then
                     nFiles += 1
-                ElseIf OkinoImporters.Count > 0 AndAlso InStr(OkinoImporters(False), "|" & sExt & "|", CompareMethod.Text) > 0 And sExt <> "VOBJ" Then
+                ElseIf OkinoImporters.Count > 0 AndAlso InStr("|" & OkinoImporters.Extensions(False) & "|", "|" & sExt & "|", CompareMethod.Text) > 0 And sExt <> "VOBJ" Then
                     nFiles += 1
                 End If
             Next
@@ -890,7 +883,7 @@ Module LoadAndSave
                     If m_CancelBatchProcessing = False Then
                         ' In Visual Basic, And binds tighter than Or, so this reads as built-in
                         ' match Or (Okino present And Okino match), then And not VOBJ.
-                        If (InStr(il.ExtensionList(False, 0, ""), "|" & sExt & "|", CompareMethod.Text) > 0 Or OkinoImporters.Count > 0 And InStr(OkinoImporters(False), "|" & sExt & "|", CompareMethod.Text) > 0) And sExt <> "VOBJ" Then
+                        If (InStr(il.ExtensionList(False, 0, ""), "|" & sExt & "|", CompareMethod.Text) > 0 Or OkinoImporters.Count > 0 And InStr("|" & OkinoImporters.Extensions(False) & "|", "|" & sExt & "|", CompareMethod.Text) > 0) And sExt <> "VOBJ" Then
                             sOutFile = Path.Combine(sOutPath, Path.GetFileNameWithoutExtension(oFile) & "." & s2)
                             If m_OverW = OverwriteOptions.Skip And File.Exists(sOutFile) = True Then
                                 sysMessages.AddInfo("File Skipped. Output file: " & sOutFile & "already exists.")
@@ -1018,7 +1011,7 @@ Module LoadAndSave
                             Else
                                 ' This loop has no per-file Try, so an error on one file ends the
                                 ' whole run in the outer catch.
-                                pV = New VOBJ(oFile, VOBJOrigin.File)
+                                pV = New VOBJ(oFile, VOBJOrigin.From_VOBJ_File)
                                 AdjustObject(pV, oCurrSet)
                                 UpdOut(pV)
                                 WriteFile(sOutFile, pV.Output, False, CInt(m_OverW), False, False)

@@ -114,19 +114,19 @@ Public Module Menu
         Sample.mOverwRenNew.Checked = False
 
         Select Case mOverW
-            Case OverwriteOptions.Always_Overwrite
+            Case OverwriteOptions.Overwrite
                 Sample.mOverwOver.Checked = True
                 sysMessages.AddInfo("Mode for existing files set to [i]Always Overwrite[/i]")
-            Case OverwriteOptions.Always_Ask
+            Case OverwriteOptions.Ask
                 Sample.mOverwAsk.Checked = True
                 sysMessages.AddInfo("Mode for existing files set to [i]Always Ask[/i]")
-            Case OverwriteOptions.Always_Skip
+            Case OverwriteOptions.Skip
                 Sample.mOverwSkip.Checked = True
                 sysMessages.AddInfo("Mode for existing files set to [i]Always Skip[/i]")
-            Case OverwriteOptions.Rename_Existing
+            Case OverwriteOptions.AutoRenameExisting
                 Sample.mOverwRenExist.Checked = True
                 sysMessages.AddInfo("Mode for existing files set to [i]Auto Rename Existing File[/i]")
-            Case OverwriteOptions.Rename_New
+            Case OverwriteOptions.AutoRenameNew
                 Sample.mOverwRenNew.Checked = True
                 sysMessages.AddInfo("Mode for existing files set to [i]Auto Rename New File[/i]")
         End Select
@@ -284,7 +284,7 @@ Public Module Menu
         AdjObject.DoWhat("fy", "Flip Object on Y-Axis ...")
     End Sub
     Public Sub mFlipZ_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        AdjObject.DoWhat("fy", "Flip Object on Z-Axis ...")
+        AdjObject.DoWhat("fz", "Flip Object on Z-Axis ...")
     End Sub
     Public Sub mAutoScale_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         AdjObject.AutoScaleObject()
@@ -306,7 +306,7 @@ Public Module Menu
     Public Sub mShiftX_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter Then
             ' sX, sY and sZ are read only after ModObject returns True for the three shift fields.
-            If AdjObject.ModObject(Sample.mShiftX, Sample.mShiftY, Sample.mShiftZ, 1, "Shift") Then AdjObject.ShiftObject(sX, sY, sZ)
+            If AdjObject.ModObject(Sample.mShiftX, Sample.mShiftY, Sample.mShiftZ, 0, "Shift") Then AdjObject.ShiftObject(sX, sY, sZ)
         End If
     End Sub
     Public Sub mScaleX_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)

@@ -5,15 +5,19 @@ Imports System.Security
 Public Class NativeMethods
 
     ''' <summary>
-    ''' Flags 0 leaves any found message in the queue, so this call only looks and never removes.
+    ''' Answers "is a message waiting?" without User32, which Mono lacks, and never touches the
+    ''' queue or msg. Mono raises Application.Idle again each time the queue has run empty, so the
+    ''' answers alternate: "no" to the first look of an idle pass and "yes" to the next. A render
+    ''' loop thus draws one frame per idle pass and then lets the window handle its messages.
     ''' </summary>
-    <DllImport("User32.dll", EntryPoint:="PeekMessage", CharSet:=CharSet.Auto), SuppressUnmanagedCodeSecurity()> _
     Public Shared Function PeekMessage(ByRef msg As Message, ByVal hWnd As IntPtr, ByVal messageFilterMin As UInteger, ByVal messageFilterMax As UInteger, ByVal flags As UInteger) As Boolean
+        m_Looked = Not m_Looked
+        Return Not m_Looked
     End Function
+    Private Shared m_Looked As Boolean
 
     ''' <summary>
-    ''' Field order and types follow the Win32 MSG layout, because PeekMessage writes straight into
-    ''' this structure.
+    ''' Field order and types follow the Win32 MSG layout.
     ''' </summary>
     <Serializable()> _
     Public Structure Message

@@ -296,6 +296,39 @@ Imports System.Collections
     End Property
 
 
+    ''' <summary>
+    ''' A stopped renderer without a device: auto-rotate on, solid fill, scale 5.4, no offsets or
+    ''' angles. The device is created by the first LoadMesh.
+    ''' </summary>
+    Public Sub New()
+        RenderPosSettingsChangedeventshandlers = New ArrayList()
+        m_AnimVertices = New List(Of AnimIdent)
+        ReDim oldstate(255)
+        m_TimeIndex = 0.05
+        r_FillMode = Direct3D.FillMode.Solid
+        r_AutoRotate = True
+        position = 5.4
+        bRunning = False
+        m_Ready = False
+        m_meshloaded = False
+    End Sub
+
+    ''' <summary>
+    ''' As New(), then the fill mode (1 point, 2 wireframe, 3 solid; 0 keeps solid), point mode and
+    ''' auto-rotate given. The starting view is autorsett when auto-rotating, otherwise sett.
+    ''' </summary>
+    Public Sub New(ByVal sett As VOBJClasses.Structures.RenderPosSettings, ByVal autorsett As VOBJClasses.Structures.RenderPosSettings, ByVal autorot As Boolean, ByVal fmode As Integer, ByVal pmode As Boolean)
+        Me.New()
+        FillMode = fmode
+        PointMode = pmode
+        r_AutoRotate = autorot
+        If r_AutoRotate Then
+            CurrentRenderPosSettings = autorsett
+        Else
+            CurrentRenderPosSettings = sett
+        End If
+    End Sub
+
     Public Sub LoadTextures()
         Dim i As Integer
 
@@ -556,6 +589,94 @@ Imports System.Collections
 
             m_VertexBuffer.Unlock()
             m_meshloaded = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Loads every visible object of the list into one vertex buffer, each surface as LoadMesh
+    ''' above does it for one object. All objects share one scale, 5 divided by the largest visible
+    ''' MaxSize (the size RenderScale gives a single object), and one offset, the list's
+    ''' UniCenterOffV, so they keep their places relative to each other. Animated points are
+    ''' recorded with their object's index in the list. The device is created as above.
+    ''' </summary>
+    Public Sub LoadMesh(ByVal Volist As VOBJList, ByRef pict3d As PictureBox)
+        Dim i, iobj As Integer
+        Dim Vo As VOBJ
+        Dim s As Polygon
+
+        If m_Ready = False Then
+            m_Ready = InitializeGraphics(pict3d)
+        End If
+        If m_Ready Then
+            m_Volist = Volist
+            m_AnimVertices.Clear()
+
+            ' A triangle (P1 = P4) takes one triangle, any other surface two.
+            Dim maxsize As Double = 0
+            NUM_TRIANGLES = 0
+            For iobj = 0 To Volist.Count - 1
+                Vo = Volist(iobj)
+                If Vo.visible Then
+                    For i = 0 To Vo.PolyCount - 1
+                        If Vo.Surfaces(i).P1 = Vo.Surfaces(i).P4 Then
+                            NUM_TRIANGLES += 1
+                        Else
+                            NUM_TRIANGLES += 2
+                        End If
+                    Next
+                    If Vo.Points.MaxSize > maxsize Then maxsize = Vo.Points.MaxSize
+                End If
+            Next
+            NUM_POINTS = 3 * NUM_TRIANGLES
+
+            Dim renderscale As Double = 1
+            If maxsize > 0 Then renderscale = 5 / maxsize
+            Dim xc As Double = Volist.UniCenterOffV.X
+            Dim yc As Double = Volist.UniCenterOffV.Y
+            Dim zc As Double = Volist.UniCenterOffV.Z
+
+            m_VertexBuffer = New VertexBuffer(GetType(CustomVertex.PositionColored), _
+                NUM_POINTS, m_Device, 0, PositionColored.Format, Pool.Default)
+            vertices = m_VertexBuffer.Lock(0, 0)
+
+            Dim counter As Integer = 0
+            For iobj = 0 To Volist.Count - 1
+                Vo = Volist(iobj)
+                If Vo.visible Then
+                    For i = 0 To Vo.PolyCount - 1
+                        s = Vo.Surfaces(i)
+                        Dim clr As Drawing.Color = Drawing.Color.FromArgb(s.Alpha, s.Color.R, s.Color.G, s.Color.B)
+                        If s.P1 = s.P4 Then
+                            AddListTriangle(vertices, counter, clr, Vo, iobj, renderscale, xc, yc, zc, s.P1V, s.P1, s.P2V, s.P2, s.P3V, s.P3)
+                        Else
+                            ' Split along the P2-P4 edge, as above.
+                            AddListTriangle(vertices, counter, clr, Vo, iobj, renderscale, xc, yc, zc, s.P1V, s.P1, s.P2V, s.P2, s.P4V, s.P4)
+                            AddListTriangle(vertices, counter, clr, Vo, iobj, renderscale, xc, yc, zc, s.P4V, s.P4, s.P2V, s.P2, s.P3V, s.P3)
+                        End If
+                    Next
+                End If
+            Next
+
+            m_VertexBuffer.Unlock()
+            m_meshloaded = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes one triangle of object VOBJId (its index in m_Volist) from the corners a, b and c
+    ''' (points ida, idb and idc), moved by the offset and scaled. With animations on, each corner
+    ''' whose point has an animation is recorded; a point without an animation entry stops the
+    ''' checks for this triangle.
+    ''' </summary>
+    Private Sub AddListTriangle(ByVal vertices() As PositionColored, ByRef counter As Integer, ByVal clr As Drawing.Color, ByVal Vo As VOBJ, ByVal VOBJId As Integer, ByVal scale As Double, ByVal xc As Double, ByVal yc As Double, ByVal zc As Double, ByVal a As VVertex, ByVal ida As Integer, ByVal b As VVertex, ByVal idb As Integer, ByVal c As VVertex, ByVal idc As Integer)
+        MakeTriangle(vertices, counter, clr, (a.X + xc) * scale, (a.Y + yc) * scale, (a.Z + zc) * scale, (b.X + xc) * scale, (b.Y + yc) * scale, (b.Z + zc) * scale, (c.X + xc) * scale, (c.Y + yc) * scale, (c.Z + zc) * scale)
+        If SettingsGeneral.m_AnimationsOn Then
+            Try
+                If Vo.Animations(ida).hasAnim Then m_AnimVertices.Add(New AnimIdent(counter - 3, VOBJId, ida))
+                If Vo.Animations(idb).hasAnim Then m_AnimVertices.Add(New AnimIdent(counter - 2, VOBJId, idb))
+                If Vo.Animations(idc).hasAnim Then m_AnimVertices.Add(New AnimIdent(counter - 1, VOBJId, idc))
+            Catch e As Exception
+            End Try
         End If
     End Sub
 
@@ -1160,8 +1281,9 @@ Imports System.Collections
     End Property
 
     Public Sub OnApplicationIdle(ByVal sender As Object, ByVal e As EventArgs)
-        ' Renders continuously until a window message arrives. It then returns so Windows Forms
-        ' can handle the message, and Idle fires again afterwards.
+        ' Renders while AppStillIdle says no message is waiting (one frame per idle pass, see
+        ' NativeMethods.PeekMessage), then returns so Windows Forms can handle the messages, and
+        ' Idle fires again afterwards.
         While (AppStillIdle)
             ' Update frames based on the time each frame takes 
             m_deltaTime = HiResTimer.GetElapsedTime()

@@ -582,6 +582,7 @@ Partial Public Class Sample
     ''' </summary>
     Public Sub VOBJListCountchanged(sender As Object, newcount As Integer)
         If newcount = 0 Then
+            mSave.Enabled = False
             SaveAllToolStripMenuItem.Enabled = False
             SaveAsToolStripMenuItem.Enabled = False
             ViewObjectToolStripMenuItem.Enabled = False

@@ -409,7 +409,7 @@ Public Module SettingsGeneral
         End If
     End Sub
 
-    Public Sub CenterAllSwitch(ByVal enabled As Button)
+    Public Sub CenterAllSwitch(ByVal enabled As System.Windows.Forms.Button)
         ' Tag 0 means off. Any other value is treated as on and switches off.
         If enabled.Tag = 0 Then
             enabled.Tag = 1
@@ -451,7 +451,7 @@ Public Module SettingsGeneral
 
         End If
     End Sub
-    Public Sub ToggleCheckMarkSwitch(ByVal enabled As Button)
+    Public Sub ToggleCheckMarkSwitch(ByVal enabled As System.Windows.Forms.Button)
 
         ' Only a Tag of 1 counts as checked; any other value turns the switch on.
         If enabled.Tag = 1 Then
@@ -471,13 +471,13 @@ Public Module SettingsGeneral
 
     Public Sub bIsDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        ToggleCheckMarkSwitch(CType(sender, Button))
+        ToggleCheckMarkSwitch(CType(sender, System.Windows.Forms.Button))
 
     End Sub
 
     Public Sub bInputFolderIsOutput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        ToggleCheckMarkSwitch(CType(sender, Button))
+        ToggleCheckMarkSwitch(CType(sender, System.Windows.Forms.Button))
 
     End Sub
 

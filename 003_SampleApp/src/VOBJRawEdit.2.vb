@@ -136,6 +136,7 @@ Partial Public Class VOBJRawEdit
         BasicGridFormat(GridAnimX)
         BasicGridFormat(GridAnimY)
         BasicGridFormat(GridAnimZ)
+        PositionFormControls()
     End Sub
 
     Public Sub BuildAllGridHeaders()
@@ -420,7 +421,7 @@ Partial Public Class VOBJRawEdit
         ' The cast to Panel gives access to BorderStyle.
         DirectCast(Grid, Panel).BorderStyle = BorderStyle.FixedSingle
 
-        Grid.Top = 55
+        Grid.Top = Panel1.Bottom + 1
         Grid.Left = 10
         ' Grid size follows the form size at the time of this call.
         Grid.Width = Me.Width - 40

@@ -32,7 +32,7 @@ Partial Class VOBJRawEdit
 #End Region
 
 #Region "Edit Objects Variables"
-  Dim btnSave As MyControls.GButton
+  Dim btnSave As New MyControls.GButton
   Dim objChanged As Boolean
   Dim bGridBuild As Boolean
 #End Region
@@ -128,6 +128,95 @@ Partial Class VOBJRawEdit
 
   Private Sub btns_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnColors.Click, btnData.Click, btnPoly.Click, btnAnimX.Click, btnAnimY.Click, btnAnimZ.Click
     ButtonSelected(sender)
+  End Sub
+
+  ''' <summary>
+  ''' Shows the grid of the section button given (Data Points, Colors, Polygons, AnimX, AnimY or
+  ''' AnimZ), hides the other five and makes the shown grid MyGrid.
+  ''' </summary>
+  Private Sub ButtonSelected(ByVal sender As Object)
+    Dim grids() As SourceGrid2.Grid = {GridData, GridColor, GridPoly, GridAnimX, GridAnimY, GridAnimZ}
+    Dim btns() As System.Windows.Forms.Button = {btnData, btnColors, btnPoly, btnAnimX, btnAnimY, btnAnimZ}
+    Dim i As Integer
+    For i = 0 To grids.Length - 1
+      grids(i).Visible = (btns(i) Is sender)
+      If btns(i) Is sender Then MyGrid = grids(i)
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' Lays out what depends on the form size: every grid below the file name bar (Panel1), as
+  ''' BasicGridFormat sizes it; under the grids each count label, centred below its section button,
+  ''' and the bounds panel at the right.
+  ''' </summary>
+  Private Sub PositionFormControls()
+    Dim grids() As SourceGrid2.Grid = {GridData, GridColor, GridPoly, GridAnimX, GridAnimY, GridAnimZ}
+    Dim btns() As System.Windows.Forms.Button = {btnData, btnColors, btnPoly, btnAnimX, btnAnimY, btnAnimZ}
+    Dim cnts() As System.Windows.Forms.Label = {cntData, cntColors, cntPoly, cntAnimX, cntAnimY, cntAnimZ}
+    Dim i As Integer
+    For i = 0 To grids.Length - 1
+      grids(i).Top = Panel1.Bottom + 1
+      grids(i).Left = 10
+      grids(i).Width = Me.Width - 40
+      grids(i).Height = Me.Height - 210
+      cnts(i).Top = GridData.Bottom + 5
+      cnts(i).Left = btns(i).Left + (btns(i).Width - cnts(i).Width) \ 2
+    Next
+    nfoMinMax.Top = GridData.Bottom + 5
+    nfoMinMax.Left = GridData.Right - nfoMinMax.Width
+  End Sub
+
+  ''' <summary>
+  ''' Recounts the usage counters from what the grids hold now: for every point in GridData how
+  ''' often polygons (column iPolyU) and the AnimX, AnimY and AnimZ rows (columns iAnimXU, iAnimYU,
+  ''' iAnimZU) name it, and for every colour in GridColor (column 6) how many polygons use it; then
+  ''' shows the row count of each grid in its count label. Runs after an edit (SettingCell) and
+  ''' after rows are built or added. References outside the grids are not counted.
+  ''' </summary>
+  Public Sub UpdateCounts(ByVal sender As Object, ByVal e As SourceGrid2.PositionEventArgs)
+    Dim r, c As Integer
+    Dim usecols() As Integer = {iPolyU, iAnimXU, iAnimYU, iAnimZU}
+    Dim animgrids() As SourceGrid2.Grid = {GridAnimX, GridAnimY, GridAnimZ}
+
+    For r = 1 To GridData.RowsCount - 1
+      For Each c In usecols
+        If c >= 0 AndAlso GridData.GetCell(r, c) IsNot Nothing Then GridData.GetCell(r, c).Value = 0
+      Next
+    Next
+    For r = 1 To GridColor.RowsCount - 1
+      If GridColor.GetCell(r, 6) IsNot Nothing Then GridColor.GetCell(r, 6).Value = 0
+    Next
+
+    ' Polygon columns 2 to 5 hold point IDs (row ID + 1 in GridData), column 6 the colour (row
+    ' number in GridColor).
+    For r = 1 To GridPoly.RowsCount - 1
+      For c = 2 To 5
+        CountUsage(GridData, GridPoly.GetCell(r, c), 1, iPolyU)
+      Next
+      CountUsage(GridColor, GridPoly.GetCell(r, 6), 0, 6)
+    Next
+    For c = 0 To animgrids.Length - 1
+      For r = 1 To animgrids(c).RowsCount - 1
+        CountUsage(GridData, animgrids(c).GetCell(r, 1), 1, usecols(c + 1))
+      Next
+    Next
+
+    cntData.Text = Math.Max(GridData.RowsCount - 1, 0)
+    cntColors.Text = Math.Max(GridColor.RowsCount - 1, 0)
+    cntPoly.Text = Math.Max(GridPoly.RowsCount - 1, 0)
+    cntAnimX.Text = Math.Max(GridAnimX.RowsCount - 1, 0)
+    cntAnimY.Text = Math.Max(GridAnimY.RowsCount - 1, 0)
+    cntAnimZ.Text = Math.Max(GridAnimZ.RowsCount - 1, 0)
+  End Sub
+
+  ''' <summary>
+  ''' Adds one to the counter in column col of the row that the reference cell names (its value
+  ''' plus rowoffset), when that row exists below the header.
+  ''' </summary>
+  Private Sub CountUsage(ByVal Grid As SourceGrid2.Grid, ByVal reference As Cell, ByVal rowoffset As Integer, ByVal col As Integer)
+    If col < 0 OrElse reference Is Nothing OrElse Not IsNumeric(reference.Value) Then Exit Sub
+    Dim row As Integer = CInt(reference.Value) + rowoffset
+    If row >= 1 AndAlso row < Grid.RowsCount AndAlso Grid.GetCell(row, col) IsNot Nothing Then Grid.GetCell(row, col).IncrementValue()
   End Sub
 
   Private Sub GridAnimY_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles GridAnimY.Paint

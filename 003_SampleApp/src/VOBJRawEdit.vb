@@ -92,6 +92,12 @@ Partial Public Class VOBJRawEdit
     ''' can reach it.
     ''' </summary>
     Public WithEvents MyGrid As SourceGrid2.Grid
+    ''' <summary>
+    ''' The list code of the object being edited, and a copy of that object as it was when the
+    ''' editor opened; OriginalObjectCode sets both.
+    ''' </summary>
+    Private VOBJCode As String
+    Private VOBJBackup As VOBJClasses.Objects.VOBJ
 
 #End Region
 

@@ -10,8 +10,8 @@ Namespace Rendering
     ''' <summary>
     ''' Only a selection of exactly three or four points is used; any other count changes nothing.
     ''' Vertices come from aSelPoint entries 1 to 3 or 4, and all of them are looked up by OrgVertID
-    ''' in one object. CInt on the alpha text throws for non-numeric or out-of-range text, before
-    ''' the surface is added.
+    ''' in one object. CInt on the alpha and shadow texts throws for non-numeric or out-of-range
+    ''' text, before the surface is added.
     ''' </summary>
     Friend Sub MakePolygon()
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -24,7 +24,7 @@ Namespace Rendering
             m_meshloaded = False
 
             ' Object ID
-            Dim cObjectID As Integer = RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(0)).vObjID
+            Dim cObjectID As Integer = RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(1)).vObjID
 
             ' check how many points are selected
             Dim newPoly As Polygon
@@ -42,7 +42,7 @@ Namespace Rendering
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(3)).OrgVertID, False), _
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(1)).OrgVertID, False), _
                     SettingsGeneral.oV.Colors.Item(Sample.ColorGrid1.CurrentColorId, True), _
-                    CInt(Sample.txtEditAlpha.Text), Sample.txtEditShadow.TextAlign, "")
+                    CInt(Sample.txtEditAlpha.Text), CInt(Sample.txtEditShadow.Text), "")
             Else
                 Dim available_id As Integer = RenderingGlobals.m_Volist.Item(cObjectID).Surfaces.Count
 
@@ -53,7 +53,7 @@ Namespace Rendering
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(3)).OrgVertID, False), _
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(4)).OrgVertID, False), _
                     SettingsGeneral.oV.Colors.Item(Sample.ColorGrid1.CurrentColorId, True), _
-                    CInt(Sample.txtEditAlpha.Text), Sample.txtEditShadow.TextAlign, "")
+                    CInt(Sample.txtEditAlpha.Text), CInt(Sample.txtEditShadow.Text), "")
             End If
 
             ' update mesh data

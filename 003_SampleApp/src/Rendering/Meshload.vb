@@ -91,6 +91,8 @@ Module MeshLoad
             iNumSelPoly = 0
             iNumSelEdge = 0
             iNumSelPoint = 0
+            ' Nothing is hovered or selected in the rebuilt mesh until the mouse moves again.
+            FaceOver = -1 : EdgeOver = -1 : VertexOver = -1 : ObjectSelected = -1
 
             Dim icv As Integer = 0
             Dim ifa As Integer = 0

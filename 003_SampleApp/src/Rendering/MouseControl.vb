@@ -224,6 +224,22 @@ Module MouseControl
 
     End Sub
     ''' <summary>
+    ''' Keeps the mouse position for the view labels and, unless auto-rotate is on, finds the face,
+    ''' edge and vertex under the cursor (FaceOver, EdgeOver, VertexOver) that PanelMouseClick and
+    ''' CanvasPaint use. A change of any of them marks the view for repainting.
+    ''' </summary>
+    Friend Sub PanelMouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        m_MousePos = e.Location
+        If r_AutoRotate Or Not m_meshloaded Then Exit Sub
+
+        Dim OldFace As Integer = FaceOver
+        Dim OldEdge As Integer = EdgeOver
+        Dim OldVertex As Integer = VertexOver
+        ObjectSelection.FaceEdgeVertexByPoint(e.Location)
+        If FaceOver <> OldFace Or EdgeOver <> OldEdge Or VertexOver <> OldVertex Then bChanged = True
+    End Sub
+
+    ''' <summary>
     ''' PolyID indexes the object's Surfaces, not the render list. Callers pass OrgPolyID minus
     ''' PolyOffset, so OrgPolyID 57 with PolyOffset 50 updates surface 7.
     ''' </summary>

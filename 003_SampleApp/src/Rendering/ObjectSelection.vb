@@ -309,7 +309,7 @@ Namespace Rendering
                     Exit For
                 End If
             Next
-            For i = 0 To face.ps.Length - 1
+            For i = 1 To face.ps.Length - 1
                 ' If more than one vertex is within tolerance, the last one found wins.
                 If PointEqual(target_point, RenderVertices(face.ps(i)).dv) Then
                     'Point is a vertex, save as the vertex

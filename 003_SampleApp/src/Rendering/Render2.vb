@@ -84,8 +84,8 @@ Public Class Render2
         End Set
     End Property
     ''' <summary>
-    ''' True while the thread's message queue is empty. The idle loop renders until input arrives,
-    ''' then returns so Windows Forms can dispatch it.
+    ''' True while NativeMethods.PeekMessage says no message is waiting (once per idle pass). The
+    ''' idle loop renders while it is True, then returns so Windows Forms can dispatch messages.
     ''' </summary>
     Private ReadOnly Property AppStillIdle() As Boolean
         Get

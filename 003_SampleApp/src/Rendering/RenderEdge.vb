@@ -155,8 +155,42 @@ Public Class RenderEdge
             Return (m_vv1.Z + m_vv2.Z) / 2
         End Get
     End Property
+
+    ''' <summary>
+    ''' The edge's two screen points, read from the live projected positions of its vertices
+    ''' RenderVertices(p1) and RenderVertices(p2), which every render pass updates.
+    ''' </summary>
+    Public ReadOnly Property Edge2d() As PointF()
+        Get
+            Return New PointF() {RenderVertices(m_P1).dv, RenderVertices(m_p2).dv}
+        End Get
+    End Property
 #End Region
 #End Region
+#End Region
+
+#Region "Konstruktor"
+    ''' <summary>
+    ''' ID is the index in RenderEdges, vobjid the object's index in the list and orgedgeid the
+    ''' edge's index in that object. Each end gets its source position (x, y, z) and, from its
+    ''' vertex, the transformed position (Vx, Vy, Vz) and screen point (dX, dy). p1 and p2 are the
+    ''' ends' indices in RenderVertices.
+    ''' </summary>
+    Public Sub New(ByVal ID As Integer, ByVal vobjid As Integer, ByVal orgedgeid As Integer, ByVal vertex1 As VVertex, ByVal x1 As Single, ByVal y1 As Single, ByVal z1 As Single, ByVal vertex2 As VVertex, ByVal x2 As Single, ByVal y2 As Single, ByVal z2 As Single, ByVal p1 As Integer, ByVal p2 As Integer)
+        m_ID = ID
+        m_vObJID = vobjid
+        m_OrgEdgeID = orgedgeid
+        m_V1 = New Vector3(x1, y1, z1)
+        m_vv1 = New Vector3(CSng(vertex1.Vx), CSng(vertex1.Vy), CSng(vertex1.Vz))
+        m_dv1 = New PointF(vertex1.dX, vertex1.dy)
+        m_V2 = New Vector3(x2, y2, z2)
+        m_vv2 = New Vector3(CSng(vertex2.Vx), CSng(vertex2.Vy), CSng(vertex2.Vz))
+        m_dv2 = New PointF(vertex2.dX, vertex2.dy)
+        m_P1 = p1
+        m_p2 = p2
+        m_isInvalid = False
+        m_isSelected = False
+    End Sub
 #End Region
 
 End Class

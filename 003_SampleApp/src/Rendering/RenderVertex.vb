@@ -111,6 +111,24 @@ Namespace Rendering
     End Property
 
     ''' <summary>
+    ''' ID is the index in RenderVertices, vobjid the object's index in the list and orgvertid the
+    ''' point's index in that object. v is the centred and scaled source position (x, y, z); vv and
+    ''' dv start as the transformed position (Vx, Vy, Vz) and screen point (dX, dy) already stored
+    ''' on the vertex.
+    ''' </summary>
+    Public Sub New(ByVal ID As Integer, ByVal vobjid As Integer, ByVal orgvertid As Integer, ByVal vertex As VOBJClasses.Objects.VVertex, ByVal x As Double, ByVal y As Double, ByVal z As Double)
+        m_ID = ID
+        m_vObJID = vobjid
+        m_OrgVertID = orgvertid
+        m_Vertex = vertex
+        m_V = New Vector3(x, y, z)
+        m_vv = New Vector3(vertex.Vx, vertex.Vy, vertex.Vz)
+        m_dv = New PointF(vertex.dX, vertex.dy)
+        m_isInvalid = False
+        m_isSelected = False
+    End Sub
+
+    ''' <summary>
     ''' PointF is a structure, so dv returns a copy. These setters change the stored field, which
     ''' assigning through dv.X could not do.
     ''' </summary>

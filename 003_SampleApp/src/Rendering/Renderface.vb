@@ -522,5 +522,39 @@ Namespace Rendering
 
 #End Region
 
+#Region "Update"
+    ''' <summary>
+    ''' Quad: stores the corner numbers p1n to p4n and the values ip1x, ip2x, ip4y and ip2y, and
+    ''' writes the screen corners p1 to p4 into dp and, rounded, into points (both sized in the
+    ''' constructor), in corner order 1 to 4. FillMode is not needed for the corners.
+    ''' </summary>
+    Public Sub update(ByVal p1 As PointF, ByVal p2 As PointF, ByVal p3 As PointF, ByVal p4 As PointF, ByVal p1n As Integer, ByVal p2n As Integer, ByVal p3n As Integer, ByVal p4n As Integer, ByVal ip1x As Double, ByVal ip2x As Double, ByVal ip4y As Double, ByVal ip2y As Double, ByVal FillMode As Integer)
+        m_Ps(1) = p1n
+        m_Ps(2) = p2n
+        m_Ps(3) = p3n
+        m_Ps(4) = p4n
+        m_Px(1) = ip1x
+        m_Px(2) = ip2x
+        m_Py(4) = ip4y
+        m_Py(2) = ip2y
+        m_dp(0) = p1 : m_dp(1) = p2 : m_dp(2) = p3 : m_dp(3) = p4
+        m_points(0) = Point.Round(p1) : m_points(1) = Point.Round(p2) : m_points(2) = Point.Round(p3) : m_points(3) = Point.Round(p4)
+    End Sub
+
+    ''' <summary>
+    ''' Triangle: the same with three corners. Corner 4 keeps its number, which for a triangle
+    ''' equals corner 1.
+    ''' </summary>
+    Public Sub update(ByVal p1 As PointF, ByVal p2 As PointF, ByVal p3 As PointF, ByVal p1n As Integer, ByVal p2n As Integer, ByVal p3n As Integer, ByVal ip1x As Double, ByVal ip2x As Double, ByVal FillMode As Integer)
+        m_Ps(1) = p1n
+        m_Ps(2) = p2n
+        m_Ps(3) = p3n
+        m_Px(1) = ip1x
+        m_Px(2) = ip2x
+        m_dp(0) = p1 : m_dp(1) = p2 : m_dp(2) = p3
+        m_points(0) = Point.Round(p1) : m_points(1) = Point.Round(p2) : m_points(2) = Point.Round(p3)
+    End Sub
+#End Region
+
 End Class
 End Namespace

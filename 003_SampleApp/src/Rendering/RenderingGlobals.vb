@@ -77,9 +77,9 @@ Public Module RenderingGlobals
     Friend LastKeyboardState As KeyboardState
 
     ''' <summary>
-    ''' An upper bound of -1 gives an empty array with no elements.
+    ''' The key states of the previous input pass, one entry for each key code 0 to 255.
     ''' </summary>
-    Friend oldstate(-1) As Key
+    Friend oldstate(255) As Key
 
     'Real time con independant
     Friend m_deltaTime As Double

@@ -1,0 +1,2 @@
+@echo off
+rem Stand-in update file served from stubs/UpdateServer: it installs nothing.
