@@ -18,8 +18,8 @@ Public Class ImportTextATests
     End Function
 
     ' Grouped by family: counted blocks (3D, MESH, NFF, OFF), prefixed lines (ASC, OBJ, 3D Ball),
-    ' bracketed sections (FBX, IV, MA), XML (DAE). DAT and DXF only recognise their format; they
-    ' have no parser and give no object.
+    ' bracketed sections (FBX, IV, MA), XML (DAE), DAT (a Tecplot zone) and DXF (two 3DFACE
+    ' triangles, three corners each).
     <Theory>
     <InlineData("3d_pyramid.3d", "Import_3D", 1, 5, 5)>
     <InlineData("mesh_tetra.mesh", "Import_MESH", 1, 4, 4)>
@@ -38,8 +38,8 @@ Public Class ImportTextATests
     <InlineData("ma_cube.ma", "Import_MA", 1, 8, 6)>
     <InlineData("dae_cube.dae", "Import_DAE", 1, 8, 6)>
     <InlineData("dae_tetra.xml", "Import_DAE", 1, 4, 4)>
-    <InlineData("dat_tetra.dat", "Import_DAT", 0, 0, 0)>
-    <InlineData("dxf_faces.dxf", "Import_DXF", 0, 0, 0)>
+    <InlineData("dat_tetra.dat", "Import_DAT", 1, 4, 4)>
+    <InlineData("dxf_faces.dxf", "Import_DXF", 1, 6, 2)>
     Public Sub AutoLoadPicksImporterAndCounts(ByVal file As String, ByVal importer As String, ByVal objects As Integer, ByVal points As Integer, ByVal polys As Integer)
         Dim chosen As String = Nothing
         Dim l = Load(file, chosen)

@@ -29,12 +29,12 @@ Public Class ImportTextBTests
     <InlineData("wrl_two_shapes_v2.wrl", "VRML 2.0 WRL", 1, 7, 5)>
     <InlineData("x3d_two_shapes.x3d", "Extensible 3D (X3D) XML", 1, 7, 5)>
     <InlineData("x3d_cube.xml", "Extensible 3D (X3D) XML", 1, 8, 6)>
-    <InlineData("poly_tetra.poly", "Polygon Def", 0, 0, 0)>
-    <InlineData("pov_tetra.pov", "Persistance of Vision", 0, 0, 0)>
-    <InlineData("rib_tetra.rib", "RenderMan", 0, 0, 0)>
-    <InlineData("xyz_grid.xyz", "Graph Coordinates", 0, 0, 0)>
+    <InlineData("poly_tetra.poly", "Polygon Def", 1, 4, 4)>
+    <InlineData("pov_tetra.pov", "Persistance of Vision", 1, 4, 4)>
+    <InlineData("rib_tetra.rib", "RenderMan", 1, 4, 4)>
+    <InlineData("xyz_grid.xyz", "Graph Coordinates", 1, 4, 1)>
     Public Sub TextFileLoadsWithItsCounts(ByVal file As String, ByVal format As String, ByVal objects As Integer, ByVal points As Integer, ByVal polys As Integer)
-        ' POLY, POV, RIB and XYZ only recognise their files: their Import builds no object.
+        ' POLY, POV and RIB hold a tetrahedron; XYZ a 2 x 2 grid, one quad.
         Dim importer As String = ""
         Dim l = Load(LibraryTests.Data(file), importer)
         Assert.Equal(format, importer)

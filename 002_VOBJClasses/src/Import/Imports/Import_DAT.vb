@@ -3,6 +3,7 @@ Imports VOBJClasses.Structures
 Imports VOBJClasses.Lists
 Imports VOBJClasses.Dynamic
 Imports VOBJClasses.Import.Definitions
+Imports System.Text.RegularExpressions
 
 Namespace Import.Imports
 
@@ -100,6 +101,47 @@ Friend Class Import_DAT
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                ' Each ZONE is one object: N point lines (x y z first), then E lines of 1-based
+                ' point numbers (F=FEPOINT; ET=TRIANGLE gives 3, QUADRILATERAL 4).
+                Dim obj As Objects.VOBJ = Nothing
+                Dim clr As Objects.VColor = Nothing
+                Dim n, e, k As Integer
+                For Each line As String In Split(CStr(m_Defaults.ImportData), vbCrLf)
+                    Dim f() As String = Regex.Split(Trim(line), "[\s,]+")
+                    If UCase(Left(line, 5)) = "ZONE " Then
+                        If obj IsNot Nothing AndAlso obj.AnyPolygons.Count > 0 Then m_VOBJList.Add(obj)
+                        n = CInt(Val(Regex.Match(line, "\b(?:N|NODES)\s*=\s*(\d+)", RegexOptions.IgnoreCase).Groups(1).Value))
+                        e = CInt(Val(Regex.Match(line, "\b(?:E|ELEMENTS)\s*=\s*(\d+)", RegexOptions.IgnoreCase).Groups(1).Value))
+                        k = 0
+                        obj = New Objects.VOBJ
+                        obj.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
+                        obj.FX = "Vector"
+                        obj.Name = IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
+                        clr = New Objects.VColor(1, Def.Color)
+                        clr.Alpha = Def.Alpha
+                        obj.Colors.AddByRef(clr)
+                    ElseIf obj IsNot Nothing AndAlso k < n + e AndAlso IsNumeric(f(0)) Then
+                        If k < n Then
+                            obj.Points.AddByRef(New Objects.VVertex(k, Val(f(0)), Val(f(1)), Val(f(2))))
+                        Else
+                            Dim idx As String = ""
+                            For Each s As String In f
+                                idx &= "," & CStr(CInt(s) - 1)
+                            Next
+                            Dim pl As New Objects.Anypolygon(Mid(idx, 2), clr, clr.Alpha, obj.Points)
+                            pl.ID = k - n
+                            obj.AnyPolygons.Add(pl)
+                        End If
+                        k += 1
+                    End If
+                Next
+                If obj IsNot Nothing AndAlso obj.AnyPolygons.Count > 0 Then m_VOBJList.Add(obj)
+                If m_VOBJList.Count > 0 Then
+                    SetVOBJList(m_VOBJList)
+                    SetDefaults(m_Defaults)
+                    PostProcessing()
+                    m_VOBJList = MyBase.VOBJList
+                End If
             Else
                 ' Without a match the caller gets Nothing, and VOBJList keeps reading Nothing
                 ' afterwards.

@@ -83,6 +83,49 @@ Namespace Import.Imports
         Me.m_Defaults = Def
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then
+            ' Group code and value lines alternate. A 3DFACE runs to the next code 0; codes 10/20/30
+            ' .. 13/23/33 give its four corners, and a 4th corner equal to the 3rd makes a triangle.
+            Dim lines() As String = Split(CStr(Me.m_Defaults.ImportData), vbCrLf)
+            Dim obj As New Objects.VOBJ
+            obj.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
+            obj.FX = "Vector"
+            obj.Name = IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & "1"
+            Dim clr As New Objects.VColor(1, Def.Color)
+            clr.Alpha = Def.Alpha
+            obj.Colors.AddByRef(clr)
+            Dim c(3, 2) As Double
+            Dim inFace As Boolean = False
+            Dim np As Integer = 0
+            For i As Integer = 0 To UBound(lines) - 1 Step 2
+                Dim code As Integer = CInt(Val(lines(i)))
+                If code = 0 Then
+                    If inFace Then
+                        Dim cnt As Integer = If(c(3, 0) = c(2, 0) And c(3, 1) = c(2, 1) And c(3, 2) = c(2, 2), 3, 4)
+                        Dim idx As String = ""
+                        For j As Integer = 0 To cnt - 1
+                            ' Polygons index points in the order they were added, shared corners
+                            ' included, so np counts every corner.
+                            obj.Points.AddByRef(New Objects.VVertex(np, c(j, 0), c(j, 1), c(j, 2)))
+                            idx &= "," & CStr(np)
+                            np += 1
+                        Next
+                        Dim pl As New Objects.Anypolygon(Mid(idx, 2), clr, clr.Alpha, obj.Points)
+                        pl.ID = obj.AnyPolygons.Count
+                        obj.AnyPolygons.Add(pl)
+                    End If
+                    inFace = (UCase(Trim(lines(i + 1))) = "3DFACE")
+                    ReDim c(3, 2)
+                ElseIf inFace And code >= 10 And code <= 33 And code Mod 10 <= 3 Then
+                    c(code Mod 10, code \ 10 - 1) = Val(lines(i + 1))
+                End If
+            Next
+            If obj.AnyPolygons.Count > 0 Then
+                m_VOBJList.Add(obj)
+                Me.SetVOBJList(m_VOBJList)
+                Me.SetDefaults(Me.m_Defaults)
+                Me.PostProcessing()
+                m_VOBJList = MyBase.VOBJList
+            End If
         Else
             ' Unrecognised data returns Nothing, and the list field stays Nothing for this
             ' instance.

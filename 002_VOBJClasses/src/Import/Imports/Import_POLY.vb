@@ -97,6 +97,9 @@ Friend Class Import_POLY
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                ' 3DG1 is the layout Import_OFF reads for .GEM files (point count, x y z lines,
+                ' then "n i1 .. in colour"), so it builds the objects and applies the defaults.
+                m_VOBJList = New Import_OFF().Import(m_Defaults)
             Else
                 ' Without a match the caller gets Nothing, and VOBJList reads Nothing from then
                 ' on.

@@ -141,6 +141,51 @@ Namespace Import.Imports
         tstr = StringFn.GeneralCleanUp(tstr)
         tstr = POVCleanUp(tstr)
         tstr = StringFn.GeneralCleanUp(tstr)
+
+        ' Now each closer is a "}" line, an opener ends "name{" (its first vector may follow),
+        ' and each vector sits after the last "[" of its line. mesh2 vertex_vectors and
+        ' face_indices (counted from that mesh2's first point) and mesh triangle blocks all go
+        ' into one object. The Sectioner is not used: its parsers' CheckTypes.None throws in
+        ' Matches.TypeTest, and POVCleanUp leaves no line ending in "[" for its "]" ends.
+        vcol.Alpha = Def.Alpha
+        Dim obj As New VOBJ
+        obj.VOBJOrigin = VOBJOrigin.From_Other_Mesh
+        obj.FX = "Vector"
+        obj.Name = IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & "1"
+        obj.Colors.AddByRef(vcol)
+        Dim block As String = ""
+        Dim np, base As Integer
+        For Each line As String In Split(tstr, vbCrLf)
+          If InStr(line, "{") > 0 Then
+            block = LCase(Regex.Match(line, "(\w+){[^{]*$").Groups(1).Value)
+            If block = "vertex_vectors" Or block = "triangle" Then base = np
+          End If
+          If line = "}" Then block = ""
+          If InStr(line, "[") > 0 Then
+            Dim v() As String = Split(Mid(line, InStrRev(line, "[") + 1), ",")
+            Dim idx As String = ""
+            Select Case block
+              Case "vertex_vectors", "triangle"
+                obj.Points.AddByRef(New VVertex(np, Val(v(0)), Val(v(1)), Val(v(2))))
+                np += 1
+                If block = "triangle" And np - base = 3 Then idx = base & "," & (base + 1) & "," & (base + 2)
+              Case "face_indices"
+                idx = (base + CInt(Val(v(0)))) & "," & (base + CInt(Val(v(1)))) & "," & (base + CInt(Val(v(2))))
+            End Select
+            If idx <> "" Then
+              Dim pl As New Anypolygon(idx, vcol, vcol.Alpha, obj.Points)
+              pl.ID = obj.AnyPolygons.Count
+              obj.AnyPolygons.Add(pl)
+            End If
+          End If
+        Next
+        If obj.AnyPolygons.Count > 0 Then
+          m_VOBJList.Add(obj)
+          SetVOBJList(m_VOBJList)
+          SetDefaults(m_Defaults)
+          PostProcessing()
+          m_VOBJList = MyBase.VOBJList
+        End If
       Else
         m_VOBJList = Nothing
       End If

@@ -3,6 +3,7 @@ Imports VOBJClasses.Structures
 Imports VOBJClasses.Lists
 Imports VOBJClasses.Dynamic
 Imports VOBJClasses.Import.Definitions
+Imports System.Text.RegularExpressions
 
 Namespace Import.Imports
 
@@ -100,6 +101,45 @@ Friend Class Import_RIB
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                ' PointsPolygons [nverts] [vertids] ... "P" [x y z ...] adds its polygons, and
+                ' Polygon ... "P" [x y z ...] one polygon through its points, all into one object.
+                ' Arrays may run over several lines.
+                Dim txt As String = Replace(CStr(m_Defaults.ImportData), vbCrLf, " ")
+                Dim obj As New Objects.VOBJ
+                obj.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
+                obj.FX = "Vector"
+                obj.Name = IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & "1"
+                Dim clr As New Objects.VColor(1, Def.Color)
+                clr.Alpha = Def.Alpha
+                obj.Colors.AddByRef(clr)
+                Dim np As Integer = 0
+                For Each m As Match In Regex.Matches(txt, "(?:\bPointsPolygons\s*\[([^\]]*)\]\s*\[([^\]]*)\]|\bPolygon\b).*?""P""\s*\[([^\]]*)\]")
+                    Dim base As Integer = np
+                    Dim p() As String = Split(Trim(m.Groups(3).Value), " ")
+                    For j As Integer = 0 To UBound(p) - 2 Step 3
+                        obj.Points.AddByRef(New Objects.VVertex(np, Val(p(j)), Val(p(j + 1)), Val(p(j + 2))))
+                        np += 1
+                    Next
+                    Dim vi() As String = Split(Trim(m.Groups(2).Value), " ")
+                    Dim k As Integer = 0
+                    For Each c As String In If(m.Groups(1).Success, Split(Trim(m.Groups(1).Value), " "), New String() {CStr(np - base)})
+                        Dim idx As String = ""
+                        For j As Integer = 1 To CInt(c)
+                            idx &= "," & CStr(base + If(m.Groups(1).Success, CInt(vi(k)), k))
+                            k += 1
+                        Next
+                        Dim pl As New Objects.Anypolygon(Mid(idx, 2), clr, clr.Alpha, obj.Points)
+                        pl.ID = obj.AnyPolygons.Count
+                        obj.AnyPolygons.Add(pl)
+                    Next
+                Next
+                If obj.AnyPolygons.Count > 0 Then
+                    m_VOBJList.Add(obj)
+                    SetVOBJList(m_VOBJList)
+                    SetDefaults(m_Defaults)
+                    PostProcessing()
+                    m_VOBJList = MyBase.VOBJList
+                End If
             Else
                 ' Without a match the caller gets Nothing, and later VOBJList reads also give
                 ' Nothing.

@@ -103,6 +103,53 @@ Friend Class Import_XYZ
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                ' Rows r and Columns c, then after Data r*c coordinate lines, row by row, their
+                ' values in the axis order Order names (e.g. XYZ): a grid of (r-1)*(c-1) quads.
+                Dim obj As New Objects.VOBJ
+                obj.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
+                obj.FX = "Vector"
+                obj.Name = IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & "1"
+                Dim clr As New Objects.VColor(1, Def.Color)
+                clr.Alpha = Def.Alpha
+                obj.Colors.AddByRef(clr)
+                Dim r, c As Integer
+                Dim order As String = "XYZ"
+                Dim k As Integer = -1
+                For Each line As String In Split(CStr(m_Defaults.ImportData), vbCrLf)
+                    Dim f() As String = Split(line, " ")
+                    Select Case UCase(f(0))
+                        Case "ROWS" : r = CInt(f(1))
+                        Case "COLUMNS" : c = CInt(f(1))
+                        Case "ORDER" : order = UCase(f(1))
+                        Case "DATA" : k = 0
+                        Case Else
+                            If k >= 0 And k < r * c And UBound(f) >= 2 Then
+                                Dim xyz(2) As Double
+                                For a As Integer = 0 To 2
+                                    xyz(InStr("XYZ", Mid(order, a + 1, 1)) - 1) = Val(f(a))
+                                Next
+                                obj.Points.AddByRef(New Objects.VVertex(k, xyz(0), xyz(1), xyz(2)))
+                                k += 1
+                            End If
+                    End Select
+                Next
+                If k = r * c Then
+                    For i As Integer = 0 To r - 2
+                        For j As Integer = 0 To c - 2
+                            Dim a As Integer = i * c + j
+                            Dim pl As New Objects.Anypolygon(a & "," & (a + 1) & "," & (a + c + 1) & "," & (a + c), clr, clr.Alpha, obj.Points)
+                            pl.ID = obj.AnyPolygons.Count
+                            obj.AnyPolygons.Add(pl)
+                        Next
+                    Next
+                End If
+                If obj.AnyPolygons.Count > 0 Then
+                    m_VOBJList.Add(obj)
+                    SetVOBJList(m_VOBJList)
+                    SetDefaults(m_Defaults)
+                    PostProcessing()
+                    m_VOBJList = MyBase.VOBJList
+                End If
             Else
                 ' Without a match the caller gets Nothing, and VOBJList stays Nothing afterwards.
                 m_VOBJList = Nothing
