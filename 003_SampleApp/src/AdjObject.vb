@@ -32,7 +32,7 @@ Public Module AdjObject
         Dim idx As Integer = PrimitivesList.FindIndex(Function(p) p.ObjectName = sName)
         If idx = -1 Then Exit Sub
         m_SelObject = idx
-        ' The row is selected with ObjSelectionOff set, so selobject runs once, from here.
+        ' ObjSelectionOff is set while the row is selected, as Sample_Load does when it fills the list.
         ObjSelectionOff = True
         Sample.lstPrimitives.CurrentCell = Sample.lstPrimitives.Rows(idx).Cells(1)
         ObjSelectionOff = False
