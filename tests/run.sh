@@ -6,9 +6,11 @@ dotnet build VOBJTool.slnx -nologo -v q || exit 1
 pkgs=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$pkgs/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
-MONO_IOMAP=all xvfb-run -a mono "$runner" tests/bin/Debug/net48/VOBJTests.dll -noshadow 2>&1 | tee "$out"
+# A home of its own keeps the program's settings (Mono's registry) out of the user's.
+home=$(mktemp -d)
+HOME="$home" MONO_IOMAP=all xvfb-run -a mono "$runner" tests/bin/Debug/net48/VOBJTests.dll -noshadow 2>&1 | tee "$out"
 line=$(grep -E 'Total: [0-9]+' "$out" | tail -1)
-rm -f "$out"
+rm -rf "$out" "$home"
 total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
 failed=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
 errors=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
