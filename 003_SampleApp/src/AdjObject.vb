@@ -20,6 +20,12 @@ Public Module AdjObject
         m_VOBJSelected = idx
         ' The colour pop-up is rebuilt from the new object the next time it opens.
         ColorListLoaded = False
+        ' The edit view's colour grid holds the colours of the current object, as a pick there sets it.
+        Sample.ColorGrid1.ClearColors()
+        Sample.ColorGrid1.VOBJ(oV)
+        For i As Integer = 0 To oV.ColorCount - 1
+            Sample.ColorGrid1.AddColor(oV.Colors(i).ID, oV.Colors(i).R, oV.Colors(i).G, oV.Colors(i).B)
+        Next
         Sample.mSave.Enabled = IO.File.Exists(oV.FileName)
         UpdateInfo()
     End Sub
@@ -202,6 +208,9 @@ Public Module AdjObject
         If Not HasObject() Then Exit Sub
         Try
             oV.RemoveUnusedColors()
+            ' Removing colours leaves gaps in their IDs, while a clone looks colours up by
+            ' ID - 1: number them 1, 2, ... again.
+            oV.RenumberColors()
             oV.RemoveUnusedDataPoints()
         Catch ex As Exception
             sysMessages.AddError("Error while removing unused colours and data points: " & ex.Message)
@@ -217,9 +226,9 @@ Public Module AdjObject
     End Sub
 
     ''' <summary>
-    ''' Ripple around axis (0 X, 1 Y, 2 Z) through the origin: each point moves away from the axis
-    ''' by amplitude * sin(2 * pi * (t - shift) / wavelength), t being its coordinate on the axis, so
-    ''' the wave runs along the axis and starts at t = shift. Points on the axis stay.
+    ''' Ripple around axis (0 X, 1 Y, 2 Z) through the origin, as rings on water: each point moves
+    ''' along the axis by amplitude * sin(2 * pi * (r - shift) / wavelength), r being its distance
+    ''' from the axis, so the wave runs outwards from the axis and starts at r = shift.
     ''' </summary>
     Public Sub RippleObject(ByVal axis As Integer, ByVal shift As Double, ByVal amplitude As Double, ByVal wavelength As Double)
         If Not HasObject() Then Exit Sub
@@ -232,12 +241,9 @@ Public Module AdjObject
             Dim u As Double = c((axis + 1) Mod 3)
             Dim v As Double = c((axis + 2) Mod 3)
             Dim r As Double = Math.Sqrt(u * u + v * v)
-            If r > 0 Then
-                Dim k As Double = (r + amplitude * Math.Sin(2 * Math.PI * (c(axis) - shift) / wavelength)) / r
-                Dim f() As Double = {k, k, k}
-                f(axis) = 1
-                p.Scale(f(0), f(1), f(2))
-            End If
+            Dim d() As Double = {0, 0, 0}
+            d(axis) = amplitude * Math.Sin(2 * Math.PI * (r - shift) / wavelength)
+            p.Translate(d(0), d(1), d(2))
         Next
         oV.Points.RecalcMinMax()
         oV.Modified = True
@@ -254,6 +260,7 @@ Public Module AdjObject
         With sett
             If .RemoveUnused Then
                 obj.RemoveUnusedColors()
+                obj.RenumberColors()
                 obj.RemoveUnusedDataPoints()
             End If
             Dim f() As Double = Factors(.ScaleProp, .ScaleAll, .ScaleX, .ScaleY, .ScaleZ)

@@ -159,7 +159,7 @@ Public Class Gallery
                     GalleryRenderPreview.PointMode = False
                     Cursor = Cursors.WaitCursor
                     cntColors.Text = oV.ColorCount
-                    cntData.Text = oV.PolyCount
+                    cntData.Text = oV.DataCount
                     cntPoly.Text = oV.PolyCount
                     cntAnimX.Text = oV.AnimXCount
                     cntAnimY.Text = oV.AnimYCount
@@ -243,7 +243,9 @@ Public Class Gallery
 
 
     Function DirectoryName(ByVal sDirname As String) As String
-        ' Example: "C:\a\b\" becomes "C:\a\b" here and "b" below.
+        ' Example: "C:\a\b\" becomes "C:\a\b" here and "b" below. The system's separator ("/" outside
+        ' Windows) counts as "\".
+        sDirname = Replace(sDirname, IO.Path.DirectorySeparatorChar, "\")
         If Strings.Right(sDirname, 1) = "\" Then                    'Strip off / if it exists
             sDirname = Strings.Left(sDirname, Len(sDirname) - 1)
         End If

@@ -235,6 +235,8 @@ Module LoadAndSave
                         FadeActivePanel()
                     Else
                         If VOBJList.Count > 0 Then
+                            ' oV was replaced by the empty VOBJ that tried the import.
+                            SelectVOBJ(m_VOBJSelected)
                             StartRenderer()
                         End If
                     End If
@@ -629,6 +631,36 @@ Module LoadAndSave
     End Sub
 
     ''' <summary>
+    ''' File > Convert to 3DBall: the selected vector object saved as a 3D Ball object, in the
+    ''' dialog and file type of Save As in point mode.
+    ''' </summary>
+    Public Sub mExportVobjTo3DBall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If VOBJList.Count = 0 Then Return
+        Sample.SaveFileDialog1.Filter = "3D Ball Object|*.OBJ"
+        Sample.SaveFileDialog1.FilterIndex = 1
+        Sample.SaveFileDialog1.Title = "Save 3D Ball Object"
+        Sample.SaveFileDialog1.DefaultExt = "obj"
+        Sample.SaveFileDialog1.AddExtension = True
+        Sample.SaveFileDialog1.FileName = If(oV.FileName <> "", ReplaceExtension(oV.FileName, ".obj"), "Out.obj")
+        Sample.SaveFileDialog1.OverwritePrompt = (m_OverW <> OverwriteOptions.Overwrite)
+        If Sample.SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+            ExportVobjTo3DBall(oV, Sample.SaveFileDialog1.FileName)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes a copy of pV with FX=3DBall through VOBJ's own output, so its points become balls
+    ''' (ball, size and alpha of each point); pV itself stays a vector object.
+    ''' </summary>
+    Public Sub ExportVobjTo3DBall(ByVal pV As VOBJ, ByVal sFile As String)
+        Dim bV As New VOBJ(pV)
+        bV.FX = "3DBall"
+        sysMessages.AddInfo("Export as 3D Ball Object ... ")
+        bV.Output(sFile, m_OverW)
+        AddMessages()
+    End Sub
+
+    ''' <summary>
     ''' Swaps the extension of sFile; a missing leading dot is added. Example: ("C:\a\b.geo", "off")
     ''' gives "C:\a\b.off".
     ''' </summary>
@@ -672,16 +704,8 @@ Module LoadAndSave
     ''' named by the sender's Tag.
     ''' </summary>
     Public Sub mBatchVOBJ2OBJ_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim cFile As Integer = 0
-        Dim nFiles As Integer = 0
-        Dim oFile As String
-        Dim aFiles() As String
-        Dim expExt As String = ""
         Dim sInPath As String
         Dim sOutPath As String
-        Dim sOutFile As String
-        Dim sExt As String
-        Dim pV As VOBJ
         Dim sef As String = LCase(sender.Tag)
         sInPath = SelectFolder()
         If sInPath = "" Then 'canceled
@@ -695,6 +719,22 @@ Module LoadAndSave
                 Return
             End If
         End If
+        BatchVOBJ2Format(sInPath, sOutPath, sef)
+    End Sub
+
+    ''' <summary>
+    ''' The batch behind mBatchVOBJ2OBJ_Click once its folders are chosen: each .vobj in sInPath
+    ''' written to sOutPath in the format sef (a menu item's Tag in lower case).
+    ''' </summary>
+    Public Sub BatchVOBJ2Format(ByVal sInPath As String, ByVal sOutPath As String, ByVal sef As String)
+        Dim cFile As Integer = 0
+        Dim nFiles As Integer = 0
+        Dim oFile As String
+        Dim aFiles() As String
+        Dim expExt As String = ""
+        Dim sOutFile As String
+        Dim sExt As String
+        Dim pV As VOBJ
 
         Dim s2 As String = ""
         ' The Tag is the format code passed to Output. expExt is only the file extension, so
@@ -933,6 +973,8 @@ Module LoadAndSave
                     BatchProcessing.Dispose()
                 End If
                 m_BatchIsRunning = False
+                ' The grid still showed the objects the batch cleared from VOBJList.
+                BuildListOfVOBJ(-1, -1, -1)
                 If RenderInitialized() Then
                     StartRenderer()
                 End If
@@ -1358,6 +1400,34 @@ Module LoadAndSave
 
         oGen.Extra = NewexS
         primitivesList.SaveSettings()
+    End Sub
+
+    ''' <summary>
+    ''' A click in the generator list selects that primitive and shows its settings.
+    ''' ObjSelectionOff is set while the code itself moves the selection.
+    ''' </summary>
+    Public Sub lstPrimitives_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If ObjSelectionOff Or Sample.lstPrimitives.CurrentRow Is Nothing Then Exit Sub
+        m_SelObject = Sample.lstPrimitives.CurrentRow.Index
+        selobject(m_SelObject)
+    End Sub
+
+    ''' <summary>
+    ''' Generate Primitive: the panel's settings go into the selected primitive (and are saved for
+    ''' the next start), and the object it generates is added to the list, selected and shown.
+    ''' </summary>
+    Public Sub btnGeneratePrimitive_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim iNumVecs As Integer = VOBJList.Count
+        ' A generator adds to one VOBJ of its own and numbers points and polygons on from its
+        ' earlier calls, so each object comes from a new generator of the selected kind.
+        primitivesList(m_SelObject) = CType(Activator.CreateInstance(primitivesList(m_SelObject).GetType), VOBJClasses.Base.PrimitivesCreatorBase)
+        SavePrimitivesSettings()
+        If RenderInitialized() Then
+            StopRenderer()
+        End If
+        VOBJList.Add(primitivesList(m_SelObject).Generate())
+        BuildListOfVOBJ(VOBJList.Count - 1, iNumVecs, VOBJList.Count)
+        AddMessages()
     End Sub
 
 #End Region

@@ -678,6 +678,9 @@ Public Module Menu
 
     Public Sub VOBJGridEditObject(Optional ByVal sender As System.Object = Nothing, Optional ByVal e As System.EventArgs = Nothing)
         If VOBJListGrid.SelectedRows.Count > 0 Then
+            ' The editor builds its grids once, when first shown, so one still open on another object
+            ' is closed first and a new one opens on this object.
+            If VOBJRawEdit.Visible Then VOBJRawEdit.Close()
             ' oV provides the file name and the object copied into the editor. The code text comes
             ' from the VOBJList entry at m_VOBJSelected.
             VOBJRawEdit.varFileName.FullText = oV.FileName

@@ -342,6 +342,7 @@ Sub ClearInfo()
     Sample.lblOffZ.Text = 0
     Sample.lblMinSize.Text = 0
     Sample.lblMaxSize.Text = 0
+    Sample.lblSourceFile.FullText = ""
 End Sub
 
 Sub ClearAll_Click(ByVal sender As Object, ByVal e As EventArgs)

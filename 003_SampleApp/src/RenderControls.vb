@@ -302,6 +302,7 @@ Module RenderControls
                 CreateRenderer()
                 RenderPreview1.AutoRotate = m_AutoRotate
                 RenderPreview1.FillMode = m_FillMode
+                RenderPreview1.EditMode = m_EditMode
                 If m_AutoRotate Then
                     RenderPreview1.CurrentRenderPosSettings = m_AutoRotsett1
                 Else
@@ -961,6 +962,22 @@ Module RenderControls
     ''' </summary>
     Public Sub btnCurrCol_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         TabsImgClicks(Sample.TabColorBox, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' The colour picked in ColorGrid1 is the one Colorize and Make Polygon use; the swatch on the
+    ''' edit panel shows it.
+    ''' </summary>
+    Public Sub ColorGrid1_SelectedColorChanged(ByVal sender As Object, ByVal SelectedColor As Color)
+        Sample.lCurrentColor.BackColor = Color.FromArgb(255, SelectedColor.R, SelectedColor.G, SelectedColor.B)
+    End Sub
+
+    ''' <summary>
+    ''' ColorGrid1 adds the new colour to its object (oV) itself once this event has run, so the
+    ''' colour list over "Colors" is only marked for rebuilding from the object.
+    ''' </summary>
+    Public Sub ColorGrid1_NewColorAdded(ByVal sender As Object, ByVal NewColor As Color, ByVal NewColorID As Integer)
+        ColorListLoaded = False
     End Sub
 
 End Module

@@ -37,6 +37,7 @@ Partial Public Class Sample
         AddHandler mSave.Click, AddressOf mSave_Click
         AddHandler SaveAllToolStripMenuItem.Click, AddressOf SaveAllToolStripMenuItem_Click
         AddHandler SaveAsToolStripMenuItem.Click, AddressOf SaveAsToolStripMenuItem_Click
+        AddHandler mExportVobjTo3DBall.Click, AddressOf mExportVobjTo3DBall_Click
         ' The seven VOBJ batch items share one handler that reads the format from the Tag.
         For Each m As ToolStripMenuItem In New ToolStripMenuItem() {mBatchVOBJ2OBJ, mBatchVOBJ2RWX, mBatchVOBJ2WRL, mBatchVOBJ2VRML2, mBatchVOBJ2OFF, mBatchVOBJ2PLYA, mBatchVOBJ2PLYB}
             AddHandler m.Click, AddressOf mBatchVOBJ2OBJ_Click
@@ -44,6 +45,9 @@ Partial Public Class Sample
         AddHandler mBatchALL2VOBJ.Click, AddressOf mMesh2VOBJBatch_Click
         AddHandler mVOBJBatch.Click, AddressOf mVOBJBatch_Click
         AddHandler ExitToolStripMenuItem.Click, AddressOf ExitToolStripMenuItem_Click
+        ' The first object list grid was made before Formloaded, so it has no handlers yet (drops
+        ' of files, selection); every later grid gets them from InitVOBJListGrid.
+        AddVOBJListEventHandlers()
 
         'Edit menu and Manipulation panel
         AddHandler mOpenManPanel.Click, AddressOf mOpenManPanel_Click
@@ -61,18 +65,25 @@ Partial Public Class Sample
         For Each m As ToolStripMenuItem In New ToolStripMenuItem() {mRoundingNone, mRounding0, mRounding1, mRounding2, mRounding3, mRounding4, mRounding5, mRounding6, mRounding7, mRounding8}
             AddHandler m.Click, AddressOf mRoundingNone_Click
         Next
-        ' Enter in any box of a row applies the whole row.
+        ' Enter in any box of a row applies the whole row. Mono's drop-down takes the Enter key
+        ' itself: it clicks the box it has selected and closes, so there that click is the Enter.
+        ' (Elsewhere a click is the mouse's, so it is joined on Mono only.)
+        Dim onMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
         For Each t As ToolStripTextBox In New ToolStripTextBox() {mShiftX, mShiftY, mShiftZ}
             AddHandler t.KeyDown, AddressOf mShiftX_KeyDown
+            If onMono Then AddHandler t.Click, Sub(s, e) mShiftX_KeyDown(s, New KeyEventArgs(Keys.Enter))
         Next
         For Each t As ToolStripTextBox In New ToolStripTextBox() {mScaleX, mScaleY, mScaleZ}
             AddHandler t.KeyDown, AddressOf mScaleX_KeyDown
+            If onMono Then AddHandler t.Click, Sub(s, e) mScaleX_KeyDown(s, New KeyEventArgs(Keys.Enter))
         Next
         For Each t As ToolStripTextBox In New ToolStripTextBox() {mRotateX, mRotateY, mRotateZ}
             AddHandler t.KeyDown, AddressOf mRotateX_KeyDown
+            If onMono Then AddHandler t.Click, Sub(s, e) mRotateX_KeyDown(s, New KeyEventArgs(Keys.Enter))
         Next
         For Each t As ToolStripTextBox In New ToolStripTextBox() {mCloneShiftX, mCloneShiftY, mCloneShiftZ, mCloneScaleX, mCloneScaleY, mCloneScaleZ}
             AddHandler t.KeyDown, AddressOf mCloneShiftX_KeyDown
+            If onMono Then AddHandler t.Click, Sub(s, e) mCloneShiftX_KeyDown(s, New KeyEventArgs(Keys.Enter))
         Next
         AddHandler ManualEditObjectToolStripMenuItem.Click, AddressOf VOBJGridEditObject
         AddHandler DeleteObjectToolStripMenuItem.Click, AddressOf VOBJGridDeleteObject
@@ -108,6 +119,8 @@ Partial Public Class Sample
         Next
         AddHandler mOpenGenPanel.Click, AddressOf mOpenGenPanel_Click
         AddHandler btnObjGenSettClose.Click, AddressOf btnObjGenSettClose_Click
+        AddHandler lstPrimitives.SelectionChanged, AddressOf lstPrimitives_SelectionChanged
+        AddHandler btnGeneratePrimitive.Click, AddressOf btnGeneratePrimitive_Click
 
         'View menu and preview
         AddHandler AutoRotateONOFFToolStripMenuItem.Click, AddressOf AutoRotateONOFFToolStripMenuItem_clicked
@@ -142,6 +155,8 @@ Partial Public Class Sample
             AddHandler r.CheckedChanged, AddressOf rdEditMode_CheckedChanged
         Next
         AddHandler btnCurrCol.Click, AddressOf btnCurrCol_Click
+        AddHandler ColorGrid1.SelectedColorChanged, AddressOf ColorGrid1_SelectedColorChanged
+        AddHandler ColorGrid1.NewColorAdded, AddressOf ColorGrid1_NewColorAdded
         ' Alpha and shadow are read when a face or polygon is edited, so a click only selects the
         ' value for typing, as entering the box does.
         AddHandler txtEditAlpha.Click, Sub(s, e) s.Select(0, s.Text.Length)

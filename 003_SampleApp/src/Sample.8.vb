@@ -146,6 +146,9 @@ Partial Public Class Sample
             HelpProvider1.HelpNamespace = HelpFilePath
         ElseIf File.Exists("C:\Documents\VisualStudioProjects\VOBJClasses2005\bak\HTMLHelp\VOBJLibHelp.chm") Then
             HelpProvider1.HelpNamespace = "C:\Documents\VisualStudioProjects\VOBJClasses2005\bak\HTMLHelp\VOBJLibHelp.chm"
+        Else
+            ' No help file found: the help calls still get its path beside the program.
+            HelpProvider1.HelpNamespace = HelpFilePath
         End If
 
         HelpProvider1.SetHelpNavigator(btnObjGenHelp, HelpNavigator.Topic)

@@ -756,7 +756,7 @@ Partial Public Class Sample
         Me.lblName.ForeColor = System.Drawing.Color.Yellow
         Me.lblName.Location = New System.Drawing.Point(104, 6)
         Me.lblName.Name = "lblName"
-        Me.lblName.Padding = New System.Windows.Forms.Padding(5, 3, 0, 0)
+        Me.lblName.Padding = New System.Windows.Forms.Padding(5, 0, 0, 0)
         Me.lblName.Size = New System.Drawing.Size(226, 18)
         Me.lblName.TabIndex = 7
         Me.lblName.TextAlign = System.Drawing.ContentAlignment.MiddleLeft

@@ -968,6 +968,7 @@ Partial Public Class Sample
         '
         'RenderSpecialToolStripMenuItem
         '
+        Me.RenderSpecialToolStripMenuItem.CheckOnClick = True
         Me.RenderSpecialToolStripMenuItem.Name = "RenderSpecialToolStripMenuItem"
         Me.RenderSpecialToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.D0), System.Windows.Forms.Keys)
         Me.RenderSpecialToolStripMenuItem.Size = New System.Drawing.Size(275, 22)

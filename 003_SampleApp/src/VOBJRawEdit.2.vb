@@ -93,6 +93,15 @@ Partial Public Class VOBJRawEdit
 
         mnMenu.Visible = False
 
+        ' Each animation grid's context menu opens the Add Anim Points panel for its axis.
+        Dim animItems() As ContextMenuItems = {ContextMenuItems.Add_New_AnimX, ContextMenuItems.Add_New_AnimY, ContextMenuItems.Add_New_AnimZ}
+        Dim animGrids() As SourceGrid2.Grid = {GridAnimX, GridAnimY, GridAnimZ}
+        For i As Integer = 0 To animGrids.Length - 1
+            Dim sAxis As String = Strings.Right(animItems(i).ToString, 1)
+            animGrids(i).ContextMenuStrip = New ContextMenuStrip
+            animGrids(i).ContextMenuStrip.Items.Add(Replace(animItems(i).ToString, "_", " "), Nothing, Sub() ShowAnimInput(sAxis))
+        Next
+
         ' 3D balls have no colour or polygon grids filled, so their buttons and counters are
         ' hidden.
         If StrComp(oVOBJin.FX, "3DBall", CompareMethod.Text) = 0 Then

@@ -130,8 +130,8 @@ Partial Class VOBJRawEdit
         CType(Grid(Cnt, 1).DataModel, IValidator).AllowNull = False
         CType(Grid(Cnt, 1).DataModel, IValidator).DefaultValue = 0
         CType(Grid(Cnt, 1).DataModel, IValidator).MinimumValue = 0
-        ' Column 1 ranges over polygon indices, from 0 to PolyCount - 1.
-        CType(Grid(Cnt, 1).DataModel, IValidator).MaximumValue = oVOBJin.PolyCount - 1
+        ' Column 1 holds the animated point's ID, from 0 to DataCount - 1.
+        CType(Grid(Cnt, 1).DataModel, IValidator).MaximumValue = oVOBJin.DataCount - 1
 
 
         ' Size and Speed get only a default of 0, with no range.

@@ -331,7 +331,8 @@ Partial Class VOBJRawEdit
       asize = Me.ASize.Text
       aspeed = Me.ASpeed.Text
       aoff = Me.AOff.Text
-      tAxis = AType.Text
+      ' The type list shows 0 first; with no type picked its Text is empty, which means 0.
+      tAxis = Val(AType.Text)
       ' The Tag, X, Y or Z, selects the running count and the GridData counter column for that
       ' axis.
       Select Case btnAAdd.Tag
@@ -369,7 +370,7 @@ Partial Class VOBJRawEdit
 
         If uptoindex < 0 Then
           If FindID(idfrom) Then
-            MsgBox("An " & btnAAdd.Tag & "-Animation for Point ID: " & idfrom & "is already defined.", , "Could not Add New Anim Definition")
+            MsgBox("An " & btnAAdd.Tag & "-Animation for Point ID: " & idfrom & " is already defined.", , "Could not Add New Anim Definition")
             aErrors = True
           Else
             idcnt += 1

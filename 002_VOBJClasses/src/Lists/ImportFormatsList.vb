@@ -93,12 +93,14 @@ Namespace Lists
                     If Not seen.Contains(imp) Then
                         seen.Add(imp)
                         Dim pat As String = "*." & Join(Split(UCase(imp.Extensions), "|"), ";*.")
-                        entries &= "|" & imp.FormatName & " (" & pat & ")|" & pat
+                        ' The lower-case patterns are for file dialogs that match case (Mono on Linux).
+                        entries &= "|" & imp.FormatName & " (" & pat & ")|" & pat & ";" & LCase(pat)
                     End If
                 End If
             Next
             If ForDialog Then
-                Return "All Supported Formats|*." & Join(allExt.ToArray, ";*.") & extra & entries
+                Dim all As String = "*." & Join(allExt.ToArray, ";*.")
+                Return "All Supported Formats|" & all & ";" & LCase(all) & extra & entries
             End If
             Return "|" & Join(allExt.ToArray, "|") & "|"
         End Function

@@ -690,7 +690,6 @@ Namespace Objects
 
         Public ReadOnly Property Items() As List(Of VVertex)
             Get
-                Init()
                 Return m_polypoints
 
             End Get
@@ -698,8 +697,6 @@ Namespace Objects
 
         Public ReadOnly Property EdgeItems() As List(Of Edge)
             Get
-                Init()
-
                 Return m_edgelist
 
             End Get

@@ -131,6 +131,7 @@ Namespace Outputs
                 ' polygon before this one, which still belongs to that group.
                 If (Not (New PolyList.PolygonMaterialComparer).Equals(bx, item)) Then
                     NewMatGroup(xLoop - 1, m_Polygons(xLoop - 1))
+                    bx = item
                 End If
 
                 ' A point gets a v line only the first time it is used in the current group; later

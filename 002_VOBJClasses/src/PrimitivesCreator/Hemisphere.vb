@@ -153,8 +153,8 @@ Namespace PrimitivesCreator
             Return VOBJ
         End Function
         ''' <summary>
-        ''' Builds the pole, then vHemMax rings of hh points each, then a mirrored point. After that
-        ''' it adds the top fan, the bands and one closing face. Coordinates are rounded to two
+        ''' Builds the pole, then vHemMax rings of hh points each, then the base centre. After that
+        ''' it adds the top fan, the bands and the base fan. Coordinates are rounded to two
         ''' decimals.
         ''' </summary>
         Public Overrides Function Generate() As Objects.VOBJ
@@ -292,11 +292,11 @@ Namespace PrimitivesCreator
                 MeridPoints = count
                 HemPoints = count + 1
 
-                ' Mirroring point 0 in the z = 0 plane gives (0, 0, -radV). It is stored at index
-                ' vHemMax·hh + 1, which is 121 with the defaults.
-                px = VOBJ.Points(0, False).X
-                py = VOBJ.Points(0, False).Y
-                pz = VOBJ.Points(0, False).Z * -1
+                ' The centre of the round base, (0, 0, 0), is stored at index vHemMax·hh + 1, which
+                ' is 121 with the defaults.
+                px = 0
+                py = 0
+                pz = 0
                 count += 1
                 AddData(px, py, pz, "")
                 Main.sysMessages.AddDebug(String.Format("Add Point:{0} = {1},{2},{3}.", count, px, py, pz))
@@ -442,57 +442,61 @@ Namespace PrimitivesCreator
                     vMax = vMax * -1
                 End If
 
-                ' HemPoints now indexes the mirrored point added after the rings.
+                ' HemPoints now indexes the base centre added after the rings.
                 HemPoints = count + 1
-                subcnt = 1
-                count += 1
+                ' The base is a fan of hh triangles from the last ring to the base centre. count
+                ' walks the ring from its first point, and the last face (subcnt 1) closes back to it.
+                count -= hh
+                For subcnt = hh To 1 Step -1
+                    count += 1
 
-                If ColorSchema = 1 Or ColorSchema = 4 Then
-                    If (subcnt Mod hh = 0) Then
-                        tempColInt = tempColInt - 1
+                    If ColorSchema = 1 Or ColorSchema = 4 Then
+                        If (subcnt Mod hh = 0) Then
+                            tempColInt = tempColInt - 1
+                        End If
                     End If
-                End If
-                If ColorSchema = 2 Then
-                    If (subcnt Mod hh = 0) Then : vMax = vMax * -1 : End If
+                    If ColorSchema = 2 Then
+                        If (subcnt Mod hh = 0) Then : vMax = vMax * -1 : End If
 
-                    If vMax = -1 Then
+                        If vMax = -1 Then
+                            If subcnt / 2 = CInt(subcnt / 2) Then
+                                tempColInt = 1
+                            Else
+                                tempColInt = 2
+                            End If
+                        Else
+                            If subcnt / 2 = CInt(subcnt / 2) Then
+                                tempColInt = 2
+                            Else
+                                tempColInt = 1
+                            End If
+                        End If
+                    End If
+                    If ColorSchema = 3 Then
                         If subcnt / 2 = CInt(subcnt / 2) Then
                             tempColInt = 1
                         Else
                             tempColInt = 2
                         End If
-                    Else
-                        If subcnt / 2 = CInt(subcnt / 2) Then
-                            tempColInt = 2
-                        Else
-                            tempColInt = 1
-                        End If
                     End If
-                End If
-                If ColorSchema = 3 Then
-                    If subcnt / 2 = CInt(subcnt / 2) Then
-                        tempColInt = 1
+                    If subcnt = 1 Then 'Add Cap
+                        p1N = count
+                        p2N = count - hh + 1
+                        p3N = HemPoints
+                        p4N = HemPoints
                     Else
-                        tempColInt = 2
+                        p1N = count
+                        p2N = count + 1
+                        p3N = HemPoints
+                        p4N = HemPoints
                     End If
-                End If
-                If subcnt = 1 Then 'Add Cap
-                    p1N = count
-                    p2N = count - hh + 1
-                    p3N = HemPoints
-                    p4N = HemPoints
-                Else
-                    p1N = count
-                    p2N = count + 1
-                    p3N = HemPoints
-                    p4N = HemPoints
-                End If
-                Try
-                    Addpoly(p1N, p2N, p3N, p4N, tempColInt, "", False, 0, 0)
-                    Main.sysMessages.AddDebug(String.Format("Add Poly: {0},{1},{2}, {3}, Color {4}.", p1N, p2N, p3N, p4N, tempColInt))
-                Catch ex As Exception
-                    Main.sysMessages.AddError(String.Format("Error Adding Poly: {0},{1},{2}, {3}, Color {4}.", p1N, p2N, p3N, p4N, tempColInt))
-                End Try
+                    Try
+                        Addpoly(p1N, p2N, p3N, p4N, tempColInt, "", False, 0, 0)
+                        Main.sysMessages.AddDebug(String.Format("Add Poly: {0},{1},{2}, {3}, Color {4}.", p1N, p2N, p3N, p4N, tempColInt))
+                    Catch ex As Exception
+                        Main.sysMessages.AddError(String.Format("Error Adding Poly: {0},{1},{2}, {3}, Color {4}.", p1N, p2N, p3N, p4N, tempColInt))
+                    End Try
+                Next
             Catch ex As Exception
                 ' Any exception ends generation early, but the partial mesh is still completed and
                 ' returned below.

@@ -156,7 +156,7 @@ Namespace PrimitivesCreator
                 VOBJ.FX = "Vector"
                 VOBJ.Name = Name
 
-                If ColorSchema = 0 Then
+                If ColorSchema <> 0 Then
                     iColors = 3
                     iCurVertex = 0
                     GenerateColors(iColors, 1)

@@ -61,7 +61,7 @@ Namespace PrimitivesCreator
                 VOBJ.FX = "Vector"
                 VOBJ.Name = MyBase.Name
                 vert = 0 'init to zero
-                pc = 4
+                pc = 5
 
                 GenerateColors(pc, 1)
                 ' With the defaults HRad is 100 and VRad is 200. That puts the apex at (0, 200, 0)

@@ -71,12 +71,10 @@ Namespace PrimitivesCreator
             PolyFacesAmount = 4
             numColors = 4
             GenerateColors(numColors, 1)
-            ' Offsets are added before multiplying by Loop1, so they are in unscaled units: an
-            ' OffX of 1 moves the object by Loop1.
-            AddData((0.01 + OffX) * Loop1, (0.01 - down + OffY) * Loop1, ((p - 1.01 / p) + OffZ) * Loop1, "") 'DP 0
-            AddData((0.01 + OffX) * Loop1, (height - down + OffY) * Loop1, (0.01 + OffZ) * Loop1, "") 'DP 1
-            AddData((-1.01 + OffX) * Loop1, (0.01 - down + OffY) * Loop1, (-1.01 / p + OffZ) * Loop1, "") 'DP 2
-            AddData((1.01 + OffX) * Loop1, (0.01 - down + OffY) * Loop1, (-1.01 / p + OffZ) * Loop1, "") 'DP 3
+            AddData(0.01 * Loop1, (0.01 - down) * Loop1, (p - 1.01 / p) * Loop1, "") 'DP 0
+            AddData(0.01 * Loop1, (height - down) * Loop1, 0.01 * Loop1, "") 'DP 1
+            AddData(-1.01 * Loop1, (0.01 - down) * Loop1, (-1.01 / p) * Loop1, "") 'DP 2
+            AddData(1.01 * Loop1, (0.01 - down) * Loop1, (-1.01 / p) * Loop1, "") 'DP 3
             ' Triangles repeat their first point as the fourth index. Colors 1 to 4 stay within
             ' the four generated above.
             Addpoly(0, 1, 2, 0, 1, "", False, 0, 0) 'Poly 1

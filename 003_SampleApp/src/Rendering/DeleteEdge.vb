@@ -226,8 +226,9 @@ Namespace Rendering
                         End If
 
                         ' The result is (b, u1, a, u2), with the shared edge a-b as the diagonal.
-                        ' Removing that edge leaves one four-sided face.
-                        polylist(surfaceCountOne).P4 = polylist(surfaceCountTwo).P2
+                        ' Removing that edge leaves one four-sided face. The corner is set as a
+                        ' point: setting P4 by number would renumber the point it shares with P1.
+                        polylist(surfaceCountOne).P4V = polylist(surfaceCountTwo).P2V
 
 
                         ' These are copied so the common rewrite block below writes the merged

@@ -30,12 +30,11 @@ Namespace Rendering
                 'finds the ObjID and PointID of the selected point
                 Dim OriginalObjID As Integer = RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(i)).vObjID
                 ' Render data is rebuilt only after the loop, so every selected point is resolved
-                ' through the render vertices as they were before the first deletion, including
-                ' points handled after one.
-                Dim OrginalPointID As Integer = RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(i)).OrgVertID
+                ' through the render vertices as they were before the first deletion; each holds
+                ' its point itself, whose position moves down when an earlier point is removed.
 
                 'finds the point to be deleted!
-                Dim pointtoremove As VVertex = RenderingGlobals.m_Volist.Item(OriginalObjID).Points(OrginalPointID, False)
+                Dim pointtoremove As VVertex = RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(i)).vertex
 
                 'gets a list of all polygons that use the current point
                 swapPoint = (RenderingGlobals.m_Volist.Item(OriginalObjID).Surfaces.FindPolysByVertex(pointtoremove))
@@ -239,8 +238,9 @@ Namespace Rendering
                         Next m
                     End If
 
-                    'removes point
-                    m_Volist.Item(OriginalObjID).Points.Remove(pointtoremove)
+                    'removes point; RemoveAt renumbers the points behind it, which the polygons
+                    'refer to by number
+                    m_Volist.Item(OriginalObjID).Points.RemoveAt(pointtoremove.ID)
                 Else
 
                     ' The point and its surfaces stay unchanged, and this message is shown once

@@ -97,9 +97,9 @@ Namespace Rendering
             If iNumSelPoly > 0 Then
                 m_meshloaded = False
                 For I = 1 To iNumSelPoly
-                    ' The face index inside its object is the original polygon ID minus that
-                    ' object's offset into the render face list.
-                    m_Volist(RenderFaces(aSelPoly(I)).vObjID).Surfaces.Remove(m_Volist(RenderFaces(aSelPoly(I)).vObjID).Surfaces(RenderFaces(aSelPoly(I)).OrgPolyID - RenderFaces(aSelPoly(I)).PolyOffset))
+                    ' Each render face holds its surface, which is removed as itself: the
+                    ' positions of the later surfaces move down with every removal.
+                    m_Volist(RenderFaces(aSelPoly(I)).vObjID).Surfaces.Remove(RenderFaces(aSelPoly(I)).poly)
                     ' Each selection slot and the count are cleared so no selection refers to a
                     ' removed face.
                     aSelPoly(I) = 0

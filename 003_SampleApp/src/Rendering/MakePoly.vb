@@ -41,7 +41,7 @@ Namespace Rendering
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(2)).OrgVertID, False), _
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(3)).OrgVertID, False), _
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(1)).OrgVertID, False), _
-                    SettingsGeneral.oV.Colors.Item(Sample.ColorGrid1.CurrentColorId, True), _
+                    SettingsGeneral.oV.Colors.Item(Sample.ColorGrid1.CurrentColorId - 1), _
                     CInt(Sample.txtEditAlpha.Text), CInt(Sample.txtEditShadow.Text), "")
             Else
                 Dim available_id As Integer = RenderingGlobals.m_Volist.Item(cObjectID).Surfaces.Count
@@ -52,7 +52,7 @@ Namespace Rendering
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(2)).OrgVertID, False), _
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(3)).OrgVertID, False), _
                     RenderingGlobals.m_Volist.Item(cObjectID).Points(RenderingGlobals.RenderVertices(RenderingGlobals.aSelPoint(4)).OrgVertID, False), _
-                    SettingsGeneral.oV.Colors.Item(Sample.ColorGrid1.CurrentColorId, True), _
+                    SettingsGeneral.oV.Colors.Item(Sample.ColorGrid1.CurrentColorId - 1), _
                     CInt(Sample.txtEditAlpha.Text), CInt(Sample.txtEditShadow.Text), "")
             End If
 

@@ -52,6 +52,9 @@ Module MeshLoad
 
             For i = 0 To Volist.Count - 1
                 If (Volist.Item(i).visible = True) Then
+                    ' Edges are picked and deleted by their index in the object's edge list, so an
+                    ' object with polygons but no edge list yet gets it built here.
+                    If Volist.Item(i).EdgeCount = 0 And Volist.Item(i).PolyCount > 0 Then Volist.Item(i).BuildEdgeList()
 
                     ' Each visible object gets an inclusive start..end range into the shared
                     ' buffers, and the list order matches visible objects only. An object with a
@@ -321,6 +324,8 @@ Module MeshLoad
             Array.Sort(FaceDepth, FaceOrder, 0, NUM_POLY)
 
             m_meshloaded = True
+            ' Every edit ends here, so the info panel shows the counts of the edited object.
+            Messages.UpdateInfo()
 
             ' Signals the view to reinitialise on the next paint, which Refresh below triggers.
             RenderingGlobals.bInitializeView = True

@@ -241,14 +241,15 @@ Module MouseControl
 
     ''' <summary>
     ''' PolyID indexes the object's Surfaces, not the render list. Callers pass OrgPolyID minus
-    ''' PolyOffset, so OrgPolyID 57 with PolyOffset 50 updates surface 7.
+    ''' PolyOffset, so OrgPolyID 57 with PolyOffset 50 updates surface 7. ColorID is a colour's ID,
+    ''' which ColorList keeps at its 1-based position.
     ''' </summary>
     Public Sub UpdateMeshColor(ByVal MeshID As Integer, ByVal PolyID As Integer, ByVal ColorID As Integer)
 
         ' Updates the Vobj list with the color data
 
         m_Volist.Item(MeshID).Surfaces(PolyID).Color = _
-         m_Volist.Item(MeshID).Colors(ColorID, True)
+         m_Volist.Item(MeshID).Colors(ColorID - 1)
 
     End Sub
 

@@ -162,7 +162,7 @@ Namespace Rendering
         If iNumSelPoly = 1 Then
             ObjectSelected = RenderFaces(aSelPoly(iNumSelPoly)).ObjID
             RenderFaces(aSelPoly(iNumSelPoly)).isSelected = True
-            SelectVOBJObject(ObjectSelected)
+            SelectVOBJObject(RenderFaces(aSelPoly(iNumSelPoly)).vObjID)
         Else
             If ObjectSelected <> RenderFaces(aSelPoly(iNumSelPoly)).ObjID Then
                 aSelPoly(iNumSelPoly) = 0

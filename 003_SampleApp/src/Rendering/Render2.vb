@@ -157,14 +157,16 @@ Public Class Render2
         End Get
         Set(ByVal value As MeshEditModes)
             ' Only a real change resets selections. The display text turns underscores into
-            ' spaces, so A_B becomes A B.
+            ' spaces, so A_B becomes A B; it is set and redrawn on every call, because Shift+key
+            ' stores the mode before the form hands it back here.
+            m_EditModeTxt = Replace$(value.ToString, "_", " ")
+            bChanged = True
             If m_EditMode <> value Then
                 m_EditMode = value
-                m_EditModeTxt = Replace$(value.ToString, "_", " ")
 
                 ' All three selections are cleared against the panel and the returned counts kept.
-                ' This setter neither marks the view dirty nor raises RenderEditModeChanged;
-                ' RaiseEditModeChangeEvent does that.
+                ' This setter does not raise RenderEditModeChanged; RaiseEditModeChangeEvent does
+                ' that.
                 iNumSelPoly = ResetSelectedPoly(m_ppanel)
                 iNumSelPoint = ResetSelectedPoint(m_ppanel)
                 iNumSelEdge = ResetSelectedEdge(m_ppanel)
@@ -340,6 +342,10 @@ Public Class Render2
         AddHandler ppanel.Paint, AddressOf RenderMesh.CanvasPaint
         AddHandler ppanel.MouseMove, AddressOf MouseControl.PanelMouseMove
         AddHandler ppanel.MouseClick, AddressOf MouseControl.PanelMouseClick
+        ' The colour grid outlives the renderer: a handler left by an earlier renderer is taken
+        ' off first, so each Apply recolours the object once.
+        RemoveHandler Sample.ColorGrid1.ApplyColorGradient, AddressOf EditFunctions.ApplyColorGradient
+        RemoveHandler Sample.ColorGrid1.ApplyColorBlend, AddressOf EditFunctions.ApplyColorBlend
         AddHandler Sample.ColorGrid1.ApplyColorGradient, AddressOf EditFunctions.ApplyColorGradient
         AddHandler Sample.ColorGrid1.ApplyColorBlend, AddressOf EditFunctions.ApplyColorBlend
 

@@ -260,7 +260,7 @@ Namespace Rendering
                                     End If
                                 Case 0
                                     DoubleBuffer.FillPolygon(f.Brush, f.points, fillMode) ' Polyhedron Fill
-                                    DoubleBuffer.DrawLines(penBlueLine, f.dp) ' Line Color Line Strength Polyhedron Outlines
+                                    DoubleBuffer.DrawPolygon(penBlueLine, f.dp) ' Line Color Line Strength Polyhedron Outlines, closed
                                     If fo = FaceOver Then
                                         If m_EditMode = MeshEditModes.DeletePolygon Or (m_EditMode = MeshEditModes.MergeTriangles And f.isTriangle = True) Then
                                             DoubleBuffer.FillPolygon(m_SelBrushes.Item(f.ColID), f.points)
@@ -274,7 +274,7 @@ Namespace Rendering
                                 ' Outline mode uses the fixed hatch and red brushes, and reads
                                 ' selection through isPolySelected instead of f.isSelected.
                                 Case 2
-                                    DoubleBuffer.DrawLines(penBlueLine, f.dp) ' Line Color Line Strength Polyhedron Outlines
+                                    DoubleBuffer.DrawPolygon(penBlueLine, f.dp) ' Line Color Line Strength Polyhedron Outlines, closed
                                     If fo = FaceOver Then
                                         If m_EditMode = MeshEditModes.DeletePolygon Or (m_EditMode = MeshEditModes.MergeTriangles And f.isTriangle = True) Then
                                             DoubleBuffer.FillPolygon(br2, f.points)

@@ -460,7 +460,9 @@ Namespace Rendering
 
     ''' <summary>
     ''' p1n to p4n become the current corners, while the original corners, color ID and alpha come
-    ''' from p. The color combines p's RGB with p.Alpha.
+    ''' from p. The color combines p's RGB with p.Alpha. p's ID and corners count within its object,
+    ''' so OrgPolyID and the original corners get the object's offsets poloff and vertoff added:
+    ''' OrgPolyID minus PolyOffset is then the surface's index in its object again.
     ''' </summary>
     Public Sub New(ByVal ID As Integer, ByRef p As VOBJClasses.Objects.Polygon, ByVal vobjid As Integer, ByVal colid As Integer, ByVal ppanel As CustomPanel, ByVal FillMode As Integer, ByRef p1 As PointF, ByRef p2 As PointF, ByRef p3 As PointF, ByRef p4 As PointF, ByVal p1n As Integer, ByVal p2n As Integer, ByVal p3n As Integer, ByVal p4n As Integer, ByVal ip1x As Double, ByVal ip2x As Double, ByVal ip4y As Double, ByVal ip2y As Double, ByVal coloff As Integer, ByVal vertoff As Integer, ByVal poloff As Integer, ByVal objid As Integer)
         m_PolyOffset = poloff
@@ -469,15 +471,15 @@ Namespace Rendering
         m_vObJID = vobjid
         m_OBjID = objid
         m_ID = ID
-        m_OrgPolyID = p.ID
+        m_OrgPolyID = p.ID + poloff
         m_ColID = colid
 
         m_OrgColID = p.Color.ID
         m_alpha = p.Alpha
-        m_OrgPs(1) = p.P1
-        m_OrgPs(2) = p.P2
-        m_OrgPs(3) = p.P3
-        m_OrgPs(4) = p.P4
+        m_OrgPs(1) = p.P1 + vertoff
+        m_OrgPs(2) = p.P2 + vertoff
+        m_OrgPs(3) = p.P3 + vertoff
+        m_OrgPs(4) = p.P4 + vertoff
 
         m_isInvalid = False
         m_isVisible = True
