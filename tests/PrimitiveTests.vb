@@ -47,7 +47,27 @@ Public Class PrimitiveTests
             sb.AppendLine("col " & c & " " & g.Columns(c).Name & " vis " & g.Columns(c).Visible & " w " & g.Columns(c).Width & " type " & g.Columns(c).GetType.Name)
         Next
         sb.AppendLine("val " & CStr(g.Rows(0).Cells(1).Value) & " fmt " & CStr(g.Rows(0).Cells(1).FormattedValue) & " style fore " & g.Rows(0).Cells(1).InheritedStyle.ForeColor.ToString & " font " & g.Rows(0).Cells(1).InheritedStyle.Font.ToString)
+        sb.AppendLine("cur before " & If(g.CurrentCell Is Nothing, "null", g.CurrentCell.RowIndex.ToString) & " handle " & g.IsHandleCreated & " sel " & m_SelObject & " imgs " & f.imgListObjGen.Images.Count)
+        f.pObjGenSettings.Visible = True
+        Application.DoEvents()
+        sb.AppendLine("cur after " & If(g.CurrentCell Is Nothing, "null", g.CurrentCell.RowIndex.ToString) & " handle " & g.IsHandleCreated & " sel " & m_SelObject)
         File.WriteAllText("/tmp/h8/probe.txt", sb.ToString)
+        f.pObjGenSettings.BringToFront()
+        Application.DoEvents()
+        Dim bmp As New Bitmap(g.Width, g.Height)
+        g.DrawToBitmap(bmp, New Rectangle(0, 0, g.Width, g.Height))
+        bmp.Save("/tmp/h8/grid1.png")
+        For Each r As DataGridViewRow In g.Rows
+            r.Height = 50
+        Next
+        Application.DoEvents()
+        g.DrawToBitmap(bmp, New Rectangle(0, 0, g.Width, g.Height))
+        bmp.Save("/tmp/h8/grid2.png")
+        g.DefaultCellStyle.Font = New Font("DejaVu Sans", 8)
+        g.RowsDefaultCellStyle.Font = New Font("DejaVu Sans", 8)
+        Application.DoEvents()
+        g.DrawToBitmap(bmp, New Rectangle(0, 0, g.Width, g.Height))
+        bmp.Save("/tmp/h8/grid3.png")
     End Sub
     <Fact>
     Public Sub Diag()

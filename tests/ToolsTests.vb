@@ -230,6 +230,8 @@ Public Class ToolsTests
             SettingsGeneral.VOBJList(0).Add(Split(SettingsGeneral.VOBJList(1).Output(), vbCrLf))
             Assert.Equal(points, SettingsGeneral.VOBJList(0).DataCount)
         Finally
+            ' As if saved, so that the next File > New asks nothing.
+            If SettingsGeneral.VOBJList.Count > 0 Then SettingsGeneral.VOBJList(0).Modified = False
             SampleApp.Menu.SetDupeObjectSkipMode(was)
         End Try
     End Sub

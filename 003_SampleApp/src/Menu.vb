@@ -626,7 +626,7 @@ Public Module Menu
                         VOBJListGrid.Rows(a).Cells(4).Tag = 1
                     End If
                 Next
-                If VOBJList.Item(m_VOBJSelected).visible = True Then
+                If VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Value = True Then
                     VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Value = False
                     If VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 1 Then m_NumVOBJChecked -= 1
                     VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 0
@@ -642,7 +642,7 @@ Public Module Menu
                         VOBJListGrid.Rows(a).Cells(4).Tag = 0
                     End If
                 Next
-                If VOBJList.Item(m_VOBJSelected).visible = False Then
+                If VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Value = False Then
                     VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Value = True
                     If VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 0 Then m_NumVOBJChecked += 1
                     VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 1

@@ -240,6 +240,9 @@ Public Module SettingsGeneral
                         oSettingsList.RemoveAt(listIndex)
                     Next
                     Sample.SettingsList.ResumeLayout()
+                    ' Stored at once, as Save and Save New do, or the deleted presets return at the
+                    ' next start.
+                    oSettingsList.SaveSettings()
                     ' No index is passed, so after the rebuild the last remaining preset gets
                     ' selected.
                     BuildSettingsList()
@@ -438,6 +441,9 @@ Public Module SettingsGeneral
     End Sub
 
     Public Sub ToggleCloneOnOff(ByVal sender As Object)
+        ' A box being typed into may hold no number yet (emptied, a lone "-"): X, Y and Z cannot
+        ' be read then, and the indicator waits for the next change.
+        If sender.isError Then Exit Sub
         If sender.X <> 0 Or sender.Y <> 0 Or sender.Z <> 0 Then
 
             Sample.CloneOff.Visible = False

@@ -203,6 +203,9 @@ Public Module VOBJGrid
             ' it causes from selecting it again.
             bGridBuild = True
             SelectVOBJ(e.RowIndex)
+            ' SelectVOBJ's info update hands the focus to the preview; the list keeps it, so that
+            ' its Delete key works.
+            VOBJListGrid.Focus()
             Main.sysMessages.AddDebug("SelectionChange (Grid_CellContentClick): " & e.RowIndex & "," & e.ColumnIndex)
 
             bGridBuild = False
@@ -226,6 +229,7 @@ Public Module VOBJGrid
             Main.sysMessages.AddDebug("SelectionChange (Grid_SelectionChanged): " & VOBJListGrid.CurrentRow.Index)
 
             SelectVOBJ(VOBJListGrid.CurrentRow.Index)
+            VOBJListGrid.Focus()
 
         Else
             Main.sysMessages.AddDebug("bGridBuild=off. SelectionChange (Grid_SelectionChanged): " & VOBJListGrid.CurrentRow.Index)
