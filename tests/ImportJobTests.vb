@@ -70,8 +70,9 @@ Public Class ImportJobTests
 #Region "J3 Load"
     ''' <summary>
     ''' LoadFile fills the import defaults from the panel. Centre and auto-scale move and size the
-    ''' loaded points (a 0..2 tetrahedron; auto-scale gives 1000 units), merge joins a file's
-    ''' objects into one, offset and scale factor are applied by the importers that read them (NFF:
+    ''' loaded points (a 0..2 tetrahedron; auto-scale gives 1000 units; the objects of a file
+    ''' are centred together: a at x 0..1 and b at 5..6 move by -3), merge joins a file's objects
+    ''' into one, offset and scale factor are applied by the importers that read them (NFF:
     ''' (x + offset) * factor), and Rounding keeps the given decimals.
     ''' </summary>
     <Theory>
@@ -81,6 +82,7 @@ Public Class ImportJobTests
     <InlineData("obj_tetra.obj", True, True, False, 0, "1", -1, 1, -500.0, 500.0)>
     <InlineData("ug_two_objects.ug", False, False, False, 0, "1", -1, 2, 5.0, 6.0)>
     <InlineData("ug_two_objects.ug", False, False, True, 0, "1", -1, 1, 0.0, 6.0)>
+    <InlineData("ug_two_objects.ug", True, False, False, 0, "1", -1, 2, 2.0, 3.0)>
     <InlineData("nff_cube.nff", False, False, False, 3, "2", -1, 1, 4.0, 8.0)>
     <InlineData("obj_fractions.obj", False, False, False, 0, "1", 2, 1, 0.12, 1.99)>
     Public Sub LoadFileAppliesImportDefaults(ByVal file As String, ByVal center As Boolean, ByVal autoScale As Boolean, ByVal merge As Boolean,
@@ -199,6 +201,7 @@ Public Class ImportJobTests
     <Fact>
     Public Sub RecentItemLoadsFileAgain()
         Dim file = LibraryTests.Data("pyramid.vobj")
+        SettingsGeneral.SaveVariousSet("RecentCount", "0")
         LoadAndSave.LoadFile(file)
         Dim item = f.mRecent.DropDownItems.OfType(Of ToolStripMenuItem)().First()
         Assert.Equal(file, item.Tag)
@@ -252,7 +255,7 @@ Public Class ImportJobTests
     Public Sub ImportDefaultSwitchIsSaved(ByVal control As String, ByVal key As String)
         f.ImportDefaultSettingsToolStripMenuItem.PerformClick()
         Assert.True(f.pImpDef.Visible)
-        Dim sw = CType(CallByName(f, control, CallType.Get), MyControls.OnOffInputControl)
+        Dim sw = CType(f.pImpDef.Controls.Find(control, True)(0), MyControls.OnOffInputControl)
         Dim onOff = sw.Controls.Find("RadioButton1", True)(0)
         Dim offOn = sw.Controls.Find("RadioButton2", True)(0)
 

@@ -25,6 +25,10 @@ Public Class PreviewEditTests
 
     Private Sub Reset()
         If Not f.mDirectXRender.Checked Then RenderControls.SwitchRenderer()
+        ' File > New asks before it drops edited objects; the edits made here need no saving.
+        For i As Integer = 0 To SettingsGeneral.VOBJList.Count - 1
+            SettingsGeneral.VOBJList(i).Modified = False
+        Next
         f.NewToolStripMenuItem.PerformClick()
         Application.DoEvents()
     End Sub
@@ -198,6 +202,15 @@ Public Class PreviewEditTests
     End Sub
 
     <Fact>
+    Public Sub ColourGridHoldsTheColoursOfTheObjectChosenInTheList()
+        Load("edit_flat.vobj", "edit_bridge.vobj")
+        Edit(f.rdColorize)
+        VOBJGrid.SelectGridRow(0)
+        f.ColorGrid1.CurrentColorIndex = 1
+        Assert.Equal(Color.FromArgb(0, 255, 0).ToArgb(), f.ColorGrid1.CurrentColor.ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub EditAlphaSetsThePickedFacesAlpha()
         ' The face belongs to the second object, so its render numbers are offset by the first's.
         Load("edit_flat.vobj", "edit_bridge.vobj")
@@ -353,7 +366,7 @@ Public Class PreviewEditTests
     End Function
 
     Private Shared Function Field(ByVal s As VOBJClasses.Structures.RenderPosSettings, ByVal name As String) As Object
-        Return GetType(VOBJClasses.Structures.RenderPosSettings).GetField(name).GetValue(s)
+        Return GetType(VOBJClasses.Structures.RenderPosSettings).GetProperty(name).GetValue(s)
     End Function
 
     <Fact>

@@ -1,128 +1,174 @@
+Imports SampleApp
+Imports VOBJClasses.Base
+Imports VOBJClasses.Enums
 Imports VOBJClasses.Lists
 Imports VOBJClasses.Objects
-Imports VOBJClasses.Base
+Imports VOBJClasses.Structures
 
+''' <summary>
+''' Create menu, generator panel and Generate Primitive (J15), and the primitives' Generate.
+''' </summary>
 Public Class PrimitiveTests
-    Shared Function K(v As VVertex) As String
-        Return Math.Round(v.X, 4) & "," & Math.Round(v.Y, 4) & "," & Math.Round(v.Z, 4)
-    End Function
-    Shared Function Describe(p As PrimitivesCreatorBase) As String
-        Dim o As VOBJ = p.Generate()
-        Dim degen As Integer = 0, tri As Integer = 0
-        Dim edges As New Dictionary(Of String, Integer)
-        Dim usedCols As New HashSet(Of Integer)
-        For i = 0 To o.Surfaces.Count - 1
-            Dim pl = o.Surfaces(i)
-            usedCols.Add(pl.Color.ID)
-            Dim vs = New VVertex() {pl.P1V, pl.P2V, pl.P3V, pl.P4V}
-            Dim ks As New List(Of String)
-            For Each v In vs
-                Dim kk = K(v)
-                If ks.Count = 0 OrElse ks(ks.Count - 1) <> kk Then ks.Add(kk)
-            Next
-            If ks.Count > 1 AndAlso ks(0) = ks(ks.Count - 1) Then ks.RemoveAt(ks.Count - 1)
-            If ks.Count < 3 Then degen += 1
-            If ks.Count = 3 Then tri += 1
-            For j = 0 To ks.Count - 1
-                Dim a = ks(j), b = ks((j + 1) Mod ks.Count)
-                Dim e = If(String.CompareOrdinal(a, b) < 0, a & "|" & b, b & "|" & a)
-                If edges.ContainsKey(e) Then edges(e) += 1 Else edges(e) = 1
-            Next
-        Next
-        Dim b1 = edges.Values.Where(Function(c) c = 1).Count
-        Dim b3 = edges.Values.Where(Function(c) c > 2).Count
-        Dim pts As New HashSet(Of String)
-        For i = 0 To o.Points.Count - 1
-            pts.Add(K(o.Points(i)))
-        Next
-        Return p.Name & " | " & o.BriefSummary & " | tri " & tri & " degen " & degen & " open-edges " & b1 & " >2-edges " & b3 & " distinctpts " & pts.Count & " usedcols " & String.Join(",", usedCols.OrderBy(Function(x) x))
-    End Function
-    <Fact>
-    Public Sub Probe()
+
+    ''' <summary>
+    ''' File > New on the main form; generated objects are marked as saved first, so New asks
+    ''' nothing.
+    ''' </summary>
+    Private Shared Function CleanForm() As Sample
         Dim f = ProgramTests.MainForm()
-        Dim g = f.lstPrimitives
-        Dim sb As New System.Text.StringBuilder
-        sb.AppendLine("rows " & g.Rows.Count & " cols " & g.Columns.Count & " h " & g.Rows(0).Height)
-        For c = 0 To g.Columns.Count - 1
-            sb.AppendLine("col " & c & " " & g.Columns(c).Name & " vis " & g.Columns(c).Visible & " w " & g.Columns(c).Width & " type " & g.Columns(c).GetType.Name)
+        For Each o As VOBJ In SettingsGeneral.VOBJList.Items
+            o.Modified = False
+            o.VOBJOrigin = VOBJOrigin.From_VOBJ_File
         Next
-        sb.AppendLine("val " & CStr(g.Rows(0).Cells(1).Value) & " fmt " & CStr(g.Rows(0).Cells(1).FormattedValue) & " style fore " & g.Rows(0).Cells(1).InheritedStyle.ForeColor.ToString & " font " & g.Rows(0).Cells(1).InheritedStyle.Font.ToString)
-        sb.AppendLine("cur before " & If(g.CurrentCell Is Nothing, "null", g.CurrentCell.RowIndex.ToString) & " handle " & g.IsHandleCreated & " sel " & m_SelObject & " imgs " & f.imgListObjGen.Images.Count)
-        f.pObjGenSettings.Visible = True
+        f.NewToolStripMenuItem.PerformClick()
         Application.DoEvents()
-        sb.AppendLine("cur after " & If(g.CurrentCell Is Nothing, "null", g.CurrentCell.RowIndex.ToString) & " handle " & g.IsHandleCreated & " sel " & m_SelObject)
-        File.WriteAllText("/tmp/h8/probe.txt", sb.ToString)
-        f.pObjGenSettings.BringToFront()
-        Application.DoEvents()
-        Dim bmp As New Bitmap(g.Width, g.Height)
-        g.DrawToBitmap(bmp, New Rectangle(0, 0, g.Width, g.Height))
-        bmp.Save("/tmp/h8/grid1.png")
-        For Each r As DataGridViewRow In g.Rows
-            r.Height = 50
-        Next
-        Application.DoEvents()
-        g.DrawToBitmap(bmp, New Rectangle(0, 0, g.Width, g.Height))
-        bmp.Save("/tmp/h8/grid2.png")
-        g.DefaultCellStyle.Font = New Font("DejaVu Sans", 8)
-        g.RowsDefaultCellStyle.Font = New Font("DejaVu Sans", 8)
-        Application.DoEvents()
-        g.DrawToBitmap(bmp, New Rectangle(0, 0, g.Width, g.Height))
-        bmp.Save("/tmp/h8/grid3.png")
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Puts the program's primitive idx back to its defaults, in the list, the registry and the
+    ''' panel.
+    ''' </summary>
+    Private Shared Sub ResetPrimitive(ByVal idx As Integer)
+        SettingsGeneral.PrimitivesList(idx) = CType(Activator.CreateInstance(SettingsGeneral.PrimitivesList(idx).GetType), PrimitivesCreatorBase)
+        SettingsGeneral.PrimitivesList.SaveSettings()
+        LoadAndSave.selobject(idx)
     End Sub
+
+    Private Shared Function IndexOf(ByVal objectName As String) As Integer
+        Return SettingsGeneral.PrimitivesList.FindIndex(Function(p) p.ObjectName = objectName)
+    End Function
+
     <Fact>
-    Public Sub Diag()
-        Dim sb As New System.Text.StringBuilder
-        For Each p In New PrimitivesList(True)
-            Try
-                sb.AppendLine(Describe(p))
-            Catch ex As Exception
-                sb.AppendLine(p.ObjectName & " EXC " & ex.ToString)
-            End Try
+    Public Sub CreateMenuListAndGenerateAddOneObjectEach()
+        Dim f = CleanForm()
+        Dim grid As Integer = IndexOf("Grid")
+        Try
+            f.mcone.PerformClick()
+            Assert.True(f.pObjGenSettings.Visible)
+            Assert.Equal("Cone", f.NewObjectName.Text)
+            ' A click in the list selects the primitive of that row.
+            f.lstPrimitives.CurrentCell = f.lstPrimitives.Rows(grid).Cells(1)
+            Assert.Equal(grid, SettingsGeneral.m_SelObject)
+            Assert.Equal("Grid", f.NewObjectName.Text)
+            f.NewSeg1.Text = "4"
+            For n As Integer = 1 To 2
+                f.btnGeneratePrimitive.PerformClick()
+                Application.DoEvents()
+                Assert.Equal(n, SettingsGeneral.VOBJList.Count)
+                Assert.Same(SettingsGeneral.VOBJList(n - 1), SettingsGeneral.oV)
+                Assert.Equal("2-55-40-0/0/0", SettingsGeneral.oV.BriefSummary)
+            Next
+        Finally
+            ResetPrimitive(grid)
+            f.btnObjGenSettClose.PerformClick()
+            CleanForm()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The panel's values, saved as Generate and a change of primitive save them, come back in
+    ''' the list the next start restores.
+    ''' </summary>
+    <Theory>
+    <InlineData("Box")>
+    <InlineData("Cylinder")>
+    <InlineData("Cog (Made Out of Boxes)")>
+    <InlineData("Twisted Torus")>
+    Public Sub PanelSettingsComeBackAtNextStart(ByVal objectName As String)
+        Dim f = ProgramTests.MainForm()
+        Dim idx As Integer = IndexOf(objectName)
+        Try
+            AdjObject.SelectObjectByName(objectName)
+            Dim x As NewObjGen = SettingsGeneral.PrimitivesList(idx).Extra
+            f.NewObjectName.Text = "Kept " & idx
+            f.NewAlpha.Value = 200
+            f.NewShadow.Value = 30
+            f.NewOffset.X = -12.5
+            f.NewOffset.Y = 7
+            f.NewOffset.Z = 0.25
+            f.NewColorMin.R = 10 : f.NewColorMin.G = 20 : f.NewColorMin.B = 30
+            f.NewColorMax.R = 200 : f.NewColorMax.G = 210 : f.NewColorMax.B = 220
+            f.NewRad1.Text = "1.5" : f.NewRad2.Text = "2.5" : f.NewAmp.Text = "0.75" : f.NewLoop.Text = "3.5"
+            f.NewSeg1.Text = "6" : f.NewSeg2.Text = "7" : f.NewSeg3.Text = "3" : f.NewSeg4.Text = "4"
+            f.NewWidth.Text = "111" : f.NewHeight.Text = "222" : f.NewDepth.Text = "333"
+            f.NewColorSchema.Schema = 3
+            LoadAndSave.SavePrimitivesSettings()
+
+            Dim restored As New PrimitivesList(True)
+            restored.RestoreSettings()
+            Dim r As PrimitivesCreatorBase = restored(idx)
+            Assert.Equal("Kept " & idx, r.Name)
+            Assert.Equal(New Object() {200, 30, -12.5, 7.0, 0.25, 10, 20, 30, 200, 210, 220}, _
+                New Object() {r.Alpha, r.Shadow, r.OffX, r.OffY, r.OffZ, r.ColorMinR, r.ColorMinG, r.ColorMinB, r.ColorMaxR, r.ColorMaxG, r.ColorMaxB})
+            Dim e As NewObjGen = r.Extra
+            Assert.Equal(New Object() {If(x.Rad1On, 1.5, x.Rad1Def), If(x.Rad2On, 2.5, x.Rad2Def), If(x.AmpOn, 0.75, x.AmpDef), If(x.LoopOn, 3.5, x.LoopDef), _
+                If(x.Seg1On, 6, x.Seg1Def), If(x.Seg2On, 7, x.Seg2Def), If(x.Seg3On, 3, x.Seg3Def), If(x.Seg4On, 4, x.Seg4Def), _
+                If(x.WidthOn, 111.0, x.WidthDef), If(x.HeightOn, 222.0, x.HeightDef), If(x.DepthOn, 333.0, x.DepthDef), If(x.ColorSchemaOn, 3, 1)}, _
+                New Object() {e.Rad1Def, e.Rad2Def, e.AmpDef, e.LoopDef, e.Seg1Def, e.Seg2Def, e.Seg3Def, e.Seg4Def, e.WidthDef, e.HeightDef, e.DepthDef, r.ColorSchema})
+        Finally
+            ResetPrimitive(idx)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A primitive with the given segments and colour schema (unused values are ignored) has the
+    ''' colours, points and polygons they imply, no polygon with fewer than three corners, its
+    ''' polygons take the alpha, and an offset moves every point by exactly that offset.
+    ''' </summary>
+    <Theory>
+    <InlineData("Box", 0, 0, 0, 0, 1, 3, 8, 6)>
+    <InlineData("Checker Cube", 3, 0, 0, 0, 1, 2, 56, 54)>
+    <InlineData("Cog (Made Out of Boxes)", 7, 5, 0, 0, 1, 6, 56, 42)>
+    <InlineData("Cone", 9, 0, 0, 0, 1, 3, 11, 18)>
+    <InlineData("Cube", 0, 0, 0, 0, 1, 6, 8, 6)>
+    <InlineData("Cylinder", 7, 0, 0, 0, 3, 5, 16, 21)>
+    <InlineData("Elongated Rhombic DodecaHedron", 0, 0, 0, 0, 1, 4, 18, 20)>
+    <InlineData("Gem (Octahedron)", 0, 0, 0, 0, 1, 2, 6, 8)>
+    <InlineData("Grid", 4, 3, 0, 0, 1, 2, 20, 12)>
+    <InlineData("Hemisphere", 7, 9, 0, 0, 2, 2, 42, 50)>
+    <InlineData("Hexagonal Prism", 0, 0, 0, 0, 1, 3, 12, 12)>
+    <InlineData("Lumped Torus", 10, 6, 3, 0, 3, 4, 60, 60)>
+    <InlineData("Pyramid", 0, 0, 0, 0, 1, 5, 5, 5)>
+    <InlineData("Rhombic Dodeca Hedron", 0, 0, 0, 0, 1, 4, 14, 12)>
+    <InlineData("Sphere", 9, 7, 0, 0, 1, 5, 82, 80)>
+    <InlineData("Spiral Torus", 10, 6, 0, 3, 2, 6, 60, 60)>
+    <InlineData("Star", 0, 0, 0, 0, 1, 2, 14, 24)>
+    <InlineData("Tetrahedron", 3, 4, 0, 0, 1, 4, 4, 4)>
+    <InlineData("Torus 1", 4, 3, 2, 2, 3, 12, 108, 48)>
+    <InlineData("Torus 2", 10, 6, 0, 0, 2, 6, 60, 60)>
+    <InlineData("Truncated Octahedron", 0, 0, 0, 0, 1, 4, 24, 30)>
+    <InlineData("Twisted Torus", 4, 3, 3, 2, 1, 12, 144, 72)>
+    Public Sub GeneratesWhatItsSettingsImply(ByVal objectName As String, ByVal seg1 As Integer, ByVal seg2 As Integer, ByVal seg3 As Integer, ByVal seg4 As Integer, ByVal schema As Integer, ByVal colours As Integer, ByVal points As Integer, ByVal polygons As Integer)
+        Dim made As New List(Of VOBJ)
+        For Each off As Double In New Double() {0, 25}
+            Dim p As PrimitivesCreatorBase = New PrimitivesList(True).Find(Function(g) g.ObjectName = objectName)
+            Dim x As NewObjGen = p.Extra
+            If x.Seg1On Then x.Seg1Def = seg1
+            If x.Seg2On Then x.Seg2Def = seg2
+            If x.Seg3On Then x.Seg3Def = seg3
+            If x.Seg4On Then x.Seg4Def = seg4
+            p.Extra = x
+            p.ColorSchema = schema
+            p.Alpha = 200
+            p.Shadow = 30
+            p.Off = New Vertex(off, -2 * off, 3 * off)
+            made.Add(p.Generate())
         Next
-        For Each p0 In New PrimitivesList(True)
-            If p0.Extra.ColorSchemaOn Then
-                For sch = 0 To 5
-                    Dim p = CType(Activator.CreateInstance(p0.GetType), PrimitivesCreatorBase)
-                    p.ColorSchema = sch
-                    sb.AppendLine("schema " & sch & " " & Describe(p))
-                Next
-            End If
-            For Each segs In New Integer() {1, 2, 3, 5, 7}
-                Dim p = CType(Activator.CreateInstance(p0.GetType), PrimitivesCreatorBase)
-                Dim x = p.Extra
-                If Not (x.Seg1On Or x.Seg2On Or x.Seg3On Or x.Seg4On) Then Exit For
-                If x.Seg1On Then x.Seg1Def = segs
-                If x.Seg2On Then x.Seg2Def = segs + 1
-                If x.Seg3On Then x.Seg3Def = segs
-                If x.Seg4On Then x.Seg4Def = segs
-                p.Extra = x
-                sb.AppendLine("segs " & segs & " " & Describe(p))
+        Dim o As VOBJ = made(1)
+        Assert.Equal(colours & "-" & points & "-" & polygons & "-0/0/0", o.BriefSummary)
+        For i As Integer = 0 To o.Surfaces.Count - 1
+            Dim pl As Polygon = o.Surfaces(i)
+            Dim corners As New HashSet(Of String)
+            For Each v As VVertex In New VVertex() {pl.P1V, pl.P2V, pl.P3V, pl.P4V}
+                corners.Add(Math.Round(v.X, 3) & " " & Math.Round(v.Y, 3) & " " & Math.Round(v.Z, 3))
             Next
+            Assert.True(corners.Count >= 3, "polygon " & i & " has " & corners.Count & " corners")
+            ' The cog's tooth flanks are drawn 30 less opaque.
+            Assert.Contains(pl.Alpha, New Integer() {200, 170})
         Next
-        For Each p0 In New PrimitivesList(True)
-            Dim a = CType(Activator.CreateInstance(p0.GetType), PrimitivesCreatorBase)
-            Dim b = CType(Activator.CreateInstance(p0.GetType), PrimitivesCreatorBase)
-            b.OffX = 100 : b.OffY = 200 : b.OffZ = 300
-            Dim oa = a.Generate(), ob = b.Generate()
-            Dim bad As Integer = 0
-            For i = 0 To oa.Points.Count - 1
-                If Math.Abs(ob.Points(i).X - oa.Points(i).X - 100) > 0.01 Or Math.Abs(ob.Points(i).Y - oa.Points(i).Y - 200) > 0.01 Or Math.Abs(ob.Points(i).Z - oa.Points(i).Z - 300) > 0.01 Then bad += 1
-            Next
-            sb.AppendLine("offset " & p0.Name & " badpoints " & bad & " of " & oa.Points.Count & " / " & ob.Points.Count)
-            Dim c = CType(Activator.CreateInstance(p0.GetType), PrimitivesCreatorBase)
-            Dim x = c.Extra
-            x.WidthDef *= 2 : x.HeightDef *= 2 : x.DepthDef *= 2 : x.Rad1Def *= 2 : x.Rad2Def *= 2
-            c.Extra = x
-            Dim oc = c.Generate()
-            Dim ma As Double = 0, mc As Double = 0
-            For i = 0 To oa.Points.Count - 1
-                ma = Math.Max(ma, Math.Abs(oa.Points(i).X) + Math.Abs(oa.Points(i).Y) + Math.Abs(oa.Points(i).Z))
-            Next
-            For i = 0 To oc.Points.Count - 1
-                mc = Math.Max(mc, Math.Abs(oc.Points(i).X) + Math.Abs(oc.Points(i).Y) + Math.Abs(oc.Points(i).Z))
-            Next
-            sb.AppendLine("size x2 " & p0.Name & " extent " & ma & " -> " & mc & " " & oc.BriefSummary)
+        For i As Integer = 0 To o.Points.Count - 1
+            Assert.Equal(New Double() {25, -50, 75}, New Double() {Math.Round(o.Points(i).X - made(0).Points(i).X, 6), Math.Round(o.Points(i).Y - made(0).Points(i).Y, 6), Math.Round(o.Points(i).Z - made(0).Points(i).Z, 6)})
         Next
-        File.WriteAllText("/tmp/h8/diag.txt", sb.ToString)
     End Sub
 End Class

@@ -60,18 +60,19 @@ Public Class SaveJobTests
     ''' <summary>
     ''' Save As in each format of its dialog (the format code its FilterIndex gives): the file
     ''' starts as the format says, the object it came from keeps its polygons, and where an importer
-    ''' exists File > Load gives back the same points and polygons.
+    ''' exists File > Load gives back the same points and polygons, in one object per material
+    ''' group the format writes (the pyramid has two colours).
     ''' </summary>
     <Theory>
-    <InlineData("vobj", "vobj", "FX=Vector", True)>
-    <InlineData("obj", "obj", "mtllib pyr.mtl", True)>
-    <InlineData("rwx", "rwx", "ModelBegin", False)>
-    <InlineData("wrl", "wrl", "#VRML V1.0 ascii", True)>
-    <InlineData("wrl2", "wrl", "#VRML V2.0 utf8", True)>
-    <InlineData("off", "off", "OFF", True)>
-    <InlineData("ply", "ply", "format ascii 1.0", True)>
-    <InlineData("plyb", "ply", "format binary_little_endian 1.0", True)>
-    Public Sub SaveAsWritesEachFormat(ByVal code As String, ByVal ext As String, ByVal headLine As String, ByVal loads As Boolean)
+    <InlineData("vobj", "vobj", "FX=Vector", 1)>
+    <InlineData("obj", "obj", "mtllib pyr.mtl", 2)>
+    <InlineData("rwx", "rwx", "ModelBegin", 0)>
+    <InlineData("wrl", "wrl", "#VRML V1.0 ascii", 2)>
+    <InlineData("wrl2", "wrl", "#VRML V2.0 utf8", 2)>
+    <InlineData("off", "off", "OFF", 1)>
+    <InlineData("ply", "ply", "format ascii 1.0", 1)>
+    <InlineData("plyb", "ply", "format binary_little_endian 1.0", 1)>
+    Public Sub SaveAsWritesEachFormat(ByVal code As String, ByVal ext As String, ByVal headLine As String, ByVal objects As Integer)
         CleanForm()
         LoadAndSave.LoadFile(LibraryTests.Data("pyramid.vobj"))
         Dim src = SettingsGeneral.oV
@@ -85,9 +86,10 @@ Public Class SaveJobTests
         Dim head = IO.File.ReadLines(file, Text.Encoding.GetEncoding(28591)).Take(6).ToList()
         Assert.Contains(headLine, head)
         If code = "obj" Then Assert.True(IO.File.Exists(Path.ChangeExtension(file, "mtl")))
-        If loads Then
+        If objects > 0 Then
             CleanForm()
             LoadAndSave.LoadFile(file)
+            Assert.Equal(objects, SettingsGeneral.VOBJList.Count)
             Assert.Equal(points, PointSet(SettingsGeneral.VOBJList.Items))
             Assert.Equal(polys, PolySet(SettingsGeneral.VOBJList.Items))
         Else
@@ -218,7 +220,11 @@ Public Class SaveJobTests
         Dim f = CleanForm()
         LoadAndSave.LoadFile(LibraryTests.Data("pyramid.vobj"))
         Dim dir = FolderOf("cube.obj", "cube.mtl", "off_cube.off")
+        ' What mMesh2VOBJBatch_Click does once its folder dialog has given dir.
         SettingsGeneral.sBatchProcFolder = dir
+        Menu.ShowImpDefSettings()
+        f.btnMesh2VOBJBatch.Visible = True
+        f.bInputFolderIsOutputM2VBatch.Visible = True
         Assert.Equal(1, CInt(f.bInputFolderIsOutputM2VBatch.Tag))
 
         f.btnMesh2VOBJBatch.PerformClick()
@@ -242,14 +248,17 @@ Public Class SaveJobTests
         Dim f = CleanForm()
         Dim dir = FolderOf("pyramid.vobj", "vobj_tetra.vobj")
         Dim saved = SettingsGeneral.oCurrSet
+        ' What mVOBJBatch_Click does once its folder dialog has given dir.
+        SettingsGeneral.sBatchProcFolder = dir
+        Menu.ShowAutoAdjSettings()
+        f.btnStartProcessing.Visible = True
+        f.bInputFolderIsOutput.Visible = True
         f.bInputFolderIsOutput.PerformClick()
         Assert.Equal(0, CInt(f.bInputFolderIsOutput.Tag))
         f.bInputFolderIsOutput.PerformClick()
         Assert.Equal(1, CInt(f.bInputFolderIsOutput.Tag))
         Try
             SettingsGeneral.oCurrSet = New VOBJClasses.Structures.VOBJAdjustmentSettings With {.FlipX = True}
-            SettingsGeneral.sBatchProcFolder = dir
-
             f.btnStartProcessing.PerformClick()
         Finally
             SettingsGeneral.oCurrSet = saved
@@ -295,13 +304,13 @@ Public Class SaveJobTests
     ''' Save As (VOBJ.Output) and the batch (its own Skip check, then the same writer).
     ''' </summary>
     <Theory>
-    <InlineData("mOverwOver", False)>
-    <InlineData("mOverwSkip", False)>
-    <InlineData("mOverwRenNew", False)>
-    <InlineData("mOverwRenExist", False)>
-    <InlineData("mOverwSkip", True)>
-    <InlineData("mOverwRenNew", True)>
-    Public Sub WritersFollowTheOverwritePolicy(ByVal item As String, ByVal viaBatch As Boolean)
+    <InlineData(OverwriteOptions.Overwrite, False)>
+    <InlineData(OverwriteOptions.Skip, False)>
+    <InlineData(OverwriteOptions.AutoRenameNew, False)>
+    <InlineData(OverwriteOptions.AutoRenameExisting, False)>
+    <InlineData(OverwriteOptions.Skip, True)>
+    <InlineData(OverwriteOptions.AutoRenameNew, True)>
+    Public Sub WritersFollowTheOverwritePolicy(ByVal policy As OverwriteOptions, ByVal viaBatch As Boolean)
         Dim f = CleanForm()
         Dim inDir = FolderOf("pyramid.vobj")
         Dim outDir = TempDir()
@@ -309,7 +318,9 @@ Public Class SaveJobTests
         Dim renamed = Path.Combine(outDir, "pyramid_1.off")
         IO.File.WriteAllText(target, "OLD")
         Try
-            CType(f.GetType().GetProperty(item).GetValue(f), ToolStripMenuItem).PerformClick()
+            Dim items = {f.mOverwOver, f.mOverwSkip, f.mOverwAsk, f.mOverwRenNew, f.mOverwRenExist}
+            items(policy).PerformClick()
+            Assert.Equal(policy, SettingsGeneral.m_OverW)
             If viaBatch Then
                 LoadAndSave.BatchVOBJ2Format(inDir, outDir, "off")
             Else
@@ -321,17 +332,17 @@ Public Class SaveJobTests
         End Try
 
         Dim targetOld = IO.File.ReadAllText(target) = "OLD"
-        Select Case item
-            Case "mOverwOver"
+        Select Case policy
+            Case OverwriteOptions.Overwrite
                 Assert.False(targetOld)
                 Assert.False(IO.File.Exists(renamed))
-            Case "mOverwSkip"
+            Case OverwriteOptions.Skip
                 Assert.True(targetOld)
                 Assert.False(IO.File.Exists(renamed))
-            Case "mOverwRenNew"
+            Case OverwriteOptions.AutoRenameNew
                 Assert.True(targetOld)
                 Assert.StartsWith("OFF", IO.File.ReadAllText(renamed))
-            Case "mOverwRenExist"
+            Case OverwriteOptions.AutoRenameExisting
                 Assert.False(targetOld)
                 Assert.Equal("OLD", IO.File.ReadAllText(renamed))
         End Select

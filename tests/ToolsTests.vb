@@ -293,6 +293,30 @@ Public Class ToolsTests
         ' The data point counts of the selected files: 4 for the square, 3 for the triangle.
         Assert.Equal({"3", "4"}, dataCounts.OrderBy(Function(s) s).ToArray())
         Assert.Equal({"Square", "Tri"}, SettingsGeneral.VOBJList.Items.Select(Function(o) o.Name).OrderBy(Function(s) s).ToArray())
+        ' Opened again, the gallery starts with an empty queue.
+        WithDialog(Of Gallery)(Sub() f.GalleryToolStripMenuItem.PerformClick(), Sub(g) Assert.Equal("0", g.txtLoadQueue.Text))
+        Assert.Equal(2, SettingsGeneral.VOBJList.Count)
+    End Sub
+
+    <Fact>
+    Public Sub GalleryOpensWithAnEmptySavedPath()
+        SettingsGeneral.SaveVariousSet("GalleryPath", "")
+        Dim g As New Gallery
+        Try
+            WithDialog(Of Gallery)(Sub() g.ShowDialog(), Sub(d) Assert.Equal(0, d.TreeView1.Nodes(0).Nodes.Count))
+        Finally
+            g.Dispose()
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("C:\Gallery\Robots\", "Robots")>
+    <InlineData("/home/me/Gallery/Robots", "Robots")>
+    <InlineData("Robots", "Robots")>
+    Public Sub GalleryFolderNodesShowTheFolderName(ByVal folder As String, ByVal shown As String)
+        Using g As New Gallery
+            Assert.Equal(shown, g.DirectoryName(folder))
+        End Using
     End Sub
 #End Region
 
@@ -322,7 +346,8 @@ Public Class ToolsTests
                     Sub() f.UpdatesExtrasToolStripMenuItem.PerformClick(),
                     Sub(d)
                         Assert.Equal(autoWas, d.OnOffInputControl1.Checked)
-                        d.OnOffInputControl1.Checked = Not autoWas
+                        ' A click on the other half of the ON / OFF switch.
+                        d.OnOffInputControl1.Controls.Find(If(autoWas, "RadioButton2", "RadioButton1"), True).OfType(Of RadioButton)().Single().PerformClick()
                         d.btnRegVwr.PerformClick()
                     End Sub)
                 Assert.Equal(Not autoWas, Extras.bAutoCheckForUpdates)

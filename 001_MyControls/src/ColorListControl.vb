@@ -59,19 +59,15 @@ Public Class ColorListControl
         End Get
     End Property
     ''' <summary>
-    ''' Load replaces the three lists and fixes the width at 200, so rows added before Load are no
-    ''' longer tracked.
+    ''' Load fixes the width at 200. The three lists keep the rows added before Load (the colour
+    ''' list is filled before it is first shown), so ClearList can remove them again.
     ''' </summary>
     Private Sub loading(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'if the form is loadinh
-        'Clear the list
         'Hide the Button
         'not allowing control and panel to scroll
         'sets width and height
 
-        m_ListColors = New List(Of Color)()
-        m_ListID = New List(Of Integer)()
-        m_List = New List(Of ColorLli)()
         Me.Button1.Visible = False
         Me.AutoScroll = False
         Me.Width = 200

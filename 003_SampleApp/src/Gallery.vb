@@ -41,6 +41,9 @@ Public Class Gallery
     Private Sub Gallery_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         sGalleryPath = SettingsGeneral.ReadVariousSet("GalleryPath", sGalleryPath)
+        ' The main window empties the queue before each opening, so the count follows the queue.
+        m_QueuedCount = QueueList.Count
+        txtLoadQueue.Text = m_QueuedCount
 
         Try
             QueueCntMnu = New ContextMenuStrip
@@ -78,18 +81,19 @@ Public Class Gallery
         Dim strGalleryFolder As String = ""
 
 
-        ' TreeViewInit clears the tree, suspends its layout and points CurrNode at the new root.
-        ' The ResumeLayout below closes that suspend.
+        ' TreeViewInit clears the tree, stops its redrawing and points CurrNode at the new root.
+        ' The EndUpdate below redraws it once the folders are scanned.
         TreeViewInit(TreeView1)
 
         'Create top level node - gallery Root
         '*************************************
         CurrNode = TreeView1.Nodes(0)
 
-        ProcessFolders(sGalleryPath)
+        ' An empty or missing folder leaves the tree with its root only; "change" picks another.
+        If Directory.Exists(sGalleryPath) Then ProcessFolders(sGalleryPath)
 
         '*************************************
-        TreeView1.ResumeLayout()
+        TreeView1.EndUpdate()
         TreeView1.Nodes(0).Expand()
     End Sub
 
@@ -235,7 +239,7 @@ Public Class Gallery
             CurrNode.StateImageIndex = 0
             ProcessFolders(strFolderName)
             CurrNode = CurrNode.Parent
-            ' Lets the window repaint while a large folder tree is scanned.
+            ' Keeps the window responding while a large folder tree is scanned.
             Application.DoEvents()
         Next
 
@@ -323,7 +327,7 @@ Public Class Gallery
 
 
         tree.ResetText()
-        tree.SuspendLayout()
+        tree.BeginUpdate()
         Try
             SmartClearNodes(tree)
         Catch Exception As Exception

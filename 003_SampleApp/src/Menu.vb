@@ -220,8 +220,15 @@ Public Module Menu
             Sample.btnGeneratePrimitive.Visible = True
         End If
 
+        ' Under Mono the list, when first shown, moves its current row to the first one and
+        ' leaves its scroll bar unplaced, so the selected primitive's row is selected again (as
+        ' code, not as a click) and the list laid out.
+        ObjSelectionOff = True
         Sample.pObjGenSettings.Visible = True
         Sample.pObjGenSettings.BringToFront()
+        Sample.lstPrimitives.PerformLayout()
+        Sample.lstPrimitives.CurrentCell = Sample.lstPrimitives.Rows(m_SelObject).Cells(1)
+        ObjSelectionOff = False
     End Sub
     Public Sub btnObjGenSettClose_Click(sender As System.Object, e As System.EventArgs)
         Sample.pObjGenSettings.Visible = False

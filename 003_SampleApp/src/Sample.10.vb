@@ -22,7 +22,10 @@ Partial Public Class Sample
         AddHandler Me.FormClosing, AddressOf sample_Closing
         AddHandler MenuStrip1.MouseHover, AddressOf MenuStrip_MouseHover
 
-        'Messages (Warn and Debug are joined by SetWarningMode and SetDebugMode)
+        'Messages. SetWarningMode and SetDebugMode join Warn and Debug when their item changes; the
+        ' designer starts both items checked, so an item still checked here is joined here.
+        If mShowWarnings.Checked Then AddHandler sysMessages.WarnMessageAdded, AddressOf work_WarnMessages
+        If mDebugMode.Checked Then AddHandler sysMessages.DebugMessageAdded, AddressOf work_DebugMessages
         AddHandler sysMessages.InfoMessageAdded, AddressOf work_InfoMessages
         AddHandler sysMessages.ErrorMessageAdded, AddressOf work_ErrorMessages
         AddHandler btnClearAll.Click, AddressOf ClearAll_Click

@@ -100,8 +100,9 @@ Partial Public Class Sample
         Dim olist As List(Of String) = PrimitivesList.List
         Dim iRow As Integer
         For iRow = 0 To olist.Count - 1
-            ' Create the grid row for this primitive.
-            Dim oRow As New DataGridViewRow
+            ' Create the grid row for this primitive from the list's row template, whose height
+            ' fits the names' font (Mono draws no text in a row too low for it).
+            Dim oRow As DataGridViewRow = CType(lstPrimitives.RowTemplate.Clone, DataGridViewRow)
             ' Initialize the cell definitions for the grid row.
             oRow.CreateCells(lstPrimitives)
             ' Cell 0 holds the loop index, so grid row, PrimitivesList item and imgListObjGen

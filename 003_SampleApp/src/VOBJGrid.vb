@@ -34,8 +34,9 @@ Public Module VOBJGrid
         Sample.Controls.Add(VOBJListGrid)
         Dim newCellStyle As DataGridViewCellStyle
         newCellStyle = New DataGridViewCellStyle
-        ' IDs in a new grid start again at 1.
+        ' IDs in a new grid start again at 1, and none of its rows is checked.
         m_Count = 0
+        m_NumVOBJChecked = 0
         With newCellStyle
             .BackColor = Color.FromArgb(224, 224, 224)
         End With

@@ -31,6 +31,7 @@ Namespace Lists
         <EditorBrowsable(EditorBrowsableState.Never)> Private m_MinV As Vertex
         <EditorBrowsable(EditorBrowsableState.Never)> Private m_MaxV As Vertex
         <EditorBrowsable(EditorBrowsableState.Never)> Private m_CenterOffV As Vertex
+        <EditorBrowsable(EditorBrowsableState.Never)> Private m_BoxEmpty As Boolean = True
         <EditorBrowsable(EditorBrowsableState.Never)> Private m_MaxSize As Double = 0
         <EditorBrowsable(EditorBrowsableState.Never)> Private m_MinSize As Double = 0
         <EditorBrowsable(EditorBrowsableState.Never)> Private m_isVectorBall As Boolean = False
@@ -522,6 +523,7 @@ Namespace Lists
             m_MinV = New Vertex(0, 0, 0)
             m_MaxV = New Vertex(0, 0, 0)
             m_CenterOffV = New Vertex(0, 0, 0)
+            m_BoxEmpty = True
             m_MaxSize = 0
             m_MinSize = 0
         End Sub
@@ -646,12 +648,16 @@ Namespace Lists
 #End Region
 #Region "EMULATE PARSED COLLECTION"
         ''' <summary>
-        ''' Widens the box from its current bounds instead of starting at the point itself. Since
-        ''' ClearMinMax starts every bound at 0, the box always contains the origin: points with X
-        ''' from 5 to 10 give MinX 0 and MaxX 10.
+        ''' Widens the box from its current bounds; the first point after ClearMinMax is the whole
+        ''' box, so points with X from 5 to 10 give MinX 5 and MaxX 10.
         ''' </summary>
         <EditorBrowsable(EditorBrowsableState.Never)> _
         Private Sub CheckMinMax(ByVal x As Double, ByVal y As Double, ByVal z As Double)
+            If m_BoxEmpty Then
+                m_MinV = New Vertex(x, y, z)
+                m_MaxV = New Vertex(x, y, z)
+                m_BoxEmpty = False
+            End If
             If x > m_MaxV.X Then m_MaxV.X = x
             If x < m_MinV.X Then m_MinV.X = x
             If y > m_MaxV.Y Then m_MaxV.Y = y

@@ -1115,8 +1115,8 @@ Namespace Lists
                             iV = New VOBJClasses.Base.Vertex(innerCol(i).MinV.X, innerCol(i).MinV.Y, innerCol(i).MinV.Z)
                             firstfound = False
                         Else
-                            tV.GetMax(innerCol(i).MaxV)
-                            iV.GetMax(innerCol(i).MinV)
+                            tV.SetMax(innerCol(i).MaxV)
+                            iV.SetMin(innerCol(i).MinV)
                         End If
                     Else
                         'do not calculate for invisible objs 

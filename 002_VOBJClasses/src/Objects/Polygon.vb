@@ -1625,7 +1625,7 @@ Namespace Objects
 
                 End If
 
-                ' Only the fields are reordered here; m_polypoints keeps its previous order.
+                ' Only the fields are reordered here; UpdatePoly copies them into m_polypoints.
                 If strSwapped = True Then '---test for a swap>
 
                     m_P1 = sP1
@@ -1725,6 +1725,13 @@ Namespace Objects
                 Main.sysMessages.AddError("Error Poly: Swap")
 
             End Try
+
+            ' The corner list follows the corners, so Items, PointSwap, CalcMinMax and RebuildEdges
+            ' see them as they are now.
+            m_polypoints.Item(0) = m_P1
+            m_polypoints.Item(1) = m_P2
+            m_polypoints.Item(2) = m_P3
+            m_polypoints.Item(3) = m_P4
 
             Try
                 CalcMinMax()

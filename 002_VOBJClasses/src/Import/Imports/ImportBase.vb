@@ -241,7 +241,9 @@ Partial Public Class ImportBase
             If m_Defaults.Center Then
                 Try
                     sysMessages.AddInfo("Center Object [b]" & (i + 1) & "[/b]: [i]" & m_VOBJList(i).Name & "[/i]")
-                    m_VOBJList(i).Translate(UCOX, UCOY, UCOZ)
+                    ' The offset was measured before auto-scaling, so it is scaled with the points.
+                    Dim f As Double = If(m_Defaults.Autoscale, USF, 1)
+                    m_VOBJList(i).Translate(UCOX * f, UCOY * f, UCOZ * f)
                     Application.DoEvents()
                 Catch ex As Exception
                     sysMessages.AddError("Error during Centering of imported Object")
