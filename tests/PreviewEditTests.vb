@@ -111,8 +111,8 @@ Public Class PreviewEditTests
     Public Sub DeletePolygonsRemovesThePickedFaces()
         Load("edit_flat.vobj")
         Edit(f.rdDeletePolyons)
-        Pick(Face(2))
         Pick(Face(0))
+        Pick(Face(2))
         Assert.Equal(2, RenderingGlobals.iNumSelPoly)
         EditFunctions.DeletePolygons()
         Assert.Equal(1, Obj(0).PolyCount)
@@ -193,6 +193,7 @@ Public Class PreviewEditTests
         Load("edit_flat.vobj")
         Edit(f.rdColorize)
         f.ColorGrid1.CurrentColorIndex = 1
+        Assert.Equal(Color.Lime.ToArgb(), f.lCurrentColor.BackColor.ToArgb())
         ' The right button takes the colour of the red triangle, the left paints the green quad.
         Pick(Face(0), MouseButtons.Right)
         Assert.Equal(1, f.ColorGrid1.CurrentColorId)
