@@ -22,13 +22,15 @@ Public Class ToolsTests
     ''' Calls open, which shows a modal dialog of type T, runs act on that dialog once it is shown,
     ''' then closes it if act left it open.
     ''' </summary>
-    Friend Shared Sub WithDialog(Of T As Form)(ByVal open As Action, ByVal act As Action(Of T))
+    Friend Shared Sub WithDialog(Of T As Form)(ByVal open As Action, ByVal act As Action(Of T), Optional ByVal ready As Func(Of T, Boolean) = Nothing)
         Dim failure As Exception = Nothing
         Dim seen As Boolean = False
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 Dim d As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
                                 If d Is Nothing Then Return
+                                ' A form that pumps messages while it loads is visible before it is ready.
+                                If ready IsNot Nothing AndAlso Not ready(d) Then Return
                                 tm.Stop()
                                 seen = True
                                 Try
@@ -287,7 +289,8 @@ Public Class ToolsTests
                 Next
                 Assert.Equal("2", g.txtLoadQueue.Text)
                 g.btnClose.PerformClick()
-            End Sub)
+            End Sub,
+            Function(g) g.TreeView1.Nodes.Count > 0 AndAlso g.TreeView1.Nodes(0).Nodes.Count = 2)
         files.Sort()
         Assert.Equal({"square.vobj", "tri.vobj"}, files)
         ' The data point counts of the selected files: 4 for the square, 3 for the triangle.
