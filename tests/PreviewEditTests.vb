@@ -47,6 +47,8 @@ Public Class PreviewEditTests
         Application.DoEvents()
         Assert.False(f.mDirectXRender.Checked)
         If tool IsNot Nothing Then tool.Checked = True
+        ' The edit view projects the mesh in its render pass, which runs when the form is idle.
+        ToolsTests.RunUntil(Function() RenderingGlobals.m_meshloaded AndAlso Not RenderingGlobals.bChanged, 10000)
     End Sub
 
     Private Shared Sub Raise(ByVal c As Control, ByVal onEvent As String, ByVal e As EventArgs)

@@ -8,7 +8,7 @@ runner="$pkgs/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 out=$(mktemp)
 # A home of its own keeps the program's settings (Mono's registry) out of the user's.
 home=$(mktemp -d)
-HOME="$home" MONO_IOMAP=all xvfb-run -a mono "$runner" tests/bin/Debug/net48/VOBJTests.dll -noshadow 2>&1 | tee "$out"
+HOME="$home" MONO_IOMAP=all timeout 1800 xvfb-run -a mono "$runner" tests/bin/Debug/net48/VOBJTests.dll -noshadow 2>&1 | tee "$out"
 line=$(grep -E 'Total: [0-9]+' "$out" | tail -1)
 rm -rf "$out" "$home"
 total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
