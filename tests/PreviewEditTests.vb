@@ -303,6 +303,23 @@ Public Class PreviewEditTests
     End Sub
 
     <Fact>
+    Public Sub AClickIsHandledOnceAfterTheEditViewIsEnteredAgain()
+        Load("edit_flat.vobj")
+        Edit(f.rdDeletePolyons)
+        ' A slow handler on the panel lets a repeated click handler pass the 2 ms debounce.
+        Dim slow As MouseEventHandler = Sub(s, e) Threading.Thread.Sleep(10)
+        AddHandler f.ppreview.MouseClick, slow
+        Try
+            RenderControls.SwitchRenderer()
+            Edit(f.rdDeletePolyons)
+            Pick(Face(0))
+            Assert.Equal(1, RenderingGlobals.iNumSelPoly)
+        Finally
+            RemoveHandler f.ppreview.MouseClick, slow
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheEditViewStartsWithTheChosenTool()
         Load("edit_flat.vobj")
         Edit(f.rdMergeTriangles)

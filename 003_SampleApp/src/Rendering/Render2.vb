@@ -339,11 +339,14 @@ Public Class Render2
         m_pict3d = pict3d
         m_ppanel = ppanel
 
+        ' The panel and the colour grid outlive the renderer: a handler left by an earlier renderer
+        ' is taken off first, so each paint, click and Apply is handled once.
+        RemoveHandler ppanel.Paint, AddressOf RenderMesh.CanvasPaint
+        RemoveHandler ppanel.MouseMove, AddressOf MouseControl.PanelMouseMove
+        RemoveHandler ppanel.MouseClick, AddressOf MouseControl.PanelMouseClick
         AddHandler ppanel.Paint, AddressOf RenderMesh.CanvasPaint
         AddHandler ppanel.MouseMove, AddressOf MouseControl.PanelMouseMove
         AddHandler ppanel.MouseClick, AddressOf MouseControl.PanelMouseClick
-        ' The colour grid outlives the renderer: a handler left by an earlier renderer is taken
-        ' off first, so each Apply recolours the object once.
         RemoveHandler Sample.ColorGrid1.ApplyColorGradient, AddressOf EditFunctions.ApplyColorGradient
         RemoveHandler Sample.ColorGrid1.ApplyColorBlend, AddressOf EditFunctions.ApplyColorBlend
         AddHandler Sample.ColorGrid1.ApplyColorGradient, AddressOf EditFunctions.ApplyColorGradient
