@@ -31,10 +31,11 @@ Public Class ImportTextBTests
     <InlineData("x3d_cube.xml", "Extensible 3D (X3D) XML", 1, 8, 6)>
     <InlineData("poly_tetra.poly", "Polygon Def", 1, 4, 4)>
     <InlineData("pov_tetra.pov", "Persistance of Vision", 1, 4, 4)>
+    <InlineData("pov_polygon.pov", "Persistance of Vision", 1, 4, 1)>
     <InlineData("rib_tetra.rib", "RenderMan", 1, 4, 4)>
     <InlineData("xyz_grid.xyz", "Graph Coordinates", 1, 4, 1)>
     Public Sub TextFileLoadsWithItsCounts(ByVal file As String, ByVal format As String, ByVal objects As Integer, ByVal points As Integer, ByVal polys As Integer)
-        ' POLY, POV and RIB hold a tetrahedron; XYZ a 2 x 2 grid, one quad.
+        ' POLY, POV and RIB hold a tetrahedron; pov_polygon and XYZ one quad.
         Dim importer As String = ""
         Dim l = Load(LibraryTests.Data(file), importer)
         Assert.Equal(format, importer)

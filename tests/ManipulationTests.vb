@@ -45,8 +45,7 @@ Public Class ManipulationTests
 
     ''' <summary>
     ''' adj_tetra.vobj: points (0,0,0) (2,0,0) (0,4,0) (0,0,6). Menu items and the menu's boxes
-    ''' (Enter in a box is Mono's click on it), the panel's Ripple; unused_tetra.vobj has an unused
-    ''' colour and two unused points, at (5,5,5) and (7,7,7).
+    ''' (Enter in a box is Mono's click on it), the panel's Ripple.
     ''' </summary>
     <Theory>
     <InlineData("center x", "adj_tetra.vobj", "-1 0 0 1 4 6 4")>
@@ -62,7 +61,6 @@ Public Class ManipulationTests
     <InlineData("clone", "adj_tetra.vobj", "0 0 0 12 8 6 8")>
     <InlineData("auto scale", "adj_tetra.vobj", "0 0 0 250 500 750 4")>
     <InlineData("round", "adj_tetra.vobj", "0.3 0 0 2.3 4 6 4")>
-    <InlineData("remove unused", "unused_tetra.vobj", "0 0 0 1 1 1 4")>
     <InlineData("ripple", "adj_tetra.vobj", "0 -1 0 2 4 6 4")>
     Public Sub EachOperationMovesThePointsOfTheSelectedObject(ByVal op As String, ByVal file As String, ByVal expected As String)
         Load(file)
@@ -98,8 +96,6 @@ Public Class ManipulationTests
                 f.mShiftX.PerformClick()
                 f.mRounding1.PerformClick()
                 f.mRound.PerformClick()
-            Case "remove unused"
-                f.mRemoveUnused.PerformClick()
             Case "ripple"
                 ' Around Y, wave length 8: (2,0,0) is a quarter wave out (+1), (0,0,6) three
                 ' quarters (-1), the points on the axis stay.
@@ -140,6 +136,37 @@ Public Class ManipulationTests
         f.cscale.X = 1 : f.cscale.Y = 1 : f.cscale.Z = 1
         f.btnClone.PerformClick()
         Assert.Equal("1 -2 0 3 2 16 8", Extent(SettingsGeneral.oV))
+    End Sub
+
+    ''' <summary>
+    ''' unused_tetra.vobj has an unused colour and two unused points, (5,5,5) among the used ones
+    ''' and (7,7,7) last: both points go and each polygon keeps its corners.
+    ''' </summary>
+    <Fact>
+    Public Sub RemoveUnusedKeepsEachPolygonOnItsCorners()
+        Load("unused_tetra.vobj")
+        Dim before = Corners(SettingsGeneral.oV.Output())
+        f.mRemoveUnused.PerformClick()
+        Assert.Equal("0 0 0 1 1 1 4", Extent(SettingsGeneral.oV))
+        Assert.Equal(before, Corners(SettingsGeneral.oV.Output()))
+    End Sub
+
+    ''' <summary>The corners of each Poly line of VOBJ text, as their Data lines.</summary>
+    Private Shared Function Corners(ByVal text As String) As String
+        Dim lines = Split(text, vbCrLf)
+        Dim data = lines.Where(Function(l) l.StartsWith("Data ")).ToList()
+        Return String.Join(" | ", lines.Where(Function(l) l.StartsWith("Poly ")).Select(Function(l) String.Join(" ", Split(l.Substring(5), ",").Take(4).Select(Function(id) data(CInt(id))))))
+    End Function
+
+    ''' <summary>A point rounded to 2 digits is saved with those digits only: 2.234 gives 2.23.</summary>
+    <Fact>
+    Public Sub RoundedPointIsWrittenWithItsDigits()
+        Load("adj_tetra.vobj")
+        Boxes(f.mShiftX, f.mShiftY, f.mShiftZ, "0.234", "0", "0")
+        f.mShiftX.PerformClick()
+        f.mRounding2.PerformClick()
+        f.mRound.PerformClick()
+        Assert.Contains("Data 2.23,0,0" & vbCrLf, SettingsGeneral.oV.Output())
     End Sub
 
     <Fact>

@@ -304,28 +304,29 @@ Public Class SaveJobTests
     ''' Save As (VOBJ.Output) and the batch (its own Skip check, then the same writer).
     ''' </summary>
     <Theory>
-    <InlineData(OverwriteOptions.Overwrite, False)>
-    <InlineData(OverwriteOptions.Skip, False)>
-    <InlineData(OverwriteOptions.AutoRenameNew, False)>
-    <InlineData(OverwriteOptions.AutoRenameExisting, False)>
-    <InlineData(OverwriteOptions.Skip, True)>
-    <InlineData(OverwriteOptions.AutoRenameNew, True)>
-    Public Sub WritersFollowTheOverwritePolicy(ByVal policy As OverwriteOptions, ByVal viaBatch As Boolean)
+    <InlineData(OverwriteOptions.Overwrite, False, "off")>
+    <InlineData(OverwriteOptions.Skip, False, "off")>
+    <InlineData(OverwriteOptions.Skip, False, "vobj")>
+    <InlineData(OverwriteOptions.AutoRenameNew, False, "off")>
+    <InlineData(OverwriteOptions.AutoRenameExisting, False, "off")>
+    <InlineData(OverwriteOptions.Skip, True, "off")>
+    <InlineData(OverwriteOptions.AutoRenameNew, True, "off")>
+    Public Sub WritersFollowTheOverwritePolicy(ByVal policy As OverwriteOptions, ByVal viaBatch As Boolean, ByVal ext As String)
         Dim f = CleanForm()
         Dim inDir = FolderOf("pyramid.vobj")
         Dim outDir = TempDir()
-        Dim target = Path.Combine(outDir, "pyramid.off")
-        Dim renamed = Path.Combine(outDir, "pyramid_1.off")
+        Dim target = Path.Combine(outDir, "pyramid." & ext)
+        Dim renamed = Path.Combine(outDir, "pyramid_1." & ext)
         IO.File.WriteAllText(target, "OLD")
         Try
             Dim items = {f.mOverwOver, f.mOverwSkip, f.mOverwAsk, f.mOverwRenNew, f.mOverwRenExist}
             items(policy).PerformClick()
             Assert.Equal(policy, SettingsGeneral.m_OverW)
             If viaBatch Then
-                LoadAndSave.BatchVOBJ2Format(inDir, outDir, "off")
+                LoadAndSave.BatchVOBJ2Format(inDir, outDir, ext)
             Else
                 LoadAndSave.LoadFile(Path.Combine(inDir, "pyramid.vobj"))
-                SettingsGeneral.oV.Output(target, "off", SettingsGeneral.m_OverW)
+                SettingsGeneral.oV.Output(target, ext, SettingsGeneral.m_OverW)
             End If
         Finally
             f.mOverwOver.PerformClick()

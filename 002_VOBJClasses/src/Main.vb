@@ -76,11 +76,9 @@ Public Module Main
     ''' Rounds to numdigits decimals and drops trailing zeros. For example, 2.5 with 2 digits
     ''' formats as "2.50" and returns "2.5". Math.Round accepts only 0 to 15 digits.
     ''' </summary>
-    Public Function USStringRound(Value As Single, numdigits As Integer) As String
+    Public Function USStringRound(Value As Double, numdigits As Integer) As String
         Dim st As String = Value.ToString("F", SetCultureInfo(numdigits))
-        ' Widening the parsed Single to Double brings back digits, as in 1.2300000190734863, and
-        ' rounding again trims them.
-        Dim res As Double = Math.Round(Single.Parse(st, USNum), numdigits)
+        Dim res As Double = Math.Round(Double.Parse(st, USNum), numdigits)
         Return res.ToString(USNum)
     End Function
 #End Region

@@ -1530,7 +1530,7 @@ Namespace Objects
                If Not m_NoInfoMessages Then
                   sysMessages.AddInfo(String.Format("Unused {0} Removed.", iP.VOBJDataDef(True)))
                End If
-               m_Points.Remove(iP)
+               m_Points.RemoveAt(i)
                j = j + 1
             End If
          Next
@@ -1727,7 +1727,7 @@ Namespace Objects
             ' returns "".
             Select Case LCase(filetype)
                Case "vobj" ' Export in VOBJ Format (Ascii only 
-                  oOut = Output(filename)
+                  oOut = Output(filename, overw)
                Case "obj" ' Export in Wavefront OBJ Format (Ascii only)
 
                   wfo = New Wavefront(m_Polygons, m_Points)

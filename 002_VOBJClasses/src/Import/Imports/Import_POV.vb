@@ -144,8 +144,8 @@ Namespace Import.Imports
 
         ' Now each closer is a "}" line, an opener ends "name{" (its first vector may follow),
         ' and each vector sits after the last "[" of its line. mesh2 vertex_vectors and
-        ' face_indices (counted from that mesh2's first point) and mesh triangle blocks all go
-        ' into one object. The Sectioner is not used: its parsers' CheckTypes.None throws in
+        ' face_indices (counted from that mesh2's first point), mesh triangle blocks and polygon
+        ' blocks all go into one object. The Sectioner is not used: its parsers' CheckTypes.None throws in
         ' Matches.TypeTest, and POVCleanUp leaves no line ending in "[" for its "]" ends.
         vcol.Alpha = Def.Alpha
         Dim obj As New VOBJ
@@ -154,21 +154,24 @@ Namespace Import.Imports
         obj.Name = IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & "1"
         obj.Colors.AddByRef(vcol)
         Dim block As String = ""
-        Dim np, base As Integer
+        Dim np, base, cnt As Integer
         For Each line As String In Split(tstr, vbCrLf)
           If InStr(line, "{") > 0 Then
             block = LCase(Regex.Match(line, "(\w+){[^{]*$").Groups(1).Value)
-            If block = "vertex_vectors" Or block = "triangle" Then base = np
+            If block = "vertex_vectors" Or block = "triangle" Or block = "polygon" Then base = np
+            cnt = 3
           End If
           If line = "}" Then block = ""
           If InStr(line, "[") > 0 Then
             Dim v() As String = Split(Mid(line, InStrRev(line, "[") + 1), ",")
             Dim idx As String = ""
             Select Case block
-              Case "vertex_vectors", "triangle"
+              Case "vertex_vectors", "triangle", "polygon"
+                ' A polygon's corner count stands before its first corner, as in "4,[0,0,0".
+                If block = "polygon" And np = base Then cnt = CInt(Val(line))
                 obj.Points.AddByRef(New VVertex(np, Val(v(0)), Val(v(1)), Val(v(2))))
                 np += 1
-                If block = "triangle" And np - base = 3 Then idx = base & "," & (base + 1) & "," & (base + 2)
+                If block <> "vertex_vectors" And np - base = cnt Then idx = String.Join(",", Enumerable.Range(base, cnt))
               Case "face_indices"
                 idx = (base + CInt(Val(v(0)))) & "," & (base + CInt(Val(v(1)))) & "," & (base + CInt(Val(v(2))))
             End Select
