@@ -203,6 +203,34 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub SaveWritesAnEditedPointAndAnAddedAnimRowIntoTheObject()
+        Dim ed = OpenRawEditor("anim_pyramid.vobj")
+        Try
+            Assert.False(ed.btnSave.Enabled)
+            ' Point 1 (-1, 0, -1): its X typed as 5 in the cell, which enables Save.
+            Dim v = ed.GridData.Controls.OfType(Of DataGridView)().Single()
+            v.CurrentCell = v(2, 1)
+            v.BeginEdit(True)
+            v.EditingControl.Text = "5"
+            v.EndEdit()
+            Assert.True(ed.btnSave.Enabled)
+            ' What Add AnimY Points adds for point 4 (before its message box).
+            ed.btnAnimY.PerformClick()
+            ed.BuildAnimRow(ed.MyGrid, 2, 4, 100, 3, 0, 0)
+            ed.btnSave.PerformClick()
+            Assert.False(ed.btnSave.Enabled)
+            Assert.Equal(5.0, SettingsGeneral.VOBJList(0).Points(1, False).X)
+            Assert.Contains("Data 5,0,-1" & vbCrLf, SettingsGeneral.VOBJList(0).Output())
+            Assert.Contains("AnimY 4,100,3,0,0" & vbCrLf, SettingsGeneral.VOBJList(0).Output())
+            ' The main window's info panel shows the object again.
+            Assert.Equal("2", ProgramTests.MainForm().lblAnimY.Text)
+        Finally
+            ed.Close()
+            SettingsGeneral.VOBJList(0).Modified = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PolygonAndAnimationPointCellsAcceptEveryPointOfTheObject()
         ' 5 points, 4 polygons: the last point ID is 4.
         Dim ed = OpenRawEditor("anim_pyramid.vobj")

@@ -446,6 +446,7 @@ Partial Public Class VOBJRawEdit
         AddHandler Grid.CellLostFocus, AddressOf CellLostFocus
         AddHandler Grid.GettingCell, AddressOf CellGetting
         AddHandler Grid.SettingCell, AddressOf UpdateCounts
+        AddHandler Grid.SettingCell, Sub() ObjectChanged(True)
 
     End Sub
 

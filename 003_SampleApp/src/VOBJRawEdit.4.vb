@@ -32,7 +32,7 @@ Partial Class VOBJRawEdit
 #End Region
 
 #Region "Edit Objects Variables"
-  Dim btnSave As New MyControls.GButton
+  Friend WithEvents btnSave As New MyControls.GButton
   Dim objChanged As Boolean
   Dim bGridBuild As Boolean
 #End Region

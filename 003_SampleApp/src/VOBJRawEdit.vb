@@ -113,4 +113,32 @@ Partial Public Class VOBJRawEdit
         VOBJBackup = New VOBJClasses.Objects.VOBJ(SettingsGeneral.VOBJList.ItemByCode(code), SettingsGeneral.VOBJList.ItemByCode(code).VOBJOrigin)
     End Sub
 
+    ''' <summary>
+    ''' Writes the name and the six grids back into the list entry whose code is VOBJCode: each grid
+    ''' row becomes its VOBJ line (Color ID,R,G,B; Data X,Y,Z or X,Y,Z,Ball,Size,Alpha; Poly
+    ''' P1,P2,P3,P4,Color,Alpha,Shadow; AnimX/Y/Z Point,Size,Speed,Offset,Type), which the VOBJ's
+    ''' reader turns into the object. The entry keeps its file name, origin and visibility; the main
+    ''' window then shows it again.
+    ''' </summary>
+    Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
+        Dim keys() As String = {"Color", "Data", "Poly", "AnimX", "AnimY", "AnimZ"}
+        Dim grids() As SourceGrid2.Grid = {GridColor, GridData, GridPoly, GridAnimX, GridAnimY, GridAnimZ}
+        Dim cols()() As Integer = {New Integer() {1, 2, 3, 4}, If(iPolyU < 0, New Integer() {2, 3, 4, 5, 6, 7}, New Integer() {2, 3, 4}), New Integer() {2, 3, 4, 5, 6, 8, 9}, New Integer() {1, 2, 3, 4, 5}, New Integer() {1, 2, 3, 4, 5}, New Integer() {1, 2, 3, 4, 5}}
+        Dim lines As New List(Of String) From {"FX=" & oVOBJin.FX, "Name=" & objName.Text}
+        For g As Integer = 0 To grids.Length - 1
+            Dim grid As SourceGrid2.Grid = grids(g)
+            For r As Integer = 1 To grid.RowsCount - 1
+                Dim row As Integer = r
+                lines.Add(keys(g) & " " & String.Join(",", cols(g).Select(Function(c) Convert.ToString(grid(row, c).Value, Main.USNum))))
+            Next
+        Next
+        Dim oV As VOBJClasses.Objects.VOBJ = SettingsGeneral.VOBJList.ItemByCode(VOBJCode)
+        Dim oEdited As New VOBJClasses.Objects.VOBJ(lines.ToArray(), oV.VOBJOrigin)
+        oEdited.FileName = oV.FileName
+        oEdited.visible = oV.visible
+        oV.ReplaceMe(oEdited)
+        RenderControls.BuildListOfVOBJ(SettingsGeneral.VOBJList.FindIDbyCode(VOBJCode))
+        ObjectChanged(False)
+    End Sub
+
 End Class
