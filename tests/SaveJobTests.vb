@@ -133,6 +133,24 @@ Public Class SaveJobTests
         Assert.Contains("SavedBack", SettingsGeneral.VOBJList.Items.Select(Function(o) o.Name))
         CleanForm()
     End Sub
+
+    ''' <summary>
+    ''' A mesh imported from another format keeps File > Save disabled, so its file is not
+    ''' overwritten with VOBJ text; Save As is its way out.
+    ''' </summary>
+    <Theory>
+    <InlineData("obj_tetra.obj")>
+    <InlineData("off_cube.off")>
+    Public Sub SaveLeavesAMeshOfAnotherFormatAlone(ByVal name As String)
+        Dim f = CleanForm()
+        Dim file = Path.Combine(TempDir(), name)
+        IO.File.Copy(LibraryTests.Data(name), file)
+        LoadAndSave.LoadFile(file)
+        Assert.False(f.mSave.Enabled)
+        f.mSave.PerformClick()
+        Assert.Equal(IO.File.ReadAllText(LibraryTests.Data(name)), IO.File.ReadAllText(file))
+        CleanForm()
+    End Sub
 #End Region
 
 #Region "J7 Save All"

@@ -12,7 +12,7 @@ Public Module AdjObject
 #Region "Selection"
     ''' <summary>
     ''' Makes list object idx the current object and shows its numbers. Save is enabled only when
-    ''' the object has a source file to save to.
+    ''' the object has a source file in the VOBJ format that Save writes.
     ''' </summary>
     Public Sub SelectVOBJ(ByVal idx As Integer)
         If idx < 0 Or idx > VOBJList.Count - 1 Then Exit Sub
@@ -26,7 +26,7 @@ Public Module AdjObject
         For i As Integer = 0 To oV.ColorCount - 1
             Sample.ColorGrid1.AddColor(oV.Colors(i).ID, oV.Colors(i).R, oV.Colors(i).G, oV.Colors(i).B)
         Next
-        Sample.mSave.Enabled = IO.File.Exists(oV.FileName)
+        Sample.mSave.Enabled = IO.File.Exists(oV.FileName) And oV.VOBJOrigin = Enums.VOBJOrigin.From_VOBJ_File
         UpdateInfo()
     End Sub
 
