@@ -271,6 +271,21 @@ Public Class ImportJobTests
     End Sub
 
     ''' <summary>
+    ''' A load that fails on a default the panel shows in error (scale factor "x3") keeps the
+    ''' selected object and gives the cursor back.
+    ''' </summary>
+    <Fact>
+    Public Sub LoadWithABadScaleFactorKeepsTheSelection()
+        LoadAndSave.LoadFile(LibraryTests.Data("pyramid.vobj"))
+        Dim pyramid = SettingsGeneral.oV
+        f.impDefSF.Text = "x3"
+        LoadAndSave.LoadFile(LibraryTests.Data("vobj_tetra.vobj"))
+        Assert.Contains("Error Loading File (outer).", f.mInfo.Text)
+        Assert.Same(pyramid, SettingsGeneral.oV)
+        Assert.Equal(Cursors.Default, f.Cursor)
+    End Sub
+
+    ''' <summary>
     ''' Changing the shadow, scale factor, offset, colour or rounding saves them too.
     ''' </summary>
     <Fact>

@@ -254,6 +254,12 @@ Module LoadAndSave
         Catch ex As Exception
             bLoadingFile = False
             sysMessages.AddError("Error Loading File (outer).")
+            ' oV may already be the empty VOBJ of this load: the selection comes back as above.
+            If VOBJList.Count > 0 Then
+                SelectVOBJ(m_VOBJSelected)
+                StartRenderer()
+            End If
+            Sample.Cursor = Cursors.Default
         End Try
     End Sub
 
