@@ -67,6 +67,28 @@ Public Class PrimitiveTests
     End Sub
 
     ''' <summary>
+    ''' A setting box in error (red) stops Generate Primitive with a message; nothing is made.
+    ''' </summary>
+    <Theory>
+    <InlineData("abc")>
+    <InlineData("")>
+    Public Sub GenerateWithASettingInErrorMakesNothing(ByVal width As String)
+        Dim f = CleanForm()
+        Dim grid As Integer = IndexOf("Grid")
+        Try
+            f.mgrid.PerformClick()
+            f.NewWidth.Text = width
+            Assert.True(f.NewWidth.isError)
+            f.btnGeneratePrimitive.PerformClick()
+            Assert.Equal(0, SettingsGeneral.VOBJList.Count)
+            Assert.Contains("Generate Primitive: the settings in red must be numbers.", f.mInfo.Text)
+        Finally
+            ResetPrimitive(grid)
+            f.btnObjGenSettClose.PerformClick()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The panel's values, saved as Generate and a change of primitive save them, come back in
     ''' the list the next start restores.
     ''' </summary>

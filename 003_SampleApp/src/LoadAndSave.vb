@@ -1424,6 +1424,13 @@ Module LoadAndSave
     ''' </summary>
     Public Sub btnGeneratePrimitive_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim iNumVecs As Integer = VOBJList.Count
+        ' A setting box in error (red) holds no value SavePrimitivesSettings can read.
+        For Each box As Object In New Object() {Sample.NewRad1, Sample.NewRad2, Sample.NewAmp, Sample.NewLoop, Sample.NewSeg1, Sample.NewSeg2, Sample.NewSeg3, Sample.NewSeg4, Sample.NewWidth, Sample.NewHeight, Sample.NewDepth, Sample.NewOffset}
+            If box.Visible And box.isError Then
+                sysMessages.AddError("Generate Primitive: the settings in red must be numbers.")
+                Exit Sub
+            End If
+        Next
         ' A generator adds to one VOBJ of its own and numbers points and polygons on from its
         ' earlier calls, so each object comes from a new generator of the selected kind.
         primitivesList(m_SelObject) = CType(Activator.CreateInstance(primitivesList(m_SelObject).GetType), VOBJClasses.Base.PrimitivesCreatorBase)
