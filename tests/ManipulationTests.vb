@@ -239,6 +239,8 @@ Public Class ManipulationTests
         ContextItem(item)
         Assert.Equal(expected, Checks())
         Assert.Equal(expected.Count(Function(c) c = "x"c), SettingsGeneral.m_NumVOBJChecked)
+        ' Merge Selected follows the count, as after a click in the check column.
+        Assert.Equal(SettingsGeneral.m_NumVOBJChecked > 1, SettingsGeneral.cms.Items(2).Enabled)
     End Sub
 
     <Fact>

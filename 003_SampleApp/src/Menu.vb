@@ -638,6 +638,8 @@ Public Module Menu
                     If VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 1 Then m_NumVOBJChecked -= 1
                     VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 0
                 End If
+                ' Merge Selected needs two checked objects, as a click in the check column sets it.
+                cms.Items(2).Enabled = m_NumVOBJChecked > 1
 
             Case ContextMenuItems.UnCheck_all_but_this
                 Dim a As Integer
@@ -654,6 +656,7 @@ Public Module Menu
                     If VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 0 Then m_NumVOBJChecked += 1
                     VOBJListGrid.Rows(m_VOBJSelected).Cells(4).Tag = 1
                 End If
+                cms.Items(2).Enabled = m_NumVOBJChecked > 1
 
         End Select
     End Sub
