@@ -29,4 +29,25 @@ Public Class ProgramTests
         Application.DoEvents()
         Assert.Equal(0, SettingsGeneral.VOBJList.Count)
     End Sub
+
+    ''' <summary>
+    ''' The program started with a file, as the registered .vobj viewer starts it, loads it: the
+    ''' file becomes the first recent file in the settings of that start's home.
+    ''' </summary>
+    <Fact>
+    Public Sub StartLoadsTheFileOnItsCommandLine()
+        Dim home As String = Path.Combine(Path.GetTempPath(), "vobjstart_" & Guid.NewGuid().ToString("N"))
+        Dim settings As String = Path.Combine(home, ".mono/registry/CurrentUser/software/vb and vba program settings/vobjtoolclass/various/values.xml")
+        Dim file As String = LibraryTests.Data("pyramid.vobj")
+        Dim psi As New Diagnostics.ProcessStartInfo("mono", """" & GetType(Sample).Assembly.Location & """ """ & file & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("HOME") = home
+        Dim loaded As Func(Of Boolean) = Function() IO.File.Exists(settings) AndAlso IO.File.ReadAllText(settings).Contains(">" & file & "</value>")
+        Using p = Diagnostics.Process.Start(psi)
+            ToolsTests.RunUntil(loaded, 20000)
+            p.Kill()
+            p.WaitForExit()
+        End Using
+        Assert.True(loaded())
+        Directory.Delete(home, True)
+    End Sub
 End Class

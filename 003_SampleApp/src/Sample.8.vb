@@ -207,6 +207,9 @@ Partial Public Class Sample
             If Strings.Left(cmdstring, 1) = "/" And InStr(cmdstring, ":", CompareMethod.Text) > 2 Then
                 sMsg = Strings.Left(cmdstring, InStr(cmdstring, ":", CompareMethod.Text))
                 QR = True
+            ElseIf File.Exists(cmdstring) Then
+                ' Any other argument that names a file is opened, as the registered .vobj viewer.
+                LoadFile(cmdstring)
             End If
 
             If QR Then
