@@ -289,7 +289,8 @@ Namespace Microsoft.DirectX.DirectInput
                 If down OrElse m.Msg = WM_KEYUP OrElse m.Msg = WM_SYSKEYUP Then
                     Dim target As Control = Control.FromChildHandle(m.HWnd)
                     Dim window As Control = m_device.m_window
-                    If target IsNot Nothing AndAlso (target Is window OrElse window.Contains(target)) Then
+                    ' A key-up counts from any window: a key let go in a dialog would stay down.
+                    If Not down OrElse (target IsNot Nothing AndAlso (target Is window OrElse window.Contains(target))) Then
                         m_device.SetKey(CType(m.WParam.ToInt64() And &HFFFF, Keys), down)
                     End If
                 End If
