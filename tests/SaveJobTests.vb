@@ -393,6 +393,23 @@ Public Class SaveJobTests
         Assert.Equal(6, SettingsGeneral.oV.PolyCount)
         CleanForm()
     End Sub
+
+    ''' <summary>
+    ''' The converter entry of File > Load's dialog (closed at once) lists the lower-case patterns
+    ''' too, as file dialogs on Linux match case.
+    ''' </summary>
+    <Fact>
+    Public Sub LoadDialogsConverterEntryListsLowerCaseFiles()
+        Dim f = CleanForm()
+        Using tm As New Timer With {.Interval = 50}
+            AddHandler tm.Tick, Sub() Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(d) d.Modal)?.Close()
+            tm.Start()
+            f.LoadToolStripMenuItem.PerformClick()
+        End Using
+        Dim entry = f.OpenFileDialog1.Filter.Split("|"c)
+        Assert.Equal("Okino PolyTrans Supported Formats", entry(2))
+        Assert.Contains("*.obj", entry(3).Split(";"c))
+    End Sub
 #End Region
 
 End Class

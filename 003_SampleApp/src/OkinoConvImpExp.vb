@@ -29,10 +29,10 @@
         Get
             ' Sorts ext in place, so later reads also see it sorted. The dialog form starts
             ' with "|" so it can be appended to another filter string; OBJ and 3DS end in
-            ' |*.3DS;*.OBJ.
+            ' |*.3DS;*.OBJ;*.3ds;*.obj, the lower-case patterns for file dialogs that match case.
             ext.Sort()
             If fordialog Then
-                Return "|Okino PolyTrans Supported Formats|*." & Join(ext.GetRange(0, ext.Count).ToArray, ";*.")
+                Return "|Okino PolyTrans Supported Formats|*." & Join(ext.GetRange(0, ext.Count).ToArray, ";*.") & ";*." & LCase(Join(ext.GetRange(0, ext.Count).ToArray, ";*."))
             Else
                 Return Join(ext.GetRange(0, ext.Count).ToArray, "|")
             End If
