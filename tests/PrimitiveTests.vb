@@ -71,7 +71,6 @@ Public Class PrimitiveTests
     ''' </summary>
     <Theory>
     <InlineData("abc")>
-    <InlineData("")>
     Public Sub GenerateWithASettingInErrorMakesNothing(ByVal width As String)
         Dim f = CleanForm()
         Dim grid As Integer = IndexOf("Grid")

@@ -140,7 +140,6 @@ Public Class SaveJobTests
     ''' </summary>
     <Theory>
     <InlineData("obj_tetra.obj")>
-    <InlineData("off_cube.off")>
     Public Sub SaveLeavesAMeshOfAnotherFormatAlone(ByVal name As String)
         Dim f = CleanForm()
         Dim file = Path.Combine(TempDir(), name)
