@@ -32,7 +32,8 @@
             ' |*.3DS;*.OBJ;*.3ds;*.obj, the lower-case patterns for file dialogs that match case.
             ext.Sort()
             If fordialog Then
-                Return "|Okino PolyTrans Supported Formats|*." & Join(ext.GetRange(0, ext.Count).ToArray, ";*.") & ";*." & LCase(Join(ext.GetRange(0, ext.Count).ToArray, ";*."))
+                Dim patterns As String = Join(ext.GetRange(0, ext.Count).ToArray, ";*.")
+                Return "|Okino PolyTrans Supported Formats|*." & patterns & ";*." & LCase(patterns)
             Else
                 Return Join(ext.GetRange(0, ext.Count).ToArray, "|")
             End If
