@@ -385,6 +385,7 @@ Public Class ColorGrid
         ub = innerBtn.Count - 1
         For i = 0 To ub
             pColors.Controls.Remove(innerBtn(i))
+            innerBtn(i).Dispose()
         Next
         innerBtn.Clear()
         innerID.Clear()
@@ -540,7 +541,7 @@ Public Class ColorGrid
             End If
         Else
             ' if new color, find out if it is the same as another color, if shanges it to that color
-            If sender.name = "btnAdd" Then
+            If sender.name = "btnAdd" AndAlso dlgResult = DialogResult.OK Then
                 Dim foundColor As Boolean = False
 
                 Dim i, ub As Integer
@@ -651,7 +652,9 @@ Public Class ColorGrid
                 If MsgBox("Are you sure that you want to delete the seleted color?", vbYesNo, "Delete Color") = vbYes Then
                     innerCol.RemoveAt(m_CurrentColorIndex)
                     pColors.Controls.Remove(innerBtn(m_CurrentColorIndex))
+                    innerBtn(m_CurrentColorIndex).Dispose()
                     innerBtn.RemoveAt(m_CurrentColorIndex)
+                    usedColors(innerID(m_CurrentColorIndex)) = 0
                     innerID.RemoveAt(m_CurrentColorIndex)
                     If innerCol.Count > 0 Then
                         ' The entry before the deleted one is selected. If the first entry was
@@ -688,7 +691,9 @@ Public Class ColorGrid
     Private Sub btnApplyBlend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnApplyBlend.Click
         ' The boxes are read directly here, so the 255 and 0 fallbacks of BlendAlpha and BlendRate
         ' do not apply to this event.
-        RaiseEvent ApplyColorBlend(Me, lBlendColor.BackColor, CInt(txtBlendAlpha.Value), CDbl(txtBlendRate.Text))
+        Dim rate As Double
+        If Not Double.TryParse(txtBlendRate.Text, rate) Then Exit Sub
+        RaiseEvent ApplyColorBlend(Me, lBlendColor.BackColor, CInt(txtBlendAlpha.Value), rate)
     End Sub
 
     Private Sub listDirection_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles listDirection.SelectedIndexChanged
