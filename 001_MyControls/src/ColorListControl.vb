@@ -223,9 +223,13 @@ Public Class ColorListControl
                 Me.Panel1.Controls.Remove(Me.m_List(i).rgbstr)
                 ' Labels are disposed after removal from the panel, and m_List is cleared below,
                 ' so no row is left pointing at them.
+                Dim idFont As System.Drawing.Font = Me.m_List(i).id.Font
+                Dim rgbFont As System.Drawing.Font = Me.m_List(i).rgbstr.Font
                 Me.m_List(i).col.Dispose()
                 Me.m_List(i).id.Dispose()
                 Me.m_List(i).rgbstr.Dispose()
+                idFont.Dispose()
+                rgbFont.Dispose()
             Next
         End If
         Me.m_List.Clear()
