@@ -323,8 +323,8 @@ Public Class NumberInputbox
     End Sub
 
     Private Sub NumberInputbox_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Me.GotFocus
-        ' Selects as many characters as Value prints, e.g. 12.5 selects four.
-        Me.Select(0, Me.Value.ToString().Length)
+        ' Selects every character the box displays.
+        Me.Select(0, Me.Text.Length)
     End Sub
     ''' <summary>
     ''' Runs on both KeyDown and KeyUp, so one keystroke validates twice on top of TextChanged.
