@@ -22,6 +22,11 @@ Public Class OnOffInputControl
     ''' Mirrors the TabStop values, which the designer sets to False on every part.
     ''' </summary>
     Private m_EnableTabStops As Boolean = False
+    ''' <summary>
+    ''' Fonts last given to the buttons by SetSwitch.
+    ''' </summary>
+    Private m_BoldFont As Font = Nothing
+    Private m_RegularFont As Font = Nothing
 
 #End Region
 
@@ -122,9 +127,13 @@ Public Class OnOffInputControl
     '********************************************************
     Private Sub SetSwitch(ByRef OnSwitch As Object, ByRef OffSwitch As Object, ByVal isOn As Integer)
         ' Bold
-        Dim boldFont As Object = New Font(Font, FontStyle.Bold)
+        Dim oldBoldFont As Font = m_BoldFont
+        Dim oldRegularFont As Font = m_RegularFont
+        m_BoldFont = New Font(Font, FontStyle.Bold)
+        Dim boldFont As Object = m_BoldFont
         ' Not bold
-        Dim nobBoldFont As Object = New Font(Font, FontStyle.Regular)
+        m_RegularFont = New Font(Font, FontStyle.Regular)
+        Dim nobBoldFont As Object = m_RegularFont
 
         ' ON Switch is pressed 
         If isOn = 1 Then
@@ -150,6 +159,9 @@ Public Class OnOffInputControl
             OffSwitch.ForeColor = Color.White
             OffSwitch.Font = boldFont
         End If
+
+        If oldBoldFont IsNot Nothing Then oldBoldFont.Dispose()
+        If oldRegularFont IsNot Nothing Then oldRegularFont.Dispose()
     End Sub
 
 #End Region
@@ -167,8 +179,8 @@ Public Class OnOffInputControl
             Return RadioButton1.Checked
         End Get
         Set(ByVal Value As Boolean)
-            ' Only ON is assigned; the radio group unchecks OFF when ON becomes checked.
-            RadioButton1.Checked = Value
+            ' The button for the new state is checked; the radio group unchecks the other.
+            If Value Then RadioButton1.Checked = True Else RadioButton2.Checked = True
             'Remember old value
             m_OldChecked = RadioButton1.Checked
 
