@@ -86,7 +86,10 @@ Public Class PartialPathDisplayLabel
         ' show as C:\...\file.txt.
         format.Trimming = StringTrimming.EllipsisPath
 
-        e.Graphics.DrawString(m_FullText, myFont, New SolidBrush(ForeColor), r, format)
+        Using brush As New SolidBrush(ForeColor)
+            e.Graphics.DrawString(m_FullText, myFont, brush, r, format)
+        End Using
+        format.Dispose()
     End Sub
 #End Region
 
