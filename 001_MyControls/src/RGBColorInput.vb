@@ -63,6 +63,11 @@ Partial Public Class RGBColorInput
 
             e.Graphics.TextContrast = 0
 
+            sf.Dispose()
+            LabelBrush.Dispose()
+            LabelFont.Dispose()
+            hb.Dispose()
+
         End Sub
     End Class
 
@@ -196,11 +201,11 @@ Partial Public Class RGBColorInput
 
     <Category("Format")> Public ReadOnly Property toColorRGBDbl() As ColorRGBDbl
         Get
-            ' Each channel is 255 divided by its value, rounded to 6 places. For example, 51 gives
-            ' 5 and 255 gives 1. A value of 0 gives positive infinity.
-            toColorRGBDbl.R = Math.Round(255 / CDbl(NumericUpDown1.Value), 6)
-            toColorRGBDbl.G = Math.Round(255 / CDbl(NumericUpDown2.Value), 6)
-            toColorRGBDbl.B = Math.Round(255 / CDbl(NumericUpDown3.Value), 6)
+            ' Each channel is its value divided by 255, rounded to 6 places. For example, 51 gives
+            ' 0.2 and 255 gives 1. A value of 0 gives 0.
+            toColorRGBDbl.R = Math.Round(CDbl(NumericUpDown1.Value) / 255, 6)
+            toColorRGBDbl.G = Math.Round(CDbl(NumericUpDown2.Value) / 255, 6)
+            toColorRGBDbl.B = Math.Round(CDbl(NumericUpDown3.Value) / 255, 6)
 
         End Get
     End Property
@@ -244,7 +249,7 @@ Partial Public Class RGBColorInput
                 ' The top bit is ORed in separately because 255 * &H1000000 exceeds the Integer
                 ' range. R sits in the low byte and B in the third byte, so R=1, G=2, B=3 gives
                 ' &H030201 in the low 24 bits.
-                ToRGBA = ((Alpha - 128) * &H1000000) Or &H80000000 Or NumericUpDown1.Value Or (NumericUpDown2.Value * &H100) Or (NumericUpDown3.Value * &H10000)
+                ToRGBA = ((Alpha - 128) * &H1000000) Or &H80000000L Or NumericUpDown1.Value Or (NumericUpDown2.Value * &H100) Or (NumericUpDown3.Value * &H10000)
             Else
                 ToRGBA = (Alpha * &H1000000) Or NumericUpDown1.Value Or (NumericUpDown2.Value * &H100) Or (NumericUpDown3.Value * &H10000)
             End If
@@ -476,7 +481,8 @@ Partial Public Class RGBColorInput
                     If bIsErr <> bBError Then bBError = bIsErr
             End Select
             ' ErrorStatusChanged fires only when the combined state of the three fields flips, not
-            ' on each field's own change. Only the field that causes the flip is recoloured.
+            ' on each field's own change. Only the field that causes the flip is marked, and all
+            ' three fields are restored when the error clears.
             If (bRError Or bGError Or bBError) <> bError Then
                 bError = bRError Or bGError Or bBError
                 RaiseEvent ErrorStatusChanged(Me, bError)
@@ -484,7 +490,9 @@ Partial Public Class RGBColorInput
                     sender.BackColor = Color.FromArgb(255, 255, 192, 192)
                     sender.Focus()
                 Else
-                    sender.BackColor = BackupBackColor
+                    NumericUpDown1.BackColor = BackupBackColor
+                    NumericUpDown2.BackColor = BackupBackColor
+                    NumericUpDown3.BackColor = BackupBackColor
 
                 End If
             End If
