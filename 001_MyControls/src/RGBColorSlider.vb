@@ -35,10 +35,10 @@ Public Class RGBColorSlider
         Set(ByVal Value As Integer)
             If Value >= 0 And Value <= 255 Then
                 m_Green = Value
+                HScrollG.Value = m_Green
                 If HScrollG.Value <> Value Then
                     RaiseEvent ColorChanged(Me, ColorResult)
                 End If
-                HScrollG.Value = m_Green
             End If
         End Set
     End Property
@@ -51,10 +51,10 @@ Public Class RGBColorSlider
         Set(ByVal Value As Integer)
             If Value >= 0 And Value <= 255 Then
                 m_Blue = Value
+                HScrollB.Value = m_Blue
                 If HScrollB.Value <> Value Then
                     RaiseEvent ColorChanged(Me, ColorResult)
                 End If
-                HScrollB.Value = m_Blue
             End If
         End Set
     End Property
@@ -72,6 +72,8 @@ Public Class RGBColorSlider
                     RaiseEvent ColorChanged(Me, ColorResult)
                 End If
                 HScrollAlpha.Value = m_Alpha
+                UpdateColors()
+                UpdateToolTips()
             End If
         End Set
     End Property
