@@ -341,11 +341,17 @@ Partial Public Class RotationAnglesInputControl
         Dim fillbrush As SolidBrush = New SolidBrush(fillcol)
 
         g.PageUnit = GraphicsUnit.Pixel
-        g.FillRectangle(New SolidBrush(bgcol), 0, 0, size, size)  ' Background function for bitmap
-        g.DrawEllipse(New Pen(fillcol, 1), area)
+        Using bgbrush As New SolidBrush(bgcol)
+            g.FillRectangle(bgbrush, 0, 0, size, size)  ' Background function for bitmap
+        End Using
+        Using outline As New Pen(fillcol, 1)
+            g.DrawEllipse(outline, area)
+        End Using
         ' Antialiasing is set after the outline is drawn, so only the pie is smoothed.
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         g.FillPie(fillbrush, area, 0, degrees)
+        fillbrush.Dispose()
+        g.Dispose()
 
         renderedBitMap.RotateFlip(RotateFlipType.Rotate270FlipNone)
 
@@ -375,8 +381,6 @@ Partial Public Class RotationAnglesInputControl
                 sender.value = m_Minimum
             Else
 
-                bError = False
-
                 'check for alphabetical and other characters
                 For idx = 1 To Len(sInput)
                     ' Only ASCII codes 48 to 57 ('0' to '9') pass, so a minus sign, decimal
@@ -404,26 +408,27 @@ Partial Public Class RotationAnglesInputControl
             End If
 
             'check for the specific parameter
+            Dim bSenderChanged As Boolean = False
             Select Case sender.Name
 
                 Case "NumericUpDown1"
-                    If bErrorHolder <> bRError Then bRError = bErrorHolder
+                    If bErrorHolder <> bRError Then bRError = bErrorHolder : bSenderChanged = True
                 Case "NumericUpDown2"
-                    If bErrorHolder <> bGError Then bGError = bErrorHolder
+                    If bErrorHolder <> bGError Then bGError = bErrorHolder : bSenderChanged = True
                 Case "NumericUpDown3"
-                    If bErrorHolder <> bBError Then bBError = bErrorHolder
+                    If bErrorHolder <> bBError Then bBError = bErrorHolder : bSenderChanged = True
 
             End Select
 
-            ' The character scan cleared bError for non-empty input, so while any box stays
-            ' flagged this branch runs again on each evaluation, re-raising
-            ' ErrorStatusChanged(True) and highlighting and focusing whichever box was just
-            ' evaluated.
+            ' ErrorStatusChanged is raised only when the combined flag changes; the evaluated
+            ' box is highlighted or restored only when its own flag changes.
             If (bRError Or bGError Or bBError) <> bError Then
                 bError = bRError Or bGError Or bBError
                 RaiseEvent ErrorStatusChanged(Me, bError)
+            End If
 
-                If bError Then
+            If bSenderChanged Then
+                If bErrorHolder Then
                     sender.BackColor = Color.FromArgb(255, 255, 192, 192)
                     sender.Focus()
                 Else
@@ -437,9 +442,15 @@ Partial Public Class RotationAnglesInputControl
         ' Indicators redraw only while no box is in error, so they keep the last valid angles.
         ' Text is converted implicitly to Integer.
         If Not bError Then
+            Dim oldImage As Image = XAnglePicture.Image
             XAnglePicture.Image = DrawDeg(24, NumericUpDown1.Text, Color.Transparent, m_DrawingColor)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
+            oldImage = YAnglePicture.Image
             YAnglePicture.Image = DrawDeg(24, NumericUpDown2.Text, Color.Transparent, m_DrawingColor)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
+            oldImage = ZAnglePicture.Image
             ZAnglePicture.Image = DrawDeg(24, NumericUpDown3.Text, Color.Transparent, m_DrawingColor)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
 
     End Sub
