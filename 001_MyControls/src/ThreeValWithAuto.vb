@@ -187,6 +187,10 @@ Public Class ThreeValWithAuto
         Set(ByVal value As Drawing.Font)
             m_LabelFont = value
             XLabel.Font = value
+            YLabel.Font = value
+            ZLabel.Font = value
+            lblpropScale.Font = value
+            lblAutoScale.Font = value
         End Set
     End Property
 
@@ -388,12 +392,11 @@ Public Class ThreeValWithAuto
 
     <System.ComponentModel.Category("Action")> Public Property Prop() As Boolean
         Get
-            ' When the button is hidden, this clears m_Prop and falls through, so the getter
-            ' returns False.
+            ' Prop reports False whenever its button is hidden, whatever m_Prop holds.
             If m_ShowProp Then
                 Return m_Prop
             Else
-                m_Prop = False
+                Return False
             End If
         End Get
         Set(ByVal value As Boolean)
