@@ -248,7 +248,7 @@ Namespace Base
         ''' exactly equal as Doubles.
         ''' </summary>
         Public Function Compare(ByVal Anim As Anim) As Boolean
-            If Anim.ID = m_Point.ID And _
+            If Anim.Point.ID = m_Point.ID And _
                 Anim.Size = m_Size And _
                 Anim.Add = m_Add And _
                 Anim.Start = m_Start And _
