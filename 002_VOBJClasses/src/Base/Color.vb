@@ -413,12 +413,12 @@ Namespace Base
                 End If
             End Get
             Set(ByVal Value As Long)
-                m_R = (Value \ 65536) And 255
-                m_G = (Value \ 256) And 255
-                m_B = (Value \ 1) And 255
-                ' The mask keeps alpha within 0..255 for negative input too: -16777216 \ 16777216
+                m_R = Value And 255
+                m_G = (Value >> 8) And 255
+                m_B = (Value >> 16) And 255
+                ' The mask keeps alpha within 0..255 for negative input too: -16777216 >> 24
                 ' is -1, and -1 And 255 is 255.
-                m_Alpha = (Value \ 16777216) And 255
+                m_Alpha = (Value >> 24) And 255
             End Set
         End Property
         ''' <summary>
