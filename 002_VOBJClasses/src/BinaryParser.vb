@@ -142,7 +142,8 @@ Imports System.IO
     End Function
 
     Public Function ReadInt32() As Integer
-        Return ReadDWord()
+        Dim lowWord As Integer = ReadWord()
+        Return (ReadWord() << 16) Or lowWord
     End Function
 
     Public Function ReadAmigaInteger() As Integer
@@ -487,8 +488,8 @@ Imports System.IO
             Dim ovborder As Integer = Start + Length - 1 - UBound(dByte)
             ReDim retArr(0 To Length - ovborder)
         End If
-        If Start >= 0 And Start < UBound(dByte) Then
-            For A1 = 0 To Length - 1
+        If Start >= 0 And Start <= UBound(dByte) Then
+            For A1 = 0 To Math.Min(Length - 1, UBound(dByte) - Start)
                 retArr(A1) = dByte(A1 + Start)
             Next A1
         End If
