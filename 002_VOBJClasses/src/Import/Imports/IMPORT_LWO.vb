@@ -198,7 +198,7 @@ Namespace Import.Imports
             WorkColor.Alpha = m_Defaults.Alpha
             oV.Colors.AddByRef(WorkColor)
 
-            Dim outfile As String = System.IO.Path.GetTempFileName
+            Dim outfile As String = ""
 
             oBin = New BinaryParser(m_Defaults.ImportFileName)
             Dim Size As Integer = oBin.size
@@ -259,7 +259,6 @@ Namespace Import.Imports
                                 iPolyCount += 1
                                 oV.AnyPolygons.AddByRef(myPoly)
                                 System.Windows.Forms.Application.DoEvents()
-                                iPolyCount += 1
                                 IDNumber = oBin.Read2ByteChunkSize
                                 'Surface ID of Surfaces number => it will normaly be read in follow "SURF" Chunk
                                 SurfaceList.Add(IDNumber)
