@@ -83,9 +83,7 @@ Namespace Import.Imports
 
         Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
-            If Not isFormat(m_Defaults.ImportData) Is Nothing Then
-                m_isFormat = True
-            End If
+            m_isFormat = Not isFormat(m_Defaults.ImportData) Is Nothing
 
             If m_isFormat = True Then
                 If m_Defaults.ImportFileName = "" Or File.Exists(m_Defaults.ImportFileName) = False Then
