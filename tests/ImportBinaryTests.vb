@@ -79,4 +79,22 @@ Public Class ImportBinaryTests
             Assert.Equal(src(i).Output(), back(i).Output())
         Next
     End Sub
+
+    ''' <summary>
+    ''' A multi-object file that may only be read (here: held open by a reader that shares it
+    ''' for reading only) still loads.
+    ''' </summary>
+    <Fact>
+    Public Sub MultiObjectFileLoadsWhenOnlyReadable()
+        Dim src As New VOBJList
+        src.Add(New VOBJ(File.ReadAllLines(LibraryTests.Data("pyramid.vobj"))))
+        src.Add(New VOBJ(File.ReadAllLines(LibraryTests.Data("pyramid.vobj"))))
+        Dim mfile = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".mvobj")
+        src.SaveAsMultiObject(mfile, , True)
+        Dim back As VOBJList
+        Using reader As New FileStream(mfile, FileMode.Open, FileAccess.Read, FileShare.Read)
+            back = Load(mfile, "")
+        End Using
+        Assert.Equal(2, back.Count)
+    End Sub
 End Class

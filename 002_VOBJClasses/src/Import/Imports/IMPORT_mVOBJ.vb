@@ -79,6 +79,7 @@ Namespace Import.Imports
             m_isFormat = Not isFormat(m_Defaults.ImportData) Is Nothing
 
             If m_isFormat = True Then
+                If m_VOBJList Is Nothing Then m_VOBJList = New Lists.VOBJList
                 If m_Defaults.ImportFileName = "" Or File.Exists(m_Defaults.ImportFileName) = False Then
                     Return m_VOBJList
                 End If
@@ -94,7 +95,7 @@ Namespace Import.Imports
         Friend Function ReadMultiObjectFile(ByVal Def As ImportDefaults, ByVal m_VOBJList As VOBJClasses.Lists.VOBJList) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
             Dim _Stream As FileStream
-            _Stream = New FileStream(m_Defaults.ImportFileName, FileMode.Open, FileAccess.ReadWrite)
+            _Stream = New FileStream(m_Defaults.ImportFileName, FileMode.Open, FileAccess.Read)
 
             Dim FileSize As Integer = _Stream.Length
             Dim byt(FileSize) As Byte
