@@ -29,6 +29,7 @@ Public Class ImportTextBTests
     <InlineData("wrl_two_shapes_v2.wrl", "VRML 2.0 WRL", 1, 7, 5)>
     <InlineData("x3d_two_shapes.x3d", "Extensible 3D (X3D) XML", 1, 7, 5)>
     <InlineData("x3d_cube.xml", "Extensible 3D (X3D) XML", 1, 8, 6)>
+    <InlineData("x3d_triangles.x3d", "Extensible 3D (X3D) XML", 1, 4, 2)>
     <InlineData("poly_tetra.poly", "Polygon Def", 1, 4, 4)>
     <InlineData("pov_tetra.pov", "Persistance of Vision", 1, 4, 4)>
     <InlineData("pov_polygon.pov", "Persistance of Vision", 1, 4, 1)>
@@ -43,5 +44,18 @@ Public Class ImportTextBTests
         If objects = 0 Then Return
         Assert.Equal(points, l(0).DataCount)
         Assert.Equal(polys, l(0).PolyCount)
+    End Sub
+
+    ''' <summary>
+    ''' X3D colours per face (colorPerVertex="false"): face n takes the colour its colorIndex
+    ''' entry names, here blue then red.
+    ''' </summary>
+    <Fact>
+    Public Sub X3DFaceColoursFollowColorIndex()
+        Dim l = Load(LibraryTests.Data("x3d_face_colours.x3d"), "")
+        Dim c0 = l(0).Surfaces(0).Color
+        Dim c1 = l(0).Surfaces(1).Color
+        Assert.Equal({0, 0, 255}, {CInt(c0.R), CInt(c0.G), CInt(c0.B)})
+        Assert.Equal({255, 0, 0}, {CInt(c1.R), CInt(c1.G), CInt(c1.B)})
     End Sub
 End Class

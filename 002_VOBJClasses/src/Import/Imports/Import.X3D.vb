@@ -210,7 +210,7 @@ Namespace Import.Imports
     Dim sFacePoints As String = ""
     Dim sColor As String = ""
     Dim sColorIndex As String = ""
-    Dim bColorPerVertex As Boolean = False
+    Dim bColorPerVertex As Boolean = True
     Dim ar2() As String = Nothing
     Dim ar1() As String = Nothing
     Dim bVertexColor As Boolean = False         'dims wether Group Mat or Vertex Color
@@ -364,6 +364,12 @@ Namespace Import.Imports
               If m_node2.Attributes.GetNamedItem("index").Value <> "" Then
                 sFacePoints = m_node2.Attributes.GetNamedItem("index").Value
                 sFacePoints = StringFn.GeneralCleanUp(sFacePoints)
+                ' Triangle indices carry no terminators, so every three indices form one face line.
+                Dim ti() As String = Split(PointListCleanUp(sFacePoints), " ")
+                sFacePoints = ""
+                For t As Integer = 0 To UBound(ti) - 2 Step 3
+                  sFacePoints += ti(t) & " " & ti(t + 1) & " " & ti(t + 2) & vbCrLf
+                Next
               End If
             Catch ex As Exception
               sFacePoints = ""
@@ -457,7 +463,7 @@ Namespace Import.Imports
             ' Vertex IDs continue from the object's current point count, so several face sets in
             ' one object get distinct IDs.
             Dim v As New VVertex(ov.DataCount, CDbl(ar(a1)), CDbl(ar(a1 + 1)), CDbl(ar(a1 + 2)))
-            If bColorPerVertex And Not ar2 Is Nothing Then
+            If bColorPerVertex And Not ar2 Is Nothing AndAlso a1 \ 3 <= UBound(ar2) AndAlso ar2(a1 \ 3) IsNot Nothing Then
               ' Vertex i takes colour entry i (a1 \ 3), always fully opaque.
               v.VertexColor = New Base.Color(CInt(Split(ar2(a1 \ 3), ",")(0)), CInt(Split(ar2(a1 \ 3), ",")(1)), CInt(Split(ar2(a1 \ 3), ",")(2)), 255)
             End If
@@ -476,15 +482,18 @@ Namespace Import.Imports
             If Trim(ar(a1)) <> "" Then
               If Not ar2 Is Nothing Then
                 If Not bColorPerVertex Then
-                  ' Face n takes colour entry n, so colours are matched to faces in order.
-                  oMat = ov.Colors(CInt(ar2((a1))), True)
+                  ' Face n takes colour entry n, or the entry its colour index names; a face without
+                  ' a colour entry takes the current work colour.
+                  Dim iFaceCol As Integer = a1
+                  If Trim(sColorIndex) <> "" AndAlso a1 <= UBound(ar1) Then iFaceCol = CInt(ar1(a1))
+                  If iFaceCol >= 0 AndAlso iFaceCol < iIndexCount Then oMat = ov.Colors(CInt(ar2(iFaceCol)), True) Else oMat = WorkColor
                 Else
                   Dim iCheck As New VColor(1, 255, 255, 255, "")                 'check for current Color in paletor
                   Dim iCheck2 As New VColor(ov.ColorCount + 1, 255, 255, 255, "")
                   Dim ar4() = Split(Trim(ar(a1)), ",")  'Points Idx + -1
                   ' The face colour is the running average of its vertex colours, starting from
                   ' the first vertex.
-                  If UBound(ar4) > 2 Then                  'Face ID + 3+ Verts
+                  If UBound(ar4) >= 2 Then                  '3+ Verts
                     Dim c As Base.Color = ov.Points(CInt(ar4(0)), True).VertexColor 'Index = first Point (hmm ...)
                     For a4 As Integer = 1 To UBound(ar4)
                       c.Average(ov.Points(CInt(ar4(a4)), True).VertexColor)
@@ -496,8 +505,8 @@ Namespace Import.Imports
                     iCheck = ov.Colors.Find(iCheck2)
                     If iCheck.ID <> WorkColor.ID Then
                       ov.Colors.AddByRef(iCheck)  'New color gets added to Palette
-                      oMat = iCheck
                     End If
+                    oMat = iCheck
                   End If
                 End If
               Else
@@ -680,7 +689,8 @@ Namespace Import.Imports
         If ng.Name = sName Then
           Return ng
         Else
-          FindeSubNode(ng, sName)
+          Dim found As XmlNode = FindeSubNode(ng, sName)
+          If Not found Is Nothing Then Return found
         End If
       Next
     End If
