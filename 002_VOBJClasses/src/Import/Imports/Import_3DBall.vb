@@ -106,6 +106,7 @@ Namespace Import.Imports
 
     Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         Me.m_Defaults = Def
+        Me.m_isFormat = False
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then
             Dim nl As String = vbNewLine
@@ -120,10 +121,11 @@ Namespace Import.Imports
             ' Pumps the Windows message queue so the UI can repaint during a long load; UI
             ' handlers may run before the object is added.
             System.Windows.Forms.Application.DoEvents()
+            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
             m_VOBJList.Add(tobj)
         Else
-            ' Unrecognised data yields Nothing to the caller, and the list field is not recreated
-            ' afterwards.
+            ' Unrecognised data yields Nothing to the caller, and the list field is recreated
+            ' on the next recognised import.
             m_VOBJList = Nothing
         End If
         Return m_VOBJList
