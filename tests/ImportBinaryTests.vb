@@ -6,7 +6,8 @@ Imports VOBJClasses.Lists
 ''' tests/data gives known object, point and polygon counts, read by the importer named.
 ''' Families: IFF chunks (LWO, IOB, C4D, R3D), little-endian chunks (3DS, B3D), binary bodies
 ''' behind a header that shares its extension with a text format (PLY, STL, X), and GVO. An STL
-''' triangle keeps its own three points.
+''' triangle keeps its own three points. In 3ds_light a light object (position, then a colour
+''' sub-chunk) comes before the tetrahedron.
 ''' </summary>
 Public Class ImportBinaryTests
     Private Shared Function Load(ByVal file As String, ByRef importer As String) As VOBJList
@@ -24,6 +25,7 @@ Public Class ImportBinaryTests
     <InlineData("c4d_tetra.c4d", "Cinema 4D", 4, 4)>
     <InlineData("r3d_tetra.r3d", "Real 3D 4.0", 4, 4)>
     <InlineData("3ds_tetra.3ds", "3D Studio", 4, 4)>
+    <InlineData("3ds_light.3ds", "3D Studio", 4, 4)>
     <InlineData("b3d_tetra.b3d", "Blitz Basic Binary", 4, 4)>
     <InlineData("plybin_cube.ply", "Polygon File Format (Binary)", 8, 6)>
     <InlineData("stlbin_tetra.stl", "Stereolithography Binary", 12, 4)>

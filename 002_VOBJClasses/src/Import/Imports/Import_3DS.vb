@@ -141,7 +141,7 @@ Public Class Import_3DS
     End Sub
 
     Public Sub New()
-        MyBase.ObjDev = New Import_GVO.Definition
+        MyBase.ObjDev = New Definition
         m_VOBJList = New VOBJClasses.Lists.VOBJList
 
     End Sub
@@ -150,6 +150,7 @@ Public Class Import_3DS
         m_Defaults = Def
         If Not Me.isFormat(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
         If m_isFormat Then
+            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
             Convert()
             If m_VOBJList.Count > 0 Then
                 SetVOBJList(m_VOBJList)
@@ -368,9 +369,6 @@ Public Class Import_3DS
         If SeekStop = 0 Then Exit Sub
 
         Read3dsVector()
-        oBin.ReadSingle()
-        oBin.ReadSingle()
-        oBin.ReadSingle()
 
         While oBin.CurrentPosition < iLen
             Select Case CheckChunk()
