@@ -70,7 +70,7 @@ Namespace Import.Imports
                 success = True
             End If
             If success = True Then
-                ' Once set, this flag is never cleared for this instance.
+                ' This flag is cleared again at the start of each import.
                 m_isFormat = True
                 Return FormatDef
             Else
@@ -81,8 +81,10 @@ Namespace Import.Imports
 
     Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         Me.m_Defaults = Def
+        Me.m_isFormat = False
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then
+            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
             ' Group code and value lines alternate. A 3DFACE runs to the next code 0; codes 10/20/30
             ' .. 13/23/33 give its four corners, and a 4th corner equal to the 3rd makes a triangle.
             Dim lines() As String = Split(CStr(Me.m_Defaults.ImportData), vbCrLf)
@@ -127,8 +129,8 @@ Namespace Import.Imports
                 m_VOBJList = MyBase.VOBJList
             End If
         Else
-            ' Unrecognised data returns Nothing, and the list field stays Nothing for this
-            ' instance.
+            ' Unrecognised data returns Nothing, and the list field is recreated on the next
+            ' recognised import.
             m_VOBJList = Nothing
         End If
         Return m_VOBJList
