@@ -170,7 +170,7 @@ Namespace Import.Imports
 
 #Region "Class Constructor"
         Public Sub New()
-            ObjDev = New Import_WRL.Definition
+            ObjDev = New Definition
             m_VOBJList = New Lists.VOBJList
         End Sub
 #End Region
@@ -182,9 +182,11 @@ Namespace Import.Imports
 
             ' Recognition is checked again on the data itself, so Import also works when isFormat
             ' was not called first.
+            m_isFormat = False
             If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
 
             If m_isFormat Then
+                m_VOBJList = New Lists.VOBJList
 
                 WorkColor = New VColor(1, Def.Color, "")
                 Dim t As New TreeView
@@ -388,7 +390,7 @@ Namespace Import.Imports
                                     ' at this level stops.
                                     If strSplit.Length = iExpectedVertexCount Then
                                         For CurrentValue = 0 To strSplit.Length - 3 Step 3
-                                            CurrentVertex = New VVertex(oV.DataCount, CDbl(strSplit(CurrentValue)), CDbl(strSplit(CurrentValue + 1)), CDbl(strSplit(CurrentValue + 2)), "")
+                                            CurrentVertex = New VVertex(oV.DataCount, Double.Parse(strSplit(CurrentValue), nfi), Double.Parse(strSplit(CurrentValue + 1), nfi), Double.Parse(strSplit(CurrentValue + 2), nfi), "")
                                             oV.Points.AddByRef(CurrentVertex)
                                             iVertexCount += 1
                                             ' Lets the window stay responsive while large arrays
@@ -468,14 +470,14 @@ Namespace Import.Imports
                                                 ' before scaling to 0-255. For example, opacity 0.5
                                                 ' gives 127.5, which CInt rounds to even, giving
                                                 ' 128.
-                                                MaterialColor.Alpha = CInt(CDbl(CDbl(strSplit(strSplit.Length - 1)).ToString("N", nfi)) * 255)
+                                                MaterialColor.Alpha = CInt(Double.Parse(Double.Parse(strSplit(strSplit.Length - 1), nfi).ToString("N", nfi), nfi) * 255)
                                                 ActiveTranspColor = True
                                             End If
                                             If Trim(strSplit(1)) = "diffusecolor" Then
                                                 ActiveColor = True
-                                                MaterialColor.dR = CDbl(CDbl(strSplit(strSplit.Length - 3)).ToString("N", nfi))
-                                                MaterialColor.dG = CDbl(CDbl(strSplit(strSplit.Length - 2)).ToString("N", nfi))
-                                                MaterialColor.dB = CDbl(CDbl(strSplit(strSplit.Length - 1)).ToString("N", nfi))
+                                                MaterialColor.dR = Double.Parse(Double.Parse(strSplit(strSplit.Length - 3), nfi).ToString("N", nfi), nfi)
+                                                MaterialColor.dG = Double.Parse(Double.Parse(strSplit(strSplit.Length - 2), nfi).ToString("N", nfi), nfi)
+                                                MaterialColor.dB = Double.Parse(Double.Parse(strSplit(strSplit.Length - 1), nfi).ToString("N", nfi), nfi)
                                             End If
                                         End If
                                     Next
