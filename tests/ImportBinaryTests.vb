@@ -53,6 +53,20 @@ Public Class ImportBinaryTests
     End Sub
 
     ''' <summary>
+    ''' The import scale factor keeps fractions in GVO points: x 100 times 0.013 gives 1.3.
+    ''' </summary>
+    <Fact>
+    Public Sub GvoScaleFactorKeepsFractions()
+        Dim l As New VOBJList
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = LibraryTests.Data("gvo_tetra.gvo")
+        defs.Autoscale = False
+        defs.SF = 0.013
+        Call New VOBJ().AutoLoad(defs, l, 0)
+        Assert.Equal(1.3, l(0).MaxX, 6)
+    End Sub
+
+    ''' <summary>
     ''' File > Save All writes a multi-object file; loading it gives back the same objects.
     ''' </summary>
     <Theory>

@@ -74,8 +74,8 @@ Namespace Import.Imports
                     val = True
                 End If
                 If val Then
-                    ' This flag is never cleared, so later calls with an empty string keep
-                    ' reporting a match.
+                    ' This flag stays set until Import sees data in another format, so later
+                    ' calls with an empty string keep reporting a match.
                     Me.m_isFormat = True
                     Return ret
                 End If
@@ -128,9 +128,7 @@ Namespace Import.Imports
 
         Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJList
             Me.m_Defaults = Def
-            If Not Me.isFormat(Me.m_Defaults.ImportData) Is Nothing Then
-                Me.m_isFormat = True
-            End If
+            Me.m_isFormat = Not Me.isFormat(Me.m_Defaults.ImportData) Is Nothing
             If Me.m_isFormat Then
                 Me.Convert()
                 ' An empty list after Convert means the file was missing or held no usable
@@ -201,9 +199,9 @@ Namespace Import.Imports
                 If NumVertex > 0 Then
                     ReDim offsets(2, NumVertex - 1)
                     For i = 1 To NumVertex
-                        Dim x As Integer = oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
-                        Dim y As Integer = oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
-                        Dim z As Integer = oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
+                        Dim x As Double = oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
+                        Dim y As Double = oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
+                        Dim z As Double = oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
                         sysMessages.AddDebug("X: " & x & ", Y:" & y & ",Z: " & z)
                         ' The offset is added before scaling, so a stored 10 with XOff 5 and SF 2
                         ' becomes 30. A Precision of -1 skips rounding.
