@@ -164,7 +164,7 @@ Namespace Import.Imports
 
         Public Sub New()
             ' rem out all parameters for code generation
-            MyBase.ObjDev = New Import_GVO.Definition
+            MyBase.ObjDev = New Import_IOB.Definition
             m_VOBJList = New Lists.VOBJList
         End Sub
 
@@ -175,9 +175,8 @@ Namespace Import.Imports
             '   Result:      the resulting VOBJList
             '=======================================================================================
             m_Defaults = Def
-            If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
-                m_isFormat = True
-            End If
+            m_VOBJList = New Lists.VOBJList
+            m_isFormat = Me.isFormat(m_Defaults.ImportData) IsNot Nothing
             If m_isFormat Then
                 Convert()
                 '  End section --
@@ -247,6 +246,7 @@ Namespace Import.Imports
             mScale = New VVertex(1, 1, 1, 0)
 
             Dim BinTempFile As String = System.IO.Path.GetTempFileName
+            System.IO.File.Delete(BinTempFile)
             oBin = New BinaryParser(m_Defaults.ImportFileName)
             fileLength = oBin.size
             ' An empty file gives no objects.
