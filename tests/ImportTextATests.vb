@@ -51,6 +51,15 @@ Public Class ImportTextATests
         End If
     End Sub
 
+    ' Inventor materialIndex: face n takes the material its n-th index names (red, green, blue,
+    ' red, green, blue).
+    <Fact>
+    Public Sub IvMaterialIndexColoursEachFace()
+        Dim l = Load("iv_cube_materials.iv", Nothing)
+        Dim rgb = l(0).Surfaces.Cast(Of VOBJClasses.Objects.Polygon)().Select(Function(p) CInt(p.Color.R) & "," & CInt(p.Color.G) & "," & CInt(p.Color.B))
+        Assert.Equal({"255,0,0", "0,255,0", "0,0,255", "255,0,0", "0,255,0", "0,0,255"}, rgb.ToArray())
+    End Sub
+
     ' An empty file and a text no importer takes end in the library's own message: AutoLoad
     ' returns no importer and no object, and throws nothing.
     <Theory>

@@ -164,6 +164,7 @@ Namespace Import.Imports
                 m_isFormat = True
             End If
             If m_isFormat Then
+                If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList()
                 WorkColor = New VColor(1, Def.Color, "")
                 Dim sTree As TreeView = New TreeView
 
@@ -254,10 +255,12 @@ Namespace Import.Imports
             Dim bMessageFlag As Boolean = False
             Dim _ThisColor As VColor
             Dim _nextColor As VColor
+            Dim _faceIndex As Integer = 0
             For Each nextNode As TreeNode In Node.Nodes
                 bVertFlag = False
                 bMessageFlag = False
                 bFlag2 = WRLProc.None
+                _faceIndex = 0
                 If Not nextNode.Name Is Nothing Then
                     s = Trim(nextNode.Text)
                     If s <> "" Then
@@ -328,13 +331,9 @@ Namespace Import.Imports
                                         bFlag = WRLProc.MaterialBinding
                                     End If
                                 Case LCase("materialIndex")
-                                    If InStr(sProcString, " ") > 0 Then
-                                        ' Only the first number on the line is kept; the line must
-                                        ' contain a space to be read at all.
-                                        MaterialPerFaceIndex = True
-                                        sProcString = Trim(Left(sProcString, InStr(sProcString, " ")))
-                                        bFlag = WRLProc.MaterialIndex
-                                    End If
+                                    ' Every number on the line is read; faces are counted across
+                                    ' the lines of the list.
+                                    bFlag = WRLProc.MaterialIndex
                                 ' Transform and Scale lines leave bFlag at None and are ignored.
                                 Case LCase("Transform") : GoTo SkipCase
                                 Case LCase("Scale") : GoTo SkipCase
@@ -381,7 +380,6 @@ SkipCase:
                             If bFlag = WRLProc.NewObject Then
                                 Try
                                     If bFirst = False Then
-                                        oV.Name = _ObjName
                                         If oV.Name = "" Then oV.Name = Path.GetFileNameWithoutExtension(m_Defaults.ImportFileName) & m_VOBJList.Count + 1
                                         ' An object is stored only when it has both vertices and
                                         ' faces; anything else is discarded here.
@@ -460,12 +458,13 @@ SkipCase:
                                 If InStr(sProcString, " ") > 0 Then
                                     sParts = Split(sProcString, " ")
                                     For ic As Integer = 0 To UBound(sParts)
-                                        ' The token's position on the line selects the face, and
+                                        ' The token's position in the list selects the face, and
                                         ' its value k selects colour item k + 1. For example, "2
                                         ' 0" gives face 0 colour item 3 and face 1 colour item 1.
                                         If sParts(ic) <> "" And IsNumeric(sParts(ic)) Then
                                             _ThisColor = oV.Colors.Item(CInt(sParts(ic)) + 1, True)
-                                            oV.AnyPolygons.Item(ic, True).Color = _ThisColor
+                                            oV.AnyPolygons.Item(_faceIndex, True).Color = _ThisColor
+                                            _faceIndex += 1
                                         End If
                                     Next
                                 End If
@@ -473,10 +472,14 @@ SkipCase:
                             If bFlag = WRLProc.MaterialIndex Then
                                 Try
                                     If MaterialPerFaceIndex Then
-                                        If IsNumeric(sProcString) Then
-                                            _nextColor = oV.Colors.Item(CInt(CDbl(sProcString) + 2), True)
-                                            oV.AnyPolygons.Item(iCounter, True).Color = _nextColor
-                                        End If
+                                        sParts = Split(sProcString, " ")
+                                        For im As Integer = 0 To UBound(sParts)
+                                            If sParts(im) <> "" And IsNumeric(sParts(im)) Then
+                                                _nextColor = oV.Colors.Item(CInt(CDbl(sParts(im)) + 2), True)
+                                                oV.AnyPolygons.Item(_faceIndex, True).Color = _nextColor
+                                                _faceIndex += 1
+                                            End If
+                                        Next
                                     End If
                                 Catch ex As Exception
                                     sysMessages.AddError("WRL Import. Update Poly Color from Material Index")
@@ -485,6 +488,8 @@ SkipCase:
                             If bFlag = WRLProc.MaterialBinding Then
                                 If sProcString = LCase("PER_VERTEX_INDEXED") Then
                                     MaterialPerFaceIndex = False
+                                Else
+                                    MaterialPerFaceIndex = True
                                 End If
                             End If
                             ' A diffuseColor or transparency line inside a Material is redirected
