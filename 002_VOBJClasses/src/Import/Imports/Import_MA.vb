@@ -51,7 +51,7 @@ Namespace Import.Imports
                     If Left(str, 12) = "//Maya ASCII" Then ret = True
                 End If
                 If ret = True Then
-                    ' The flag is only ever set to True here, never cleared.
+                    ' The flag is only set to True here; Import clears it when its data fails the check.
                     m_isFormat = True
                     ' Returns the format name, not True. Callers test for Nothing.
                     Return l_FormatName
@@ -74,9 +74,10 @@ Namespace Import.Imports
             m_Defaults = Def
             ' Must run on the raw text, because CommentStripper removes the //Maya ASCII header
             ' line.
-            If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
+            m_isFormat = Me.isFormat(m_Defaults.ImportData) IsNot Nothing
 
             If m_isFormat = True Then
+                m_VOBJList = New VOBJClasses.Lists.VOBJList
                 Dim thingy As Object
                 Dim i, u, w, strt, nd, FirstP, FirstE, FirstF, VCount, ECount, FCount As Integer
                 Dim isJunkData As Boolean
