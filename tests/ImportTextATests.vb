@@ -19,10 +19,12 @@ Public Class ImportTextATests
 
     ' Grouped by family: counted blocks (3D, MESH, NFF, OFF), prefixed lines (ASC, OBJ, 3D Ball),
     ' bracketed sections (FBX, IV, MA), XML (DAE), DAT (a Tecplot zone) and DXF (two 3DFACE
-    ' triangles, three corners each).
+    ' triangles, three corners each). mesh_edges has an Edges block, which is not read, between
+    ' its vertices and triangles.
     <Theory>
     <InlineData("3d_pyramid.3d", "Import_3D", 1, 5, 5)>
     <InlineData("mesh_tetra.mesh", "Import_MESH", 1, 4, 4)>
+    <InlineData("mesh_edges.mesh", "Import_MESH", 1, 4, 4)>
     <InlineData("nff_cube.nff", "Import_NFF", 1, 8, 6)>
     <InlineData("nff_tetra.wtk", "Import_NFF", 1, 4, 4)>
     <InlineData("off_cube.off", "Import_OFF", 1, 8, 6)>

@@ -161,8 +161,8 @@ Namespace Import.Imports
                         End If
                         ' Each block keyword sets exactly one mode: addVert for vertices, is3d for
                         ' triangles, addPoly for tetrahedra. Data lines are read in that mode
-                        ' until the next keyword, and keywords not handled here leave the last
-                        ' mode in place. Advancing i skips the count line.
+                        ' until the next keyword, and keywords not handled here end the current
+                        ' mode. Advancing i skips the count line.
                         If tmp = "vertices" Then
                             vrtCount = CInt(arr(i + 1))
                             i = i + 1
@@ -204,6 +204,12 @@ Namespace Import.Imports
                                 y = 0
                             End If
                             inUse = True
+                        End If
+                        If Not inUse AndAlso Char.IsLetter(tmp2, 0) Then
+                            inUse = True
+                            addVert = False
+                            addPoly = False
+                            is3d = False
                         End If
                         If Not inUse Then
                             If addVert Then
