@@ -136,7 +136,7 @@ Namespace Import.Imports
                 Dim fName As String = FormatName
 
                 ' An empty argument returns the cached result. Once a check succeeds, m_isFormat
-                ' stays True for this instance, because only the constructor clears it.
+                ' stays True for this instance until the constructor or a failed check in Import clears it.
                 If str = "" Then
                     Result = m_isFormat ' Return what ever this instance of this class holds
                 Else
@@ -385,11 +385,12 @@ Namespace Import.Imports
 
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 m_isFormat = True
+            Else
+                m_isFormat = False
             End If
 
 
-            ' m_isFormat can already be True from an earlier isFormat call on this instance, so
-            ' parsing runs even if this data failed the check.
+            ' m_isFormat now reflects the check on this data, so parsing runs only if it passed.
             If m_isFormat Then
 
                 ' so now we have retts if it's a format. But this instance 
