@@ -618,6 +618,7 @@ Namespace Import.Imports
                 VertexCount = 0
                 ObjComplete = False
                 VOBJ = New VOBJ
+                VOBJ.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
 
                 ' Set header variables
                 VOBJ.FX = "Vector"
