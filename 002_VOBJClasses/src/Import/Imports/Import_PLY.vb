@@ -98,8 +98,11 @@ Namespace Import.Imports
             ' The import data is checked again, so Import works without an earlier isFormat call.
             If isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then
                 m_isFormat = True
+            Else
+                m_isFormat = False
             End If
             If m_isFormat Then
+                m_VOBJList = New Lists.VOBJList
                 Dim iNext As Integer
                 Dim strGroup() As String
                 Dim sTemp As String = ""
