@@ -167,10 +167,12 @@ Namespace Import.Imports
         ''' </summary>
         Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJList
             m_Defaults = Def
+            m_isFormat = False
             If isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 m_isFormat = True
             End If
             If m_isFormat Then
+                If m_VOBJList Is Nothing Then m_VOBJList = New VOBJList
                 Convert()
                 If m_VOBJList.Count > 0 Then
                     SetVOBJList(m_VOBJList)
@@ -230,6 +232,7 @@ Namespace Import.Imports
             mTranslate = New VVertex(0, 0, 0, 0)
             mScale = New VVertex(1, 1, 1, 0)
             Dim tempFile As String = Path.GetTempFileName()
+            File.Delete(tempFile)
             oBin = New BinaryParser(m_Defaults.ImportFileName)
             fileSize = oBin.size()
             If fileSize = 0 Then Exit Sub
