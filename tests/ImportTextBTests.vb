@@ -58,4 +58,21 @@ Public Class ImportTextBTests
         Assert.Equal({0, 0, 255}, {CInt(c0.R), CInt(c0.G), CInt(c0.B)})
         Assert.Equal({255, 0, 0}, {CInt(c1.R), CInt(c1.G), CInt(c1.B)})
     End Sub
+
+    ''' <summary>
+    ''' An Aldus RAW importer used twice gives the same object the second time, without the
+    ''' surfaces of the first run.
+    ''' </summary>
+    <Fact>
+    Public Sub RawImporterUsedTwiceGivesTheSameObject()
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = LibraryTests.Data("raw_tetra.raw")
+        defs.ImportData = Join(File.ReadAllLines(defs.ImportFileName), vbCrLf)
+        Dim imp As New VOBJClasses.Import.Imports.Import_RAW
+        imp.Import(defs)
+        Dim l = imp.Import(defs)
+        Assert.Equal(1, l.Count)
+        Assert.Equal(4, l(0).DataCount)
+        Assert.Equal(4, l(0).PolyCount)
+    End Sub
 End Class

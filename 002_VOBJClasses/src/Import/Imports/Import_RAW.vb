@@ -20,8 +20,8 @@ Public Class Import_RAW
         <EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)> _
         Private m_isFormat As Boolean = False
         ''' <summary>
-        ''' These accumulators start empty only for a new instance. Import does not clear them, so a
-        ''' second import on the same instance appends to the earlier output.
+        ''' These accumulators are cleared at the start of each Import, so every import on the
+        ''' same instance starts from empty output.
         ''' </summary>
         Dim sDataO, sHd, sPolyO As String
         Dim iPYCnt, iDPCnt As Integer
@@ -104,11 +104,16 @@ Public Class Import_RAW
             Dim str() As String
             Dim i, i2 As Integer
             m_Defaults = Def
+            sDataO = "" : sHd = "" : sPolyO = ""
+            iPYCnt = 0 : iDPCnt = 0
+            objDictionary.Clear()
             ' A successful test also sets the flag inside isFormat, so this assignment matches
             ' that state.
+            m_isFormat = False
             If Not Me.isFormat(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
 
             If m_isFormat Then
+                m_VOBJList = New VOBJList
                 Dim objVOBJ As New VOBJClasses.Objects.VOBJ
                 Dim Cnt As Integer = 0
                 Dim sName As String = ""
@@ -127,11 +132,11 @@ Public Class Import_RAW
 
 
                 Dim sTemp, sEnvir As String
-                sEnvir = m_Defaults.ImportData
-                ' Only CRLF-separated data is processed. With other line endings sData stays
-                ' empty, and no object is built from this data.
-                If InStr(sEnvir, vbCrLf) > 0 Then
-                    str = Split(sEnvir, vbCrLf)
+                sEnvir = Replace(Replace(m_Defaults.ImportData, vbCrLf, vbLf), vbCr, vbLf)
+                ' CRLF, CR and LF line endings are all processed. Without any line break sData
+                ' stays empty, and no object is built from this data.
+                If InStr(sEnvir, vbLf) > 0 Then
+                    str = Split(sEnvir, vbLf)
                     For i = 0 To UBound(str)
                         ' Trim removes spaces only at the ends, so inner spacing must still be
                         ' exact for the token count test.
@@ -208,12 +213,12 @@ Public Class Import_RAW
                         Dim Dpstr, Dpstr2 As String
                         Dim DpNr As Integer
                         For i = 0 To iCnt - 1
-                            ' Each coordinate text is converted to Double under the current
+                            ' Each coordinate text is converted to Double under the invariant
                             ' culture's number format, then scaled by 10 before the offset. For
                             ' example, "1.25" with XOff 5 becomes 17.5.
-                            x = sData(i * 3 + 1) * 10
-                            y = sData(i * 3 + 2) * 10
-                            z = sData(i * 3 + 3) * 10
+                            x = Double.Parse(sData(i * 3 + 1), System.Globalization.CultureInfo.InvariantCulture) * 10
+                            y = Double.Parse(sData(i * 3 + 2), System.Globalization.CultureInfo.InvariantCulture) * 10
+                            z = Double.Parse(sData(i * 3 + 3), System.Globalization.CultureInfo.InvariantCulture) * 10
 
                             x += m_defaults.XOff
                             y += m_defaults.YOff
@@ -223,7 +228,7 @@ Public Class Import_RAW
                             ' scaling and offset. For example, 0.1 and 0.10 both become 1 and
                             ' share one index, but values that differ in the last digit stay
                             ' separate.
-                            Dpstr = x & "|" & y & "|" & z
+                            Dpstr = x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "|" & y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "|" & z.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
 
                             ' The dictionary stores each point's index as text. A repeated point
