@@ -81,8 +81,8 @@ Inherits VOBJClasses.Import.Imports.ImportBase
             ElseIf InStr(str, "FX", CompareMethod.Text) > 0 And InStr(str, "Vector", CompareMethod.Text) > 0 And InStr(str, "Points", CompareMethod.Text) > 0 And InStr(str, "Surfaces", CompareMethod.Text) > 0 And InStr(str, "Colors", CompareMethod.Text) > 0 And InStr(str, "Data", CompareMethod.Text) > 0 And InStr(str, "Color", CompareMethod.Text) > 0 And InStr(str, "Poly", CompareMethod.Text) > 0 Then
                 success = True
             End If
-            ' Once set, m_isFormat is never cleared, so later empty-argument calls still report a
-            ' match.
+            ' Once set, m_isFormat is only cleared by Import, so later empty-argument calls still
+            ' report a match.
             If success = True Then
                 m_isFormat = True
                 Return FormatDef
@@ -94,6 +94,7 @@ Inherits VOBJClasses.Import.Imports.ImportBase
 
     Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         Me.m_Defaults = Def
+        Me.m_isFormat = False
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then
             ' Only CR+LF separates lines here. Text with bare LF endings reaches the constructor
@@ -103,9 +104,10 @@ Inherits VOBJClasses.Import.Imports.ImportBase
             tobj.VOBJOrigin = Enums.VOBJOrigin.From_VOBJ_File
             ' Lets queued UI messages run before the object is added.
             System.Windows.Forms.Application.DoEvents()
+            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
             m_VOBJList.Add(tobj)
         Else
-            ' Unrecognised data returns Nothing, and the list field is not recreated.
+            ' Unrecognised data returns Nothing; the list field is recreated on the next recognised import.
             m_VOBJList = Nothing
         End If
         Return m_VOBJList
