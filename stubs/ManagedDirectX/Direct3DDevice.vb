@@ -171,6 +171,9 @@ Namespace Microsoft.DirectX.Direct3D
         Public Function CreateDepthStencilSurface(ByVal width As Integer, ByVal height As Integer, ByVal format As DepthFormat, ByVal multiSample As MultiSampleType, ByVal multiSampleQuality As Integer, ByVal discard As Boolean) As Surface
             Return New Surface(width, height)
         End Function
+
+        Public Sub Dispose()
+        End Sub
     End Class
 
 End Namespace

@@ -209,7 +209,7 @@ Namespace Import.Imports
 
         Public Sub New()
             ' Set sections and subsections
-            ObjDev = New Import_GVO.Definition
+            ObjDev = New Definition
             m_VOBJList = New Lists.VOBJList
         End Sub
 #End Region
@@ -257,19 +257,20 @@ Namespace Import.Imports
             If m_Defaults.ImportFileName <> "" Then
                 ' Verify that the file exists
                 If IO.File.Exists(m_Defaults.ImportFileName) Then
+                    Dim MeshDev As Device = Nothing
+                    Dim topMesh As Mesh = Nothing
                     Try
 
                         ' Create the device
                         Dim GraphicsStream As GraphicsStream
                         Dim useMeshMaterials() As ExtendedMaterial = Nothing
-                        Dim topMesh As Mesh = Nothing
                         Dim CurrentPanel As New Panel
                         Dim presentParams As New PresentParameters
                         presentParams.Windowed = True
                         presentParams.SwapEffect = SwapEffect.Discard
                         presentParams.EnableAutoDepthStencil = True
                         presentParams.AutoDepthStencilFormat = DepthFormat.D16
-                        Dim MeshDev As New Device(0, DeviceType.Reference, CurrentPanel, CreateFlags.SoftwareVertexProcessing, New PresentParameters() {presentParams})
+                        MeshDev = New Device(0, DeviceType.Reference, CurrentPanel, CreateFlags.SoftwareVertexProcessing, New PresentParameters() {presentParams})
 
                         MeshDev.RenderState.ZBufferEnable = True
 
@@ -366,6 +367,9 @@ Namespace Import.Imports
                         oV.Colors.AddByRef(WorkColor)
 
                         Convert()
+                    Finally
+                        If Not topMesh Is Nothing Then topMesh.Dispose()
+                        If Not MeshDev Is Nothing Then MeshDev.Dispose()
                     End Try
 
 
@@ -571,12 +575,12 @@ Namespace Import.Imports
                                     End If
                                     If iVertexCount > 0 And iPolyCount > 0 Then
                                         If stackMaterialFaceIDs.Count > 0 Then
-                                            iMaterialFaceCount = 0
+                                            iMaterialFaceCount = stackMaterialFaceIDs.Count - 1
                                             Do While stackMaterialFaceIDs.Count > 0
                                                 MaterialslotID = stackMaterialFaceIDs.Pop
                                                 oV.AnyPolygons(iMaterialFaceCount, True).Color = oV.Colors(MaterialslotID + 2, True)
                                                 oV.AnyPolygons(iMaterialFaceCount, True).Alpha = oV.Colors(MaterialslotID + 2, True).Alpha
-                                                iMaterialFaceCount += 1
+                                                iMaterialFaceCount -= 1
                                                 Application.DoEvents()
                                             Loop
                                         End If
@@ -740,12 +744,12 @@ Namespace Import.Imports
             If iVertexCount > 0 And iPolyCount > 0 Then
                 If oV.Name = "" Then oV.Name = IO.Path.GetFileNameWithoutExtension(m_Defaults.ImportFileName) & CStr(m_VOBJList.Count + 1)
                 If stackMaterialFaceIDs.Count > 0 Then
-                    iMaterialFaceCount = 0
+                    iMaterialFaceCount = stackMaterialFaceIDs.Count - 1
                     Do While stackMaterialFaceIDs.Count > 0
                         MaterialslotID = stackMaterialFaceIDs.Pop
                         oV.AnyPolygons(iMaterialFaceCount, True).Color = oV.Colors(MaterialslotID + 2, True)
                         oV.AnyPolygons(iMaterialFaceCount, True).Alpha = oV.Colors(MaterialslotID + 2, True).Alpha
-                        iMaterialFaceCount += 1
+                        iMaterialFaceCount -= 1
                     Loop
                 End If
                 m_VOBJList.Add(oV)
