@@ -151,8 +151,8 @@ Friend Class Import_XYZ
                     m_VOBJList = MyBase.VOBJList
                 End If
             Else
-                ' Without a match the caller gets Nothing, and VOBJList stays Nothing afterwards.
-                m_VOBJList = Nothing
+                ' Without a match the caller gets Nothing, and VOBJList keeps its list.
+                Return Nothing
             End If
             Return m_VOBJList
         End Function
