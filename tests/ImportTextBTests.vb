@@ -60,6 +60,23 @@ Public Class ImportTextBTests
     End Sub
 
     ''' <summary>
+    ''' A DirectX text file with two frames keeps each object's own name; the face colours come
+    ''' from the materials by index, and a repeated material colour does not colour the next
+    ''' object.
+    ''' </summary>
+    <Fact>
+    Public Sub XFramesKeepTheirNamesAndMaterialColours()
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = LibraryTests.Data("x_two_frames.x")
+        defs.MergeObjects = False
+        Dim l As New VOBJList
+        Call New VOBJ().AutoLoad(defs, l, 0)
+        Assert.Equal({"First", "Second"}, {l(0).Name, l(1).Name})
+        Assert.Equal({"255,0,0", "0,0,255", "255,0,0", "0,0,255"}, Enumerable.Range(0, 4).Select(Function(i) l(0).Surfaces(i).Color.R & "," & l(0).Surfaces(i).Color.G & "," & l(0).Surfaces(i).Color.B).ToArray())
+        Assert.Equal("255,255,255", l(1).Surfaces(0).Color.R & "," & l(1).Surfaces(0).Color.G & "," & l(1).Surfaces(0).Color.B)
+    End Sub
+
+    ''' <summary>
     ''' An Aldus RAW importer used twice gives the same object the second time, without the
     ''' surfaces of the first run.
     ''' </summary>

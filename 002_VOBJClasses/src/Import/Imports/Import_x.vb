@@ -88,6 +88,7 @@ Namespace Import.Imports
         Private iExpectedMaterialFaceCount As Integer = 0 ' Number of Faces with a corresponding Material expected.
 #End Region
         Private stackMaterialFaceIDs As New Queue(Of Integer)
+        Private lstMaterialColors As New List(Of VColor)
         Private sName As String = ""
         Private sPreName As String = ""
         Private iAction As XProc = XProc.None
@@ -333,14 +334,14 @@ Namespace Import.Imports
                             'Now Deal with Polys w/o material
                             If stackMaterialFaceIDs.Count > 0 Then
                                 ' Queued indices are applied in face order starting from face 0.
-                                ' Material index n is colour ID n + 2, since ID 1 is the default
-                                ' work colour. Example: index 0 takes colour ID 2.
+                                ' Material index n is the colour of the n-th material read for
+                                ' this object. Example: index 0 takes the first material.
                                 iMaterialFaceCount = 0
                                 Dim iMf As Integer
                                 While stackMaterialFaceIDs.Count > 0
                                     iMf = stackMaterialFaceIDs.Dequeue
-                                    oV.AnyPolygons.item(iMaterialFaceCount, True).Color = oV.Colors.Item(iMf + 2, True)
-                                    oV.AnyPolygons.item(iMaterialFaceCount, True).Alpha = oV.Colors.Item(iMf + 2, True).Alpha
+                                    oV.AnyPolygons.item(iMaterialFaceCount, True).Color = lstMaterialColors(iMf)
+                                    oV.AnyPolygons.item(iMaterialFaceCount, True).Alpha = lstMaterialColors(iMf).Alpha
                                     iMaterialFaceCount += 1
                                 End While
                             End If
@@ -483,7 +484,6 @@ Namespace Import.Imports
                                         ' The first new object only clears bFirst; the placeholder
                                         ' made in Import is replaced without being added.
                                         If bFirst = False Then ''Will cause the population of the first object for the below steps to repeat.
-                                            oV.Name = sName
                                             If oV.Name = "" Then
                                                 oV.Name = Path.GetFileNameWithoutExtension(m_Defaults.ImportFileName) & (m_VOBJList.Count + 1)
                                             End If
@@ -495,14 +495,14 @@ Namespace Import.Imports
                                                 'Now Deal with Polys w/o material
                                                 If stackMaterialFaceIDs.Count > 0 Then
                                                     ' The previous object gets its queued material
-                                                    ' colours before it is added, using the same n + 2
+                                                    ' colours before it is added, using the same
                                                     ' mapping.
                                                     iMaterialFaceCount = 0
                                                     Dim iMf As Integer
                                                     While stackMaterialFaceIDs.Count > 0
                                                         iMf = stackMaterialFaceIDs.Dequeue
-                                                        oV.AnyPolygons.item(iMaterialFaceCount, True).Color = oV.Colors.Item(iMf + 2, True)
-                                                        oV.AnyPolygons.item(iMaterialFaceCount, True).Alpha = oV.Colors.Item(iMf + 2, True).Alpha
+                                                        oV.AnyPolygons.item(iMaterialFaceCount, True).Color = lstMaterialColors(iMf)
+                                                        oV.AnyPolygons.item(iMaterialFaceCount, True).Alpha = lstMaterialColors(iMf).Alpha
                                                         iMaterialFaceCount += 1
                                                     End While
                                                 End If
@@ -537,6 +537,7 @@ Namespace Import.Imports
                                         ' A fresh queue so unapplied indices from the previous
                                         ' object cannot reach this one.
                                         stackMaterialFaceIDs = New Queue(Of Integer)
+                                        lstMaterialColors = New List(Of VColor)
 
                                         If Not iNextStep = XProc.None Then
                                             iAction = iNextStep
@@ -557,8 +558,8 @@ Namespace Import.Imports
                                         ' children are traversed, so these indices usually go to
                                         ' the queue and are applied when the object is closed.
                                         If iMaterialCount > 0 And iMaterialCount = iExpectedMaterialCount Then
-                                            oV.AnyPolygons.item(iMaterialFaceCount, True).Color = oV.Colors.Item(CInt(sLine) + 2, True)
-                                            oV.AnyPolygons.item(iMaterialFaceCount, True).Alpha = oV.Colors.Item(CInt(sLine) + 2, True).Alpha
+                                            oV.AnyPolygons.item(iMaterialFaceCount, True).Color = lstMaterialColors(CInt(sLine))
+                                            oV.AnyPolygons.item(iMaterialFaceCount, True).Alpha = lstMaterialColors(CInt(sLine)).Alpha
                                         Else
                                             stackMaterialFaceIDs.Enqueue(CInt(sLine))
                                         End If
@@ -588,6 +589,7 @@ Namespace Import.Imports
                                     'Get Data for Color  
                                     Try
                                         sParam = Split(RS & " ", " ")
+                                        Dim tmp_MaterialColor As VColor = WorkColor
                                         ' The colour line has four values; the appended space
                                         ' makes the split yield five entries. Example: "1.0 0.5
                                         ' 0.0 1.0" gives the four numbers plus an empty one. Lines
@@ -609,24 +611,24 @@ Namespace Import.Imports
                                             If tmp_Color.R = 0 And tmp_Color.G = 0 And tmp_Color.B = 0 Then
                                                 tmp_Color = New VColor(oV.Colors.Count + 1, m_Defaults.Color, "")
                                             End If
-                                            ' Material n gets ID n + 2 so face indices can find
-                                            ' it; ID 1 belongs to the work colour.
+                                            ' Material n gets ID n + 2; ID 1 belongs to the work
+                                            ' colour.
                                             tmp_Color.ID(False) = iMaterialCount + 2
                                             Dim iDiff As Integer = oV.ColorCount
                                             oV.Colors.AddByRef(tmp_Color)
+                                            tmp_MaterialColor = tmp_Color
                                             ' If the colour count did not grow, the list already
                                             ' held an equal colour; that entry is looked up and
-                                            ' becomes the work colour unless it already is.
+                                            ' used for this material.
                                             If iDiff = oV.ColorCount Then
                                                 Dim tmp_ColorFound As New VColor(1, 255, 255, 255, "")
                                                 tmp_ColorFound = oV.Colors.Find(tmp_Color)
-                                                If tmp_ColorFound.ID(False) <> WorkColor.ID(False) Then
-                                                    WorkColor = tmp_ColorFound
-                                                End If
+                                                tmp_MaterialColor = tmp_ColorFound
                                             End If
                                         End If
                                         ' Counted even when no colour was added, so later
                                         ' materials keep their ID offset.
+                                        lstMaterialColors.Add(tmp_MaterialColor)
                                         iMaterialCount += 1
                                         ' Only the first line of a Material block, the face
                                         ' colour, is used; the rest of the block is skipped.
