@@ -20,6 +20,8 @@ Public Class ImportTextBTests
     <InlineData("plg_two_objects.plg", "Render386", 1, 7, 5)>
     <InlineData("raw_tetra.raw", "Aldus Super 3D (Mac)", 1, 4, 4)>
     <InlineData("smf_tetra.smf", "Simple Mesh Format", 1, 4, 4)>
+    <InlineData("smf_two_objects.smf", "Simple Mesh Format", 1, 8, 8)>
+    <InlineData("smf_vertex_colours.smf", "Simple Mesh Format", 1, 4, 1)>
     <InlineData("ug_two_objects.ug", "Unigrafix", 1, 7, 3)>
     <InlineData("vobj_tetra.vobj", "OSDM Vector Object", 1, 4, 4)>
     <InlineData("ply_cube_ascii.ply", "Standford Polygon File Format (ASCII)", 1, 8, 6)>

@@ -102,6 +102,7 @@ Namespace Import.Imports
                 Dim tmpcol As New VColor(1, Def.Color, "")
                 tmpcol.Alpha = Def.Alpha
                 Dim isShadowHack As Boolean = False
+                Dim isVertexBound As Boolean = False
                 Dim t As Integer = 0
                 Dim is_vector_colour_done As Boolean = False
                 Dim act_origin_translate As Vertex
@@ -212,6 +213,7 @@ Namespace Import.Imports
                                 P1 = 0
                                 V = 0
                                 P5 = 0
+                                t = 0
                             End If
 
                             ' This reads three numbers that may have a sign, decimals or an
@@ -276,6 +278,12 @@ Namespace Import.Imports
 
                         If LCase(Left(cmd, 11)) = "bind c face" And Not cmdProcessed Then
                             isShadowHack = True
+                            isVertexBound = False
+                            cmdProcessed = True
+                        End If
+
+                        If LCase(Left(cmd, 13)) = "bind c vertex" And Not cmdProcessed Then
+                            isVertexBound = True
                             cmdProcessed = True
                         End If
 
@@ -302,10 +310,11 @@ Namespace Import.Imports
                                     curObj.Colors.AddByRef(tmpc1)
                                     tmpcol = tmpc1
                                 End If
-                                ' The nth c line colours the polygon at index n, counted by t. A c
+                                ' Unless colours are bound per vertex, the nth c line colours the
+                                ' polygon at index n, counted by t. A c
                                 ' line that is not exactly three space-separated values still
                                 ' advances t, so later colours stay aligned with their polygons.
-                                curObj.AnyPolygons(t, True).Color = tmpcol
+                                If Not isVertexBound Then curObj.AnyPolygons(t, True).Color = tmpcol
                             End If
                             t += 1
                             cmdProcessed = True
@@ -337,6 +346,7 @@ Namespace Import.Imports
                                 P4 = 0
                                 V = 0
                                 P5 = 0
+                                t = 0
                             End If
                             cmdProcessed = True
                         End If
