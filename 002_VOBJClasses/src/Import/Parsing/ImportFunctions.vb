@@ -450,7 +450,7 @@ Module ImportFunctions
                         ' 128 and 0 and leaves "c".
                         Dim sCount As Integer = _match.Groups(0).Captures(0).Index + _match.Groups(0).Captures(0).Length
                         With sLine
-                            If sCount < .Length Then sCount += 1
+                            If sCount < .Length AndAlso Not Regex.IsMatch(_match.Value, "[\s|,;:=]\z") Then sCount += 1
                             sLine = .Substring(0, sIndex) & .Substring(sCount)
                         End With
 
