@@ -134,7 +134,7 @@ Namespace Import.Parsing
             Get
                 Dim p As New Object
                 p = Nothing
-                If m_ParseResults.Count > 0 And idx > 0 And idx < m_ParseResults.Count Then
+                If m_ParseResults.Count > 0 And idx >= 0 And idx < m_ParseResults.Count Then
                     p = m_ParseResults(idx)
                 End If
                 Return p
@@ -217,10 +217,13 @@ Namespace Import.Parsing
 
         Public Sub AddMapper(ByRef am() As Array)
             For Each arrm As Object In am
-                ' Each element must be a Parser.Mapper or the cast throws, with earlier elements
-                ' already added. Each element is copied here and copied again by AddMapper.
-                Dim newMapper As New Parser.Mapper(CType(arrm, Parser.Mapper))
-                AddMapper(newMapper)
+                ' Each element is an array whose items must each be a Parser.Mapper or the cast
+                ' throws, with earlier items already added. Each item is copied here and copied
+                ' again by AddMapper.
+                For Each mo As Object In CType(arrm, Array)
+                    Dim newMapper As New Parser.Mapper(CType(mo, Parser.Mapper))
+                    AddMapper(newMapper)
+                Next
             Next
         End Sub
 
@@ -507,7 +510,7 @@ Namespace Import.Parsing
                             If currParser.SplitFrom <> -1 Then
                                 If currParser.SplitFromIsArrayDimension Then
                                     Try
-                                        splitFromEvaluated = CInt(MatchGroups(currParser.SplitFrom).Value)
+                                        splitFromEvaluated = CInt(CType(MatchGroups(currParser.SplitFrom), String())(1))
                                     Catch ex As Exception
                                         splitFromEvaluated = -1
                                     End Try
@@ -521,7 +524,7 @@ Namespace Import.Parsing
                             If currParser.SplitTo <> -1 Then
                                 If currParser.SplitToIsArrayDimension Then
                                     Try
-                                        splitToEvaluated = CInt(MatchGroups(currParser.SplitTo).Value)
+                                        splitToEvaluated = CInt(CType(MatchGroups(currParser.SplitTo), String())(1))
                                     Catch ex As Exception
                                         splitToEvaluated = -1
                                     End Try
@@ -763,14 +766,14 @@ Namespace Import.Parsing
                 ' format after it. A new check goes at the end, together with a CheckTypes value
                 ' equal to its position.
                 AddCheck("^[-+]?(?:\b[0-9]+(?:\.[0-9]*)?|\.[0-9]+\b)(?:[eE][-+]?[0-9]+\b)?$", "Scientific Floating Point", "-0.124530E-01, 1.09420, .11400, 313 etc.")
-                AddCheck("^[-+]?\b[0-9]*\.?[0-9]+\b$", "Float", "1.09, +12, .012, -0.213")
+                AddCheck("^[-+]?[0-9]*\.?[0-9]+\b$", "Float", "1.09, +12, .012, -0.213")
                 AddCheck("^((1)|(1\.0+)|(((0\.)|(\.))\d*))$", "RGB Float", "1.0000, 0.9122, .12342, 1 etc.")
                 AddCheck("^(2[5][0-5]|2[0-4]\d|1\d{2}|1\d{2}|\d{2}|\d)$", "RGB 1 Byte Decimal (0-255)", "")
                 AddCheck("^(?<!\S)\d+(?!\S)$", "Unsiged Integer", "1233, 12 (not -12 and also not 12.213) etc.")
                 AddCheck("^[-+]?\b\d+\b$", "Signed Integer", "-123, +1, 213")
-                AddCheck("^(100|1\d\d|\d\d|\d)$", "1-100", "")
+                AddCheck("^(100|[1-9]\d|0?[1-9])$", "1-100", "")
                 AddCheck("^\b0[xX][0-9a-fA-F]+\b$", "Hex (C-Style)", "0xF 0X0a etc.")
-                AddCheck("^\b&[hH][0-9a-fA-F]+[&]*\b$", "Hex (VB-Style)", "&hF, &H0F, &H0a& etc.")
+                AddCheck("^&[hH][0-9a-fA-F]+[&]*$", "Hex (VB-Style)", "&hF, &H0F, &H0a& etc.")
                 AddCheck("^[1-9]\d{0,1}$", "Color ID (1-99)", "")
                 AddCheck("^\w+$", "String w/o WhiteSpaces", "")
                 AddCheck("^[\w\040\-_\d]+$", "String w digits, space character, and/or _ and - characters", "ABC or AB07 OR 'AB C' or A-7-9_h")
