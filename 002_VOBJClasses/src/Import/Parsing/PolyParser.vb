@@ -27,7 +27,7 @@ Namespace Import.Parsing
                     Else
                         Try
                             iVertexCnt = M.ParseResults(0).value
-                            iPolyPointcnt = M.ParseResults(0).value
+                            iPolyPointcnt = M.ParseResults(1).value
                             Success = True
                         Catch ex As Exception
                             Success = False
