@@ -356,8 +356,8 @@ Namespace Import.Parsing
 
             ' In simple mode every parser's indices are appended with no separator between them.
             ' Later parsers may also overwrite colour channels set by earlier ones. In full mode
-            ' each pass replaces tmpPoly, and FullParse resets newMat from WorkMat, so the last
-            ' parser in the list decides the result. A line that parser does not match gives "".
+            ' the first parser in the list that matches the line decides the result and the rest
+            ' are skipped. A line that no parser matches gives "".
             For Each PolyParser In m_PolyParserList
 
                 If m_SimpleParse = True Then
@@ -539,6 +539,7 @@ Namespace Import.Parsing
                 Else
                     'begin PolyParser.parse
                     tmpPoly = FullParse(str, [Def], newMat, WorkMat, AllowsRelativeVertexRef, TranspValConv, CustomMatDefName, CustomMatDef, VertexCountOffset, DataCount, PolyParser)
+                    If tmpPoly <> "" Then Exit For
                 End If
 
             Next
@@ -631,7 +632,7 @@ Namespace Import.Parsing
                         If AllowsRelativeVertexRef = True And CInt(myParser.PolyPoints.ParseResults(i).value) < 0 Then
                             ' & binds more loosely than - and +, so the index arithmetic is done
                             ' before the number is appended to the string.
-                            tstr = tstr & DataCount - (myParser.PolyPoints.ParseResults(i).value + 1)
+                            tstr = tstr & DataCount + CInt(myParser.PolyPoints.ParseResults(i).value)
                         Else
                             tstr = tstr & myParser.PolyPoints.ParseResults(i).value - VertexCountOffset
                         End If
@@ -683,10 +684,14 @@ Namespace Import.Parsing
                             R = myParser.PolyPoints.ParseResults(end2 + 1).value
                             G = myParser.PolyPoints.ParseResults(end2 + 2).value
                             B = myParser.PolyPoints.ParseResults(end2 + 3).value
+                            tDbl1 = myParser.PolyPoints.ParseResults(end2 + 1).value
+                            tDbl2 = myParser.PolyPoints.ParseResults(end2 + 2).value
+                            tDbl3 = myParser.PolyPoints.ParseResults(end2 + 3).value
                         End If
 
                         If temp = 4 Then
                             ALph = myParser.PolyPoints.ParseResults(end2 + 4).value
+                            tDbl4 = myParser.PolyPoints.ParseResults(end2 + 4).value
                         End If
 
                         '' end of getting the data, now we handle it
@@ -697,12 +702,13 @@ Namespace Import.Parsing
                         ' float.
                         If check = True And temp = 4 Then ' the next code only handles 4 colors, since 3 is checked for later.
                             '' first evaluate possible data matches
-                            If m_CheckFloatRGBA Is Nothing And m_hasFloatRGBA = True And Match.TypeTest(R, CheckTypes.RGBFloat) And _
-                              Match.TypeTest(G, CheckTypes.RGBFloat) And Match.TypeTest(B, CheckTypes.RGBFloat) _
-                              And Match.TypeTest(ALph, CheckTypes.RGBFloat) Then
+                            If m_CheckFloatRGBA Is Nothing And m_hasFloatRGBA = True And Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 1).value, CheckTypes.RGBFloat) And _
+                              Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 2).value, CheckTypes.RGBFloat) And Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 3).value, CheckTypes.RGBFloat) _
+                              And Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 4).value, CheckTypes.RGBFloat) Then
 
                                 'make sure we bail on the rest of the parse
-                                c = New VColor(ID, CDbl(R), CDbl(G), CDbl(B), CDbl(ALph))
+                                c = New VColor(ID, tDbl1, tDbl2, tDbl3)
+                                c.dAlpha = tDbl4
                                 [set] = True
                             ElseIf Match.TypeTest(R, CheckTypes.RGBByte) And Match.TypeTest(G, CheckTypes.RGBByte) And Match.TypeTest(B, CheckTypes.RGBByte) _
                                 And Match.TypeTest(ALph, CheckTypes.RGBByte) Then
@@ -716,9 +722,9 @@ Namespace Import.Parsing
                         check = (m_CheckIntRGB Is Nothing And m_hasIntRGB = True) Or (m_CheckFloatRGB Is Nothing And m_hasFloatRGB = True)
                         If check = True And temp = 3 Then
                             '' first evaluate possible data matches
-                            If m_CheckFloatRGB Is Nothing And m_hasFloatRGB = True And Match.TypeTest(R, CheckTypes.RGBFloat) And Match.TypeTest(G, CheckTypes.RGBFloat) And Match.TypeTest(B, CheckTypes.RGBFloat) Then
+                            If m_CheckFloatRGB Is Nothing And m_hasFloatRGB = True And Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 1).value, CheckTypes.RGBFloat) And Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 2).value, CheckTypes.RGBFloat) And Match.TypeTest(myParser.PolyPoints.ParseResults(end2 + 3).value, CheckTypes.RGBFloat) Then
 
-                                c = New VColor(ID, R, G, B)
+                                c = New VColor(ID, tDbl1, tDbl2, tDbl3)
                                 c.Alpha = [Def].Alpha
                                 [set] = True
 
