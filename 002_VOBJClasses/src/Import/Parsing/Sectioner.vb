@@ -126,11 +126,13 @@ Namespace Import.Parsing
                         Dim delItem As System.Windows.Forms.TreeNode = Nothing
                         ' An empty, childless section is dropped. Its parent is taken before
                         ' Remove, because a removed node no longer has a Parent.
-                        If node.Text = "" And node.GetNodeCount(False) = 0 Then
+                        If node.Text = "" And node.GetNodeCount(False) = 0 And node.Parent IsNot Nothing Then
                             delItem = node
                             rIDX = node.Index
                         End If
-                        node = node.Parent
+                        If node.Parent IsNot Nothing Then
+                            node = node.Parent
+                        End If
                         If rIDX > -1 Then
                             delItem.Remove()
                         End If
@@ -254,7 +256,7 @@ Namespace Import.Parsing
                             End If
                             ' VB Trim removes only spaces, so a leading CRLF can survive and is
                             ' stripped next.
-                            Pat2 = Trim(Mid(str, CurStart, CurEnd - CurStart - 1))
+                            Pat2 = Trim(Mid(str, CurStart, CurEnd - CurStart + 1))
                             If Pat2 <> "" Then
                                 If Left(Pat2, 2) = vbCrLf Then
                                     Pat2 = Pat2.Substring(2, Pat2.Length - 2)
@@ -289,7 +291,7 @@ Namespace Import.Parsing
                                 If CurStart = 0 Then
                                     CurStart = 1
                                 End If
-                                Pat2 = Trim(Mid(str, CurStart, CurEnd - CurStart - 1))
+                                Pat2 = Trim(Mid(str, CurStart, CurEnd - CurStart + 1))
                                 If Pat2 <> "" Then
                                     If Left(Pat2, 2) = vbCrLf Then
                                         Pat2 = Pat2.Substring(2, Pat2.Length - 2)
