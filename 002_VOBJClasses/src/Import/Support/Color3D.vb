@@ -60,7 +60,7 @@ Default Public ReadOnly Property RGBA(ByVal sCol As String) As Integer()
         Catch f2
             ' Any failure returns the whole default array, alpha included. Before GenNew2 runs,
             ' the palette is Nothing, so UBound throws and every lookup ends here.
-            sRet = DefaultRGBA
+            sRet = CType(DefaultRGBA.Clone(), Integer())
         End Try
         RGBA = sRet
     End Get
@@ -76,7 +76,7 @@ Public Function GenNew(ByVal sSourceFileName As String, ByVal sOBJData As String
 End Function
 Public Sub New()
     ' Gives the lookup a zero-filled fallback until GenNew2 replaces it.
-    ReDim DefaultRGBA(0 To 4)
+    ReDim DefaultRGBA(0 To 3)
 End Sub
 
 ''' <summary>
