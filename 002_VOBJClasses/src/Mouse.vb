@@ -52,13 +52,14 @@ Public Class Mouse
     End Sub
 
     ''' <summary>
-    ''' Only the device acquisition is released here.
+    ''' The device acquisition is released and the device is disposed here.
     ''' </summary>
     Public Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If Not Me._disposed Then
             If disposing Then
                 If Not (_device Is Nothing) Then
                     _device.Unacquire()
+                    _device.Dispose()
                 End If
             End If
         End If

@@ -183,6 +183,10 @@ Namespace Microsoft.DirectX.DirectInput
             m_mouseY = 0
         End Sub
 
+        Public Sub Dispose()
+            Unacquire()
+        End Sub
+
         Public Sub Poll()
             If Not m_acquired Then
                 Throw New NotAcquiredException()
