@@ -93,7 +93,7 @@ Namespace Lists
 
             Try
                 objSerializer.Serialize(objMemory, Me)
-                sHashCode = objSerializer.GetHashCode
+                sHashCode = BitConverter.ToString(System.Security.Cryptography.SHA256.Create().ComputeHash(objMemory.ToArray()))
 
             Catch objException As Exception
                 Support.StringFn.HandleException("Class: " & debugClassName & "." & debugName & " {" & debugType & ")", objException, "")
@@ -129,9 +129,9 @@ Namespace Lists
     Default Overloads Property Item(ByVal index As Integer, Optional ByVal org As Boolean = False) As VColor
         Get
             If org Then
-                ' A source number outside 0 to 500 falls back to the first stored color instead of
+                ' A source number outside the map's slots falls back to the first stored color instead of
                 ' throwing.
-                If index > 500 Or index < 0 Then
+                If index > innerColDup.Count - 1 Or index < 0 Then
                     Return innerCol(0)
                 Else
                     Return innerCol(innerColDup(index) - 1)
@@ -269,9 +269,8 @@ Namespace Lists
 
         For Each i As VColor In Me.innerCol
             If New ColorCompare().Equals(i, item) Then
-                ' This relies on ID being position + 1. After reordering or Remove, it can return
-                ' a different entry than the match i.
-                rt = Me.innerCol(i.ID - 1)
+                ' The matching stored entry i itself is returned.
+                rt = i
                 Exit For
             End If
         Next
@@ -313,9 +312,9 @@ Namespace Lists
 
     Public Sub AddByRef(ByRef item As VColor)
 
-        ' IDs outside 0 to 500 are rejected with a warning because they index the 500-slot
+        ' IDs outside 0 to 499 are rejected with a warning because they index the 500-slot
         ' source-number map.
-        If item.ID > 500 Or item.ID < 0 Then
+        If item.ID > innerColDup.Count - 1 Or item.ID < 0 Then
             sysMessages.AddWarning(String.Format("Color ID: {0} is too large or too small and cannot be processed.", item.ID))
             Exit Sub
         End If

@@ -218,7 +218,7 @@ Namespace Lists
                     ' Serializing the whole list fails unless everything it reaches is
                     ' serializable. On failure Nothing is returned.
                     formatter.Serialize(mStream, Me)
-                    retval = formatter.GetHashCode
+                    retval = BitConverter.ToString(System.Security.Cryptography.SHA256.Create().ComputeHash(mStream.ToArray()))
                 Catch ex As Exception
                     HandleException("Class: " & debugClassName & "." & debugName & " {" & debugType & ")", ex, FFF)
                     Return Nothing

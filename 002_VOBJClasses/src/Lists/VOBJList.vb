@@ -387,7 +387,7 @@ Namespace Lists
             Try
 
                 bf.Serialize(ms, Me)
-                sRet = CStr(bf.GetHashCode)
+                sRet = BitConverter.ToString(System.Security.Cryptography.SHA256.Create().ComputeHash(ms.ToArray()))
 
             Catch ex As Exception
 

@@ -716,7 +716,7 @@ Namespace Objects
                 Try
                     BF.Serialize(memstr, Me)
 
-                    hashstr = CStr(BF.GetHashCode)
+                    hashstr = BitConverter.ToString(System.Security.Cryptography.SHA256.Create().ComputeHash(memstr.ToArray()))
 
                 Catch ex As Exception
                     StringFn.HandleException("Class: " & debugClassName & "." & debugName & " {" & debugType & ")", ex, "")
