@@ -110,7 +110,7 @@ Public Class EdgeList
             Dim sret As String = ""
             Try
                 bf.Serialize(ms, Me)
-                sret = bf.GetHashCode()
+                sret = Convert.ToBase64String(System.Security.Cryptography.SHA256.Create().ComputeHash(ms.ToArray()))
             Catch ex As Exception
                 Dim errstr As String = "Class: " + debugClassName + "." + debugName + " {" + debugType + ")"
                 StringFn.HandleException(errstr, ex, "")
@@ -321,7 +321,7 @@ Public Class EdgeList
             tedge = Me.innerCol(i)
 
             If ecomp2.Equals(tedge, item) Then
-                Me.innerCol.RemoveAt(i)
+                Me.RemoveAt(i)
                 retval = True
                 Exit For
             End If
