@@ -50,6 +50,7 @@ Namespace Objects
         End Get
         Set(ByVal value As AnimX)
             m_AnimXCfg.Anim = value
+            m_AnimXCfg.hasAnim = False
             ' Only a non-null value marks the axis and the group as animated.
             If value IsNot Nothing Then
                 m_HasAnim = True
@@ -64,6 +65,7 @@ Namespace Objects
         End Get
         Set(ByVal value As AnimY)
             m_AnimYCfg.Anim = value
+            m_AnimYCfg.hasAnim = False
             If value IsNot Nothing Then
                 m_HasAnim = True
                 m_AnimYCfg.hasAnim = True
@@ -77,6 +79,7 @@ Namespace Objects
         End Get
         Set(ByVal value As AnimZ)
             m_AnimZCfg.Anim = value
+            m_AnimZCfg.hasAnim = False
             If value IsNot Nothing Then
                 m_HasAnim = True
                 m_AnimZCfg.hasAnim = True
