@@ -471,8 +471,8 @@ Private Sub Init()
             Next
             Array.Sort(Ar)
             txt = ""
-            For i = 0 To UBound(Ar) - 1
-                If i < UBound(Ar) - 1 Then
+            For i = 0 To UBound(Ar)
+                If i < UBound(Ar) Then
                     If Not Ar(i) = Ar(i + 1) Then txt = txt & "-" & Ar(i)
                 Else
                     txt = txt & "-" & Ar(i)
@@ -500,8 +500,8 @@ Private Sub Init()
     End Sub
 
     ''' <summary>
-    ''' Only the disposing = False path releases corner usage; Dispose() passes True, which swaps in
-    ''' empty lists and zero bounds and leaves usage counts unchanged.
+    ''' Both paths release corner usage; Dispose() passes True, which then also swaps in
+    ''' empty lists and zero bounds.
     ''' </summary>
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If Not disposing Then
@@ -510,6 +510,10 @@ Private Sub Init()
                 m_polys(i).RemovePolyUsage()
             Next
         Else
+            Dim j As Integer
+            For j = 0 To m_polys.Count - 1
+                m_polys(j).RemovePolyUsage()
+            Next
             m_polys = New System.Collections.ArrayList
             m_Points = New List(Of Integer)
             m_SortedPoints = New List(Of Integer)
