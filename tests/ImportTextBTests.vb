@@ -94,4 +94,14 @@ Public Class ImportTextBTests
         Assert.Equal(4, l(0).DataCount)
         Assert.Equal(4, l(0).PolyCount)
     End Sub
+
+    <Fact>
+    Public Sub VobjColourWithIdAndFractionsKeepsItsId()
+        ' Colour 2 is given as fractions; the last polygon uses it.
+        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".vobj")
+        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("vobj_tetra.vobj")).Replace("Colors=1", "Colors=2").Replace("Color 1,0,0,255", "Color 1,0,0,255" & vbCrLf & "Color 2,0.5,0.25,1.0").Replace("Poly 1,2,3,1,1,", "Poly 1,2,3,1,2,"))
+        Dim importer As String = ""
+        Dim c = Load(src, importer)(0).Surfaces(3).Color
+        Assert.Equal({128, 64, 255}, {c.R, c.G, c.B})
+    End Sub
 End Class

@@ -50,7 +50,7 @@ Namespace Objects
             'float
             m_ColorMatches.Add(New Matches.Match("^(\d{1,2})(\,((1\.{0,1}0*)|(0\.|\.)\d*)){3}$", regex_options))
             '   pattern to separate the values if the string is checked as valid
-            m_ColorMatches.AddParser(New Matches.Parser("((1\.{0,1}0*)|(0\.|\.)\d*)", CheckTypes.RGBFloat, regex_options, -1, False, -1, False, Nothing))
+            m_ColorMatches.AddParser(New Matches.Parser("(^\d{1,2}|(1\.{0,1}0*)|(0\.|\.)\d*)", CheckTypes.ScientificFloat, regex_options, -1, False, -1, False, Nothing))
             '
             '
             m_ColorMatches.Add(New Matches.Match("^(((1\.{0,1}0*)|(0\.|\.)\d*)\,){2}((1\.{0,1}0*)|(0\.|\.)\d*)$", regex_options))
