@@ -373,7 +373,7 @@ Namespace Objects
         ''' The copy gets ID 0 and an empty comment.
         ''' </summary>
         Public Function Replicate() As VVertex
-            Dim NewVert As New VVertex(0, X, Y, Z, U, V, W)
+            Dim NewVert As New VVertex(0, X, Y, Z, m_Ball, m_Size, m_Alpha)
             Return NewVert
         End Function
         ''' <summary>
