@@ -138,6 +138,7 @@ Namespace Outputs
             Dim cng As Integer = 0
 
 
+            m_Mesh.Clear()
             m_Mesh.Add("#Produced by VOBJ Tool by Jane Doe")
             m_Mesh.Add("#Object name %MyObject%")
             m_Mesh.Add("ModelBegin")
@@ -235,6 +236,9 @@ Namespace Outputs
         Public Sub Generate(ByVal poly As Lists.PolyList, ByVal points As Lists.PointList)
             m_Polygons = poly
             m_Points = points
+            m_Mesh.Clear()
+            m_ClumpsCount = 0
+            ReDim m_Clumps(m_ClumpsCount)
             m_Polygons.Sort(New Lists.PolyList.PolygonMaterialComparer)
             Windows.Forms.Application.DoEvents()
             Dim pb As New Objects.Polygon(0, 0, 0, 0, 0, 1, 255, 10, ""), c As Objects.VColor, m As Clump, pp As New Objects.Polygon(0, 0, 0, 0, 0, 1, 255, 10, ""), v As New Objects.VVertex(0, 0, 0, 0, ""), f As New Objects.VVertex(0, 0, 0, 0, ""), fv As New Objects.VVertex(0, 0, 0, 0, ""), vv As New Objects.VVertex(0, 0, 0, 0, "")
