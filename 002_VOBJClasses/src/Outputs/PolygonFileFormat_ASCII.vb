@@ -48,6 +48,7 @@ Namespace Outputs
         'Makes New Mesh with points and poly.
         Public Sub Generate(ByVal poly As VOBJClasses.Lists.PolyList, ByVal points As VOBJClasses.Lists.PointList)
             m_Polygons = poly : m_Points = points
+            m_Mesh.Clear()
 
             'General Data
 
