@@ -79,6 +79,10 @@ Namespace Outputs
             m_Polygons = poly
             m_Points = points
 
+            m_Mesh.Clear()
+            m_ClumpsCount = 0
+            ReDim m_Clumps(m_ClumpsCount)
+
             ' Sorting puts polygons of equal material next to each other. A new clump starts only
             ' when the material differs from the previous polygon, so unsorted input would give
             ' several shapes for one material.
