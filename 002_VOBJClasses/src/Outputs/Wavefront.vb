@@ -105,6 +105,8 @@ Namespace Outputs
                 PointLog(iX) = 0
                 Application.DoEvents()
             Next
+            m_Mesh.Clear()
+            m_Material.Clear()
             matcnt = 0 ' Material library count
             iVertexCounter = 0   ' Vertex Counter
             sPolyDefs = ""
