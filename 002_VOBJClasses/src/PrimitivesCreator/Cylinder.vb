@@ -479,8 +479,8 @@ Step300:
                     'VOBJ color methods have to be 1-based in regard to color index.
                     Case 0 'Single color
                         RcolorNum = 1
-                        UniqueFCol = 2
-                        CColNum = 3
+                        UniqueFCol = 1
+                        CColNum = 1
 
                     Case 1 'Color Loop Method
                         'Build loops of colors with a segment per color
