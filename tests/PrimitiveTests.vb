@@ -192,4 +192,22 @@ Public Class PrimitiveTests
             Assert.Equal(New Double() {25, -50, 75}, New Double() {Math.Round(o.Points(i).X - made(0).Points(i).X, 6), Math.Round(o.Points(i).Y - made(0).Points(i).Y, 6), Math.Round(o.Points(i).Z - made(0).Points(i).Z, 6)})
         Next
     End Sub
+
+    ''' <summary>
+    ''' All eight faces of the gem turn the same way, as seen from its centre.
+    ''' </summary>
+    <Fact>
+    Public Sub GemFacesAllTurnTheSameWay()
+        Dim o As VOBJ = New PrimitivesList(True).Find(Function(g) g.ObjectName = "Gem (Octahedron)").Generate()
+        Dim signs As New HashSet(Of Integer)
+        For i As Integer = 0 To o.Surfaces.Count - 1
+            Dim a = o.Surfaces(i).P1V, b = o.Surfaces(i).P2V, c = o.Surfaces(i).P3V
+            ' (b - a) x (c - a) against the face centre; the gem is centred on the origin.
+            Dim nx = (b.Y - a.Y) * (c.Z - a.Z) - (b.Z - a.Z) * (c.Y - a.Y)
+            Dim ny = (b.Z - a.Z) * (c.X - a.X) - (b.X - a.X) * (c.Z - a.Z)
+            Dim nz = (b.X - a.X) * (c.Y - a.Y) - (b.Y - a.Y) * (c.X - a.X)
+            signs.Add(Math.Sign(nx * (a.X + b.X + c.X) + ny * (a.Y + b.Y + c.Y) + nz * (a.Z + b.Z + c.Z)))
+        Next
+        Assert.Equal(1, signs.Count)
+    End Sub
 End Class

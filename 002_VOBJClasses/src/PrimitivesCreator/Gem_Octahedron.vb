@@ -109,10 +109,10 @@ Step110:
                 Addpoly(4, 1, 2, 4, 2, "", False, 0, 0)
                 Addpoly(4, 2, 3, 4, 1, "", False, 0, 0)
                 Addpoly(4, 3, 0, 4, 2, "", False, 0, 0)
-                Addpoly(5, 0, 1, 5, 2, "", False, 0, 0)
-                Addpoly(5, 1, 2, 5, 1, "", False, 0, 0)
-                Addpoly(5, 2, 3, 5, 2, "", False, 0, 0)
-                Addpoly(5, 3, 0, 5, 1, "", False, 0, 0)
+                Addpoly(5, 1, 0, 5, 2, "", False, 0, 0)
+                Addpoly(5, 2, 1, 5, 1, "", False, 0, 0)
+                Addpoly(5, 3, 2, 5, 2, "", False, 0, 0)
+                Addpoly(5, 0, 3, 5, 1, "", False, 0, 0)
 
             Catch exc As Exception
                 StringFn.HandleException("Class: " & debugClassName & "." & debugName & " {" & _
