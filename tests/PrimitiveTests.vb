@@ -210,4 +210,16 @@ Public Class PrimitiveTests
         Next
         Assert.Equal(1, signs.Count)
     End Sub
+
+    ''' <summary>
+    ''' A-segments 0 for a sphere is raised to 2, as odd counts are raised by one.
+    ''' </summary>
+    <Fact>
+    Public Sub SphereWithZeroASegmentsStillGenerates()
+        Dim p As PrimitivesCreatorBase = New PrimitivesList(True).Find(Function(g) g.ObjectName = "Sphere")
+        Dim x As NewObjGen = p.Extra
+        x.Seg1Def = 0
+        p.Extra = x
+        Assert.Equal(40, p.Generate().PolyCount)
+    End Sub
 End Class

@@ -66,10 +66,10 @@ Namespace PrimitivesCreator
                 Bone1 = 0
                 Bone2 = 0
 
-                ' Math.Round on a Double rounds halves to even. WidthDef 401 gives iX1 200, and
-                ' WidthDef 402 gives 201 and 100, which is not exactly 2:1.
-                iX1 = Math.Round(MyClass.Extra.WidthDef / 2, 0)
-                iX2 = Math.Round(MyClass.Extra.WidthDef / 2, 0) * -1
+                ' Math.Round on a Double rounds halves to even. iX1 is twice the rounded quarter
+                ' width, so WidthDef 402 gives 200 and 100, which is exactly 2:1.
+                iX1 = Math.Round(MyClass.Extra.WidthDef / 4, 0) * 2
+                iX2 = Math.Round(MyClass.Extra.WidthDef / 4, 0) * 2 * -1
 
                 dX1 = MyClass.Extra.WidthDef / 2
                 ' iY1 is half of iX1. WidthDef 400 gives axis points at ±200 and cube corners at
@@ -216,7 +216,10 @@ Namespace PrimitivesCreator
                 Main.sysMessages.AddWarning(String.Format("Only use Even Segmentation for a Sphere. A-Segment Auto-Adjusted to {0}.", DefSeg1))
             Else
                 blnEvenSegment = False
-
+                If DefSeg1 = 0 Then
+                    DefSeg1 = 2
+                    Main.sysMessages.AddWarning(String.Format("A-Segment cannot be zero for a Sphere. A-Segment Auto-Adjusted to {0}.", DefSeg1))
+                End If
             End If
 
             If (DefSeg2 Mod 2) <> 0 Then 'if it not an even number
@@ -256,8 +259,8 @@ Namespace PrimitivesCreator
 
             GenerateColors(Bcount, ColorSchema)
 
-            ' A DefSeg1 of 0 stays even, so stepX becomes infinite. Putting it into the Integer I1
-            ' at the first ring then throws, and this method has no handler around that.
+            ' A DefSeg1 of 0 is raised to 2 above, so stepX stays finite when it is put into the
+            ' Integer I1 at the first ring.
             stepX = Math.Round(180 / DefSeg1, 2)
             stepY = Math.Round(360 / DefSeg2, 2)
 
