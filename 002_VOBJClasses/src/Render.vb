@@ -322,19 +322,19 @@ Public Class Render
                 'Failed... try using reference rasterizer device
                 m_Device = New Microsoft.DirectX.Direct3D.Device(0, Microsoft.DirectX.Direct3D.DeviceType.Reference, m_pict3d, Microsoft.DirectX.Direct3D.CreateFlags.SoftwareVertexProcessing,
                                                                                               New Microsoft.DirectX.Direct3D.PresentParameters() {present_params})
-                AddHandler Me.m_Device.DeviceLost, AddressOf OnDeviceLost
-
-                'add the following two eventhandlers for every form that requires to make any changes to the device 
-                AddHandler Me.m_Device.DeviceReset, AddressOf OnDeviceReset
-                AddHandler Me.m_Device.Disposing, AddressOf OnDeviceDisposing
-                'call the reset method once now to finish the device setup
-                Me.OnDeviceReset(Me.m_pict3d, Nothing)
             Catch ex
                 Main.sysMessages.AddError("Direct3D Error! Error initializing Direct3D: " & ex.Message)
                 Return False ' If an error occurs in initializing DirectX,
             End Try
 
         End If
+        AddHandler Me.m_Device.DeviceLost, AddressOf OnDeviceLost
+
+        'add the following two eventhandlers for every form that requires to make any changes to the device 
+        AddHandler Me.m_Device.DeviceReset, AddressOf OnDeviceReset
+        AddHandler Me.m_Device.Disposing, AddressOf OnDeviceDisposing
+        'call the reset method once now to finish the device setup
+        Me.OnDeviceReset(Me.m_pict3d, Nothing)
         ' Lighting is off because PositionColored vertices carry their own colour and no normals.
         m_Device.RenderState.Lighting = False
         m_Device.RenderState.ZBufferEnable = True
@@ -427,6 +427,9 @@ Public Class Render
             ' below match the buffer size.
             NUM_TRIANGLES = (Vo.PolyCount - Vo.Numtriangles) * 2 + Vo.Numtriangles
             NUM_POINTS = 3 * NUM_TRIANGLES
+            If Not (m_VertexBuffer Is Nothing) Then
+                m_VertexBuffer.Dispose()
+            End If
             m_VertexBuffer = New Microsoft.DirectX.Direct3D.VertexBuffer(GetType(Microsoft.DirectX.Direct3D.CustomVertex.PositionColored), NUM_POINTS, m_Device, 0, Microsoft.DirectX.Direct3D.CustomVertex.PositionColored.Format, Microsoft.DirectX.Direct3D.Pool.Default)
 
             ' Lock(0, 0) locks the whole buffer, and it stays locked until every triangle is
@@ -540,13 +543,14 @@ Public Class Render
         If m_PointMode Then
             ' Each point draws a sprite from mTextures, chosen by mBalls, at position mBobs. So
             ' mBalls entries must be 0 to 7, and NUM_POINTS must not exceed 10001, the array size.
-            For i As Integer = 0 To NUM_POINTS - 1
-                Dim Sprite As New Microsoft.DirectX.Direct3D.Sprite(Me.m_Device)
+            Using Sprite As New Microsoft.DirectX.Direct3D.Sprite(Me.m_Device)
+                For i As Integer = 0 To NUM_POINTS - 1
 
-                Sprite.Begin(Microsoft.DirectX.Direct3D.SpriteFlags.AlphaBlend)
-                Sprite.Draw(Me.mTextures(mBalls(i)), System.Drawing.Rectangle.Empty, New Microsoft.DirectX.Vector3(0, 0, 0), mBobs(i), System.Drawing.Color.Black)
-                Sprite.End()
-            Next
+                    Sprite.Begin(Microsoft.DirectX.Direct3D.SpriteFlags.AlphaBlend)
+                    Sprite.Draw(Me.mTextures(mBalls(i)), System.Drawing.Rectangle.Empty, New Microsoft.DirectX.Vector3(0, 0, 0), mBobs(i), System.Drawing.Color.Black)
+                    Sprite.End()
+                Next
+            End Using
         End If
         ' End the scene
         m_Device.EndScene()
@@ -657,7 +661,8 @@ Public Class Render
                     ' hook the application idle event 
                     AddHandler Application.Idle, AddressOf Me.OnApplicationIdle
                 Catch ex As Exception
-
+                    Main.sysMessages.AddError("Render Error! Error starting rendering: " & ex.Message)
+                    Return
                 End Try
 
             End If
@@ -678,6 +683,14 @@ Public Class Render
         HiResTimer.StopTimer()
         RemoveHandler Application.Idle, AddressOf Me.OnApplicationIdle
         bRunning = False
+        If Not (Me.m_mouse Is Nothing) Then
+            Me.m_mouse.Dispose()
+            Me.m_mouse = Nothing
+        End If
+        If Not (Me.m_keyboard Is Nothing) Then
+            Me.m_keyboard.Dispose()
+            Me.m_keyboard = Nothing
+        End If
 
     End Sub
     Private Function DegToRad(ByVal Deg As Double) As Single
@@ -689,12 +702,9 @@ Public Class Render
         Me.m_mouse.Poll()
 
         If (Me.m_keyboard.State(Microsoft.DirectX.DirectInput.Key.Escape)) Then
-            If Not (Me.m_mouse Is Nothing) Then
-                Me.m_mouse.Dispose()
-            End If
-            If Not (Me.m_keyboard Is Nothing) Then
-                Me.m_keyboard.Dispose()
-            End If
+            ' StopRender releases the input devices.
+            StopRender()
+            Return
 
         End If
 

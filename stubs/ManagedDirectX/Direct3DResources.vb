@@ -259,6 +259,8 @@ Namespace Microsoft.DirectX.Direct3D
     End Class
 
     Public Class Sprite
+        Implements IDisposable
+
         Public Sub New(ByVal device As Device)
         End Sub
 
@@ -273,7 +275,7 @@ Namespace Microsoft.DirectX.Direct3D
         Public Sub [End]()
         End Sub
 
-        Public Sub Dispose()
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 
