@@ -12,12 +12,17 @@ Public Class SoundDevice
     ''' Initializes a new instance of the SoundDevice class.
     ''' </summary>
     Public Sub New(ByVal parentForm As Form)
-        ' A failure here is swallowed, leaving AudioDevice Nothing or a device without a
-        ' cooperative level. Priority level ties the device to parentForm's window.
+        ' A failure here releases any partly created device and is rethrown to the
+        ' caller. Priority level ties the device to parentForm's window.
         Try
             m_device = New Device()
             m_device.SetCooperativeLevel(parentForm, CooperativeLevel.Priority)
         Catch
+            If Not (m_device Is Nothing) Then
+                m_device.Dispose()
+                m_device = Nothing
+            End If
+            Throw
         End Try
     End Sub
 

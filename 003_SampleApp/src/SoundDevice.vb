@@ -15,13 +15,17 @@ Public Class SoundDevice
     End Property
 
     Public Sub New(ByVal parentForm As System.Windows.Forms.Form)
-        ' Any failure here is swallowed. AudioDevice may then be Nothing, or may have no
-        ' cooperative level set.
+        ' A failure here releases any partly created device and is rethrown to the caller.
         Try
             m_device = New Device
             ' The Priority cooperative level ties the device to the window of parentForm.
             m_device.SetCooperativeLevel(parentForm, CooperativeLevel.Priority)
         Catch
+            If Not m_device Is Nothing Then
+                m_device.Dispose()
+                m_device = Nothing
+            End If
+            Throw
         End Try
     End Sub
 
