@@ -28,8 +28,8 @@ Public Class SoundEffects
         desc.ControlEffects = True
         desc.Mute3DAtMaximumDistance = True
 
-        ' If loading fails the exception is swallowed and both buffers stay Nothing. Every
-        ' later member that touches them will then throw.
+        ' If loading fails the exception is passed on to the caller, so no instance with
+        ' Nothing buffers is returned.
         Try
             Me.m_secondaryBuffer = New SecondaryBuffer(soundFile, desc, soundDevice.AudioDevice)
 
@@ -39,6 +39,7 @@ Public Class SoundEffects
             Me.m_3dBuffer.Mode = Mode3D.Normal
             Me.m_3dBuffer.MaxDistance = 10000.0F
         Catch
+            Throw
         End Try
 
         ' Dim effects(0) holds exactly one element. The reverb therefore sits at index 0,
