@@ -27,6 +27,7 @@ Friend Class SoundListener
 		Dim currentDirection As Matrix = Matrix.RotationYawPitchRoll(yaw, pitch, roll)
            m_listenerSettings.OrientFront = Vector3.TransformCoordinate(m_front, currentDirection)
            m_listenerSettings.OrientTop = Vector3.TransformCoordinate(m_top, currentDirection)
+           m_listener3d.Orientation = New Listener3DOrientation(m_listenerSettings.OrientFront, m_listenerSettings.OrientTop)
 
            m_listener3d.CommitDeferredSettings()
 	End Sub

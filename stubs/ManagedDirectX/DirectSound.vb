@@ -130,6 +130,7 @@ Namespace Microsoft.DirectX.DirectSound
 
         Public Property Position As Vector3
         Public Property Velocity As Vector3
+        Public Property Orientation As Listener3DOrientation
 
         Public Sub CommitDeferredSettings()
         End Sub
@@ -137,6 +138,16 @@ Namespace Microsoft.DirectX.DirectSound
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
+
+    Public Structure Listener3DOrientation
+        Public Front As Vector3
+        Public Top As Vector3
+
+        Public Sub New(ByVal front As Vector3, ByVal top As Vector3)
+            Me.Front = front
+            Me.Top = top
+        End Sub
+    End Structure
 
     Public Structure Listener3DSettings
         Public OrientFront As Vector3
