@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.Runtime.Serialization
 
 Namespace Support
 ''' <summary>
@@ -20,13 +21,13 @@ Public Class Messages
     ''' Handlers are kept in plain lists. The same delegate added twice runs twice, and Remove drops
     ''' only one copy.
     ''' </summary>
-    <EditorBrowsable(EditorBrowsableState.Never)>
+    <EditorBrowsable(EditorBrowsableState.Never), NonSerialized()>
     Dim erreventshandlers As New ArrayList()
-    <EditorBrowsable(EditorBrowsableState.Never)>
+    <EditorBrowsable(EditorBrowsableState.Never), NonSerialized()>
     Dim infoeventshandlers As New ArrayList()
-    <EditorBrowsable(EditorBrowsableState.Never)>
+    <EditorBrowsable(EditorBrowsableState.Never), NonSerialized()>
     Dim warneventshandlers As New ArrayList()
-    <EditorBrowsable(EditorBrowsableState.Never)>
+    <EditorBrowsable(EditorBrowsableState.Never), NonSerialized()>
     Dim debugeventshandlers As New ArrayList()
 
     Public Delegate Sub ErrorMessage(ByVal sMsg As String)
@@ -99,6 +100,14 @@ Public Class Messages
 
     Public Sub New()
         ClearAll()
+    End Sub
+
+    <OnDeserialized()>
+    Private Sub OnDeserializedMessages(ByVal context As StreamingContext)
+        erreventshandlers = New ArrayList()
+        infoeventshandlers = New ArrayList()
+        warneventshandlers = New ArrayList()
+        debugeventshandlers = New ArrayList()
     End Sub
     ''' <summary>
     ''' Returns the live stack, not a copy, so changes made by the caller affect this object.
