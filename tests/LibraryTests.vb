@@ -49,4 +49,13 @@ Public Class LibraryTests
         Assert.Equal(src.DataCount, back(0).DataCount)
         Assert.Equal(src.PolyCount, back(0).PolyCount)
     End Sub
+
+    <Fact>
+    Public Sub SingleSortOrdersKeysAndPointersTogether()
+        Dim keys() As Single = {2.5F, 1.5F}
+        Dim pointers() As Integer = {0, 1}
+        Call New VOBJClasses.Support.math3d().SingleSort(keys, pointers, 0, 1)
+        Assert.Equal(New Single() {1.5F, 2.5F}, keys)
+        Assert.Equal(New Integer() {1, 0}, pointers)
+    End Sub
 End Class

@@ -58,7 +58,7 @@ Namespace Support
     End Function
     Public Shared ReadOnly Property PI() As Double
         Get
-            Return 3.1415626
+            Return Math.PI
         End Get
     End Property
     Public ReadOnly Property constant() As Double
@@ -631,14 +631,14 @@ Namespace Support
 
     End Sub
 
-    Public Sub IntegerSwap(ByVal A As Integer, ByVal B As Integer)
+    Public Sub IntegerSwap(ByRef A As Integer, ByRef B As Integer)
         Dim Temp As Integer
         Temp = A
         A = B
         B = Temp
     End Sub
 
-    Public Sub SingleSwap(ByVal A As Single, ByVal B As Single)
+    Public Sub SingleSwap(ByRef A As Single, ByRef B As Single)
         Dim Temp As Single
         Temp = A
         A = B
