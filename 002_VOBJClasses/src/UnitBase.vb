@@ -45,7 +45,7 @@ Public MustInherit Class UnitBase
         ' The world transform above scales about the mesh origin and then moves it. For
         ' example, scale 2 at (10,0,0) maps vertex (1,0,0) to (12,0,0). Subset i is drawn with
         ' material i and texture i.
-        While i < m_meshMaterials.Length
+        While m_meshMaterials IsNot Nothing AndAlso i < m_meshMaterials.Length
             ' Sets the material of this part.
             m_device.Material = m_meshMaterials(i)
             ' Sets the texture of this part.
@@ -126,8 +126,15 @@ Public MustInherit Class UnitBase
 
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If Not _disposed Then
-            ' Only the mesh is released, and a second call does nothing.
+            ' The mesh and its textures are released, and a second call does nothing.
             m_mesh.Dispose()
+            If m_meshTextures IsNot Nothing Then
+                For Each texture As Microsoft.DirectX.Direct3D.Texture In m_meshTextures
+                    If texture IsNot Nothing Then
+                        texture.Dispose()
+                    End If
+                Next
+            End If
         End If
         _disposed = True
     End Sub
@@ -139,8 +146,8 @@ Public MustInherit Class UnitBase
         m_mesh = Microsoft.DirectX.Direct3D.Mesh.FromFile(m_meshFile, Microsoft.DirectX.Direct3D.MeshFlags.Managed, m_device, materials)
 
         If materials IsNot Nothing AndAlso materials.Length > 0 Then
-            m_meshTextures = New Microsoft.DirectX.Direct3D.Texture(materials.Length) {}
-            m_meshMaterials = New Microsoft.DirectX.Direct3D.Material(materials.Length) {}
+            m_meshTextures = New Microsoft.DirectX.Direct3D.Texture(materials.Length - 1) {}
+            m_meshMaterials = New Microsoft.DirectX.Direct3D.Material(materials.Length - 1) {}
             Dim materialNumber As Integer = 0
             While materialNumber < materials.Length
                 m_meshMaterials(materialNumber) = materials(materialNumber).Material3D

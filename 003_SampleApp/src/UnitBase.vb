@@ -162,6 +162,7 @@ Public MustInherit Class UnitBase
             = Matrix.Multiply(Matrix.Scaling(m_scale, m_scale, m_scale), Matrix.Translation(m_position.X, m_position.Y, m_position.Z))
 
         ' There is one draw per subset, so material i and texture i must belong to attribute i.
+        If m_meshMaterials Is Nothing Then Exit Sub
         For i As Integer = 0 To m_meshMaterials.Length - 1
             m_device.Material = m_meshMaterials(i)
             m_device.SetTexture(0, m_meshTextures(i))

@@ -240,6 +240,9 @@ Namespace Microsoft.DirectX.Direct3D
         Public Function GetSurfaceLevel(ByVal level As Integer) As Surface
             Return New Surface(m_width, m_height)
         End Function
+
+        Public Sub Dispose()
+        End Sub
     End Class
 
     ''' <summary>
