@@ -6,8 +6,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
 <Serializable()> Partial Public Class About
     Inherits System.Windows.Forms.Form
 
-    Private pen As New Pen(m_borderColor, penWidth)
-
 #Region "Constants"
     Dim TheFont As New Font("Arial", 14)
     Private Shared ReadOnly penWidth As Single = 2
@@ -16,6 +14,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
     Private ev As System.Threading.AutoResetEvent = Nothing
 #End Region
     Private m_borderColor As Color = Color.Black
+    Private pen As New Pen(m_borderColor, penWidth)
 
 #Region "Public Properties"
     ''' <summary>
@@ -28,6 +27,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
         End Get
         Set(ByVal Value As Color)
             Me.m_borderColor = Value
+            Me.pen.Dispose()
             Me.pen = New Pen(Me.m_borderColor, penWidth)
             Me.Invalidate()
         End Set
@@ -122,12 +122,13 @@ Imports System.Runtime.Serialization.Formatters.Binary
         ' The Region is rebuilt on every paint, so it always follows the current Width, Height and
         ' Edge. Anything outside the path is neither shown nor clickable.
         Me.Region = New Drawing.Region(gPath)
+        gPath.Dispose()
     End Sub
     Private Sub DrawSingleBorder(ByVal graphics As Graphics)
         graphics.DrawArc(Me.pen, New Rectangle(0, 0, Me.Edge, Me.Edge), 180, 90)
         ' The -1 keeps the right and bottom arcs on the last pixel column and row, which are Width
         ' - 1 and Height - 1.
-        graphics.DrawArc(Me.pen, New Rectangle(Me.Width - Me.Edge - 1, -1, Me.Edge, Me.Edge), 270, 90)
+        graphics.DrawArc(Me.pen, New Rectangle(Me.Width - Me.Edge - 1, 0, Me.Edge, Me.Edge), 270, 90)
         graphics.DrawArc(Me.pen, New Rectangle(Me.Width - Me.Edge - 1, Me.Height - Me.Edge - 1, Me.Edge, Me.Edge), 0, 90)
         graphics.DrawArc(Me.pen, New Rectangle(0, Me.Height - Me.Edge - 1, Me.Edge, Me.Edge), 90, 90)
 

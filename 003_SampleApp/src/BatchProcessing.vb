@@ -131,7 +131,7 @@ Public Class BatchProcessing
         'Right upper arc: -90 to 0 degrees
         'or using startAngle to sweepAngle: 270 to 90 degrees
         graphics.DrawArc(pen, _
-            New Drawing.Rectangle(Me.Width - Me.Edge - 1, -1, Me.Edge, Me.Edge), _
+            New Drawing.Rectangle(Me.Width - Me.Edge - 1, 0, Me.Edge, Me.Edge), _
             270, 90)
         'Right lower arc: 0 to 90 degrees
         graphics.DrawArc(pen, _

@@ -140,7 +140,7 @@ Public Class ProgramUpdates
 
         graphics.DrawArc(pen, New Rectangle(0, 0, Edge, Edge), 180S, 90S)
 
-        graphics.DrawArc(pen, New Rectangle(Width - Edge - 1, -1, Edge, Edge), 270S, 90S)
+        graphics.DrawArc(pen, New Rectangle(Width - Edge - 1, 0, Edge, Edge), 270S, 90S)
 
         graphics.DrawArc(pen, New Rectangle(Width - Edge - 1, Height - Edge - 1, Edge, Edge), 0S, 90S)
 
