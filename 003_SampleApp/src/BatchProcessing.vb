@@ -12,14 +12,16 @@ Public Class BatchProcessing
         Set(ByVal Value As System.Drawing.Color)
             m_borderColor = Value
             ' Paint code only reads this field, so a colour change means a new pen plus a repaint.
+            Dim oldPen As Drawing.Pen = pen
             pen = New Drawing.Pen(m_borderColor, penWidth)
+            If oldPen IsNot Nothing Then oldPen.Dispose()
             Me.Invalidate()
         End Set
     End Property
 
     Private _edge As Integer = 100
-    Private pen As Drawing.Pen = New Drawing.Pen(m_borderColor, penWidth)
     Private m_borderColor As System.Drawing.Color = Drawing.Color.Black
+    Private pen As Drawing.Pen = New Drawing.Pen(m_borderColor, penWidth)
 
     Public Property Edge() As Integer
         Get
@@ -116,6 +118,7 @@ Public Class BatchProcessing
 
         'Set this to the Region of the window.
         Me.Region = New Drawing.Region(Pathy)
+        Pathy.Dispose()
     End Sub
 
     Private Sub DrawSingleBorder(ByVal graphics As System.Drawing.Graphics)
@@ -204,5 +207,9 @@ MsgBoxStyle.YesNo, "Cancel Batch Processing") = MsgBoxResult.Yes Then
 
     Private Sub btnMiniM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMiniM.Click
         Me.SendToBack()
+    End Sub
+
+    Private Sub BatchProcessing_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If pen IsNot Nothing Then pen.Dispose()
     End Sub
 End Class
