@@ -38,7 +38,7 @@ Partial Class Fader
         Me.ClientSize = New System.Drawing.Size(1088, 320)
         Me.ControlBox = False
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.IsMdiContainer = True
+        Me.IsMdiContainer = False
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "Fader"
