@@ -445,6 +445,17 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub BracketsThatAreNoTagsStayInTheMessageAndThePaneStillDraws()
+        Dim f = CleanForm()
+        sysMessages.AddInfo("item [1] is [b]bold[/b] [i]and[/i] ends with [")
+        Assert.Contains("item [1] is bold and ends with [", f.mInfo.Text)
+        Using bmp As New Bitmap(f.mInfo.Width, f.mInfo.Height)
+            f.mInfo.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+        End Using
+        f.btnClearAll.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub AnInfoLogPastItsLimitIsAppendedToTheLogFile()
         Dim f = CleanForm()
         Dim logs() As String = {VOBJTOOL_PATHS.InfoLogPath, VOBJTOOL_PATHS.WarnLogPath, VOBJTOOL_PATHS.DebugLogPath}

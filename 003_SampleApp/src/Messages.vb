@@ -56,9 +56,6 @@ Sub AddFormattedRichText(ByVal rt As RichTextBox, ByVal str As String)
     Dim rlist As New Generic.List(Of sel)
     Dim ipos As Integer
 
-    Dim mbold As New Font(rt.Font, FontStyle.Bold)
-    Dim mitalic As New Font(rt.Font, FontStyle.Italic)
-    Dim munderline As New Font(rt.Font, FontStyle.Underline)
     Dim mend As Integer
     'setup formatting elements, append new elements here
     flist.Add(New fmts("b", fnts.bold))
@@ -67,7 +64,7 @@ Sub AddFormattedRichText(ByVal rt As RichTextBox, ByVal str As String)
     flist.Add(New fmts("e", fnts.err))
 
     ipos = InStr(str, "[", CompareMethod.Text)
-    mend = ipos + 1
+    mend = ipos - 1
 
     Do While ipos > 0
         If Mid(str, ipos + 1, 1) = "/" Then
@@ -98,8 +95,9 @@ Sub AddFormattedRichText(ByVal rt As RichTextBox, ByVal str As String)
         Dim rs As String = Right(str, Len(str) - mend)
 
         str = ls & rs
-        ipos = InStr(str, "[", CompareMethod.Text)
-        mend = ipos + 1
+        If mend < ipos Then ipos = ipos + 1
+        ipos = InStr(ipos, str, "[", CompareMethod.Text)
+        mend = ipos - 1
     Loop
 
     ' Offsets in rlist are relative to len_str, so the insert must happen before any span is
@@ -118,15 +116,17 @@ Sub AddFormattedRichText(ByVal rt As RichTextBox, ByVal str As String)
             rt.SelectionLength = rlist(i).toval - rlist(i).fromval
 
 
+            ' A font is made only for a span that needs it and is not disposed, because the box
+            ' may keep drawing with the font object it was given.
             Select Case (rlist(i).format)
                 Case fnts.bold
-                    rt.SelectionFont = mbold
+                    rt.SelectionFont = New Font(rt.Font, FontStyle.Bold)
                     rt.SelectionColor = Color.White
                 Case fnts.italic
-                    rt.SelectionFont = mitalic
+                    rt.SelectionFont = New Font(rt.Font, FontStyle.Italic)
                     rt.SelectionColor = Color.Yellow
                 Case fnts.underline
-                    rt.SelectionFont = munderline
+                    rt.SelectionFont = New Font(rt.Font, FontStyle.Underline)
                 ' [e] changes only the colour and keeps the current font. Underline keeps the
                 ' current colour.
                 Case fnts.err
