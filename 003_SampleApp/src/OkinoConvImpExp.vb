@@ -158,7 +158,7 @@
                 End If
             Next
         Else
-            If Not ext.Contains(ex) Then
+            If ex <> "" And Not ext.Contains(ex) Then
                 ext.Add(ex)
             End If
         End If
@@ -209,7 +209,7 @@ End Class
             Return CStr(obj(1))
         End Get
         Set(ByVal Value As String)
-            obj(1) = Value
+            obj(1) = Replace(Value, "|", "/", Compare:=CompareMethod.Text)
         End Set
     End Property
 
