@@ -223,7 +223,7 @@ Public Module OkinoSupport
 
                 End If
             Catch ex As Exception
-
+                sysMessages.AddError("Import Failed. " & ex.Message)
             End Try
         Else
             ' This is also reached when the server is absent or the file does not exist, since
@@ -309,7 +309,7 @@ Public Module OkinoSupport
                         End With
                     End If
                 Catch ex As Exception
-
+                    sysMessages.AddError("Export of File " & outfile & " failed. " & ex.Message)
                 End Try
             End If
         End If
