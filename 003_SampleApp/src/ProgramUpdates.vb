@@ -10,6 +10,7 @@ Public Class ProgramUpdates
         Set(ByVal value As Color)
             m_borderColor = value
             ' The pen is rebuilt so the next paint uses the new color.
+            pen.Dispose()
             pen = New Pen(m_borderColor, penWidth)
             Invalidate()
         End Set
@@ -133,7 +134,10 @@ Public Class ProgramUpdates
         ' The region clips the borderless form to the rounded path, so the corners are neither
         ' drawn nor clickable. It is rebuilt on every paint, so new Width, Height or Edge values
         ' take effect on the next repaint.
+        Dim oldRegion As Region = Region
         Region = New Region(gp)
+        If oldRegion IsNot Nothing Then oldRegion.Dispose()
+        gp.Dispose()
     End Sub
 
     Private Sub DrawSingleBorder(ByVal graphics As Graphics)
@@ -165,8 +169,8 @@ Public Class ProgramUpdates
 
     End Sub
 
-    Private pen As Pen = New Pen(m_borderColor, penWidth)
     Private m_borderColor As Color = Color.Black
+    Private pen As Pen = New Pen(m_borderColor, penWidth)
 
     Private Sub DrawBorder(ByVal graphics As Graphics)
         DrawSingleBorder(graphics)
