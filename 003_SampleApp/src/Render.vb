@@ -379,16 +379,17 @@ Imports System.Collections
             Try
                 m_Device = New Direct3D.Device(0, Direct3D.DeviceType.Reference, _
                     m_pict3d, CreateFlags.SoftwareVertexProcessing, New PresentParameters() {Params})
-                AddHandler m_Device.DeviceLost, AddressOf Me.OnDeviceLost
-                AddHandler m_Device.DeviceReset, AddressOf Me.OnDeviceReset
-                AddHandler m_Device.Disposing, AddressOf Me.OnDeviceDisposing
-                ' Call the custom event handler to handle the newly created device
-                OnDeviceReset(m_pict3d, Nothing)
             Catch e As Exception
                 sysMessages.AddError("Direct3D Error! Error initializing Direct3D: " & e.Message)
                 Return False
             End Try
         End If
+
+        AddHandler m_Device.DeviceLost, AddressOf Me.OnDeviceLost
+        AddHandler m_Device.DeviceReset, AddressOf Me.OnDeviceReset
+        AddHandler m_Device.Disposing, AddressOf Me.OnDeviceDisposing
+        ' Call the custom event handler to handle the newly created device
+        OnDeviceReset(m_pict3d, Nothing)
 
         m_Device.RenderState.Lighting = False
         m_Device.RenderState.ZBufferEnable = True
@@ -476,6 +477,7 @@ Imports System.Collections
         If m_Ready Then
             ' Only if initialised
             m_VO = Vo
+            m_AnimVertices = New List(Of AnimIdent)
             NUM_TRIANGLES = 0
             ' Quads (P1 <> P4) become two triangles and true triangles stay one, so this counts
             ' triangles, not surfaces. Example: 10 surfaces of which 4 are triangles gives (10 -
@@ -490,6 +492,7 @@ Imports System.Collections
 
 
             ' Now let's set up our vertexbuffers
+            If m_VertexBuffer IsNot Nothing Then m_VertexBuffer.Dispose()
             m_VertexBuffer = New VertexBuffer(GetType(CustomVertex.PositionColored), _
                 NUM_POINTS, m_Device, 0, PositionColored.Format, Pool.Default)
 
@@ -635,6 +638,7 @@ Imports System.Collections
             Dim yc As Double = Volist.UniCenterOffV.Y
             Dim zc As Double = Volist.UniCenterOffV.Z
 
+            If m_VertexBuffer IsNot Nothing Then m_VertexBuffer.Dispose()
             m_VertexBuffer = New VertexBuffer(GetType(CustomVertex.PositionColored), _
                 NUM_POINTS, m_Device, 0, PositionColored.Format, Pool.Default)
             vertices = m_VertexBuffer.Lock(0, 0)
@@ -806,6 +810,7 @@ Imports System.Collections
         Try
             If m_AnimVertices.Count > 0 Then
                 vertices = m_VertexBuffer.Lock(0, 0)
+                Try
                 For i = 0 To m_AnimVertices.Count - 1
                     Dim tempvect As New Vector3(0, 0, 0)
 
@@ -822,7 +827,9 @@ Imports System.Collections
                         vertices(vertexid).Z = vertices(vertexid).Z + tempvect.Z
                     End If
                 Next
-                m_VertexBuffer.Unlock()
+                Finally
+                    m_VertexBuffer.Unlock()
+                End Try
             End If
         Catch e As Exception
         End Try
@@ -982,10 +989,11 @@ Imports System.Collections
                     HiResTimer.Start()
 
                     AddHandler Application.Idle, AddressOf OnApplicationIdle
+                    bRunning = True
                 Catch e
+                    sysMessages.AddError("Error starting rendering: " & e.Message)
                 End Try
             End If
-            bRunning = True
         End If
 
     End Sub
@@ -1011,6 +1019,16 @@ Imports System.Collections
         ' Remove Application idle event
         RemoveHandler Application.Idle, AddressOf OnApplicationIdle
 
+        ' Release input devices; StartRender creates them again
+        If m_mouse IsNot Nothing Then
+            m_mouse.Dispose()
+            m_mouse = Nothing
+        End If
+        If m_keyboard IsNot Nothing Then
+            m_keyboard.Dispose()
+            m_keyboard = Nothing
+        End If
+
         ' Set running state to false
         bRunning = False
 
@@ -1031,13 +1049,9 @@ Imports System.Collections
             m_keyboard.Poll()
 
             If m_keyboard.State(Key.Escape) Then
-                If (Not (m_mouse) Is Nothing) Then
-                    m_mouse.Dispose()
-                End If
-
-                If (Not (m_keyboard) Is Nothing) Then
-                    m_keyboard.Dispose()
-                End If
+                ' StopRender releases the input devices.
+                StopRender()
+                Exit Sub
             End If
             If (m_mouse.State.X Or m_mouse.State.Y) <> 0 Then
             End If
@@ -1314,6 +1328,7 @@ Imports System.Collections
         ' The original surfaces that we need to restore after rendering onto the texture
         Dim originalRenderTarget As Surface
         Dim originalDepthStencil As Surface
+        Dim tempDepthStencil As Surface
         ' Create the texture
         tempTexture = New Texture( _
     m_Device, _
@@ -1334,8 +1349,9 @@ Imports System.Collections
         m_Device.SetRenderTarget(0, tempSurface)
 
         ' Create a depth stencil buffer which is the correct size
-        m_Device.DepthStencilSurface = m_Device.CreateDepthStencilSurface( _
+        tempDepthStencil = m_Device.CreateDepthStencilSurface( _
            width, height, DepthFormat.D16, MultiSampleType.None, 0, True)
+        m_Device.DepthStencilSurface = tempDepthStencil
 
         ' Clear the image
         m_Device.Clear(ClearFlags.Target Or ClearFlags.ZBuffer, Drawing.Color.White, 1.0F, 0)
@@ -1344,19 +1360,28 @@ Imports System.Collections
 
         m_Device.EndScene()
 
-        ' Save the surface to a stream and the stream to file
-        Using stream As GraphicsStream = SurfaceLoader.SaveToStream(ImageFileFormat.Bmp, tempSurface)
-            ' Save stays inside the Using block because a Bitmap built from a stream reads from
-            ' that stream.
-            Dim bit As Bitmap = New Bitmap(stream, False)
-            bit.Save(fileName, imageFormat)
-        End Using
+        Try
+            ' Save the surface to a stream and the stream to file
+            Using stream As GraphicsStream = SurfaceLoader.SaveToStream(ImageFileFormat.Bmp, tempSurface)
+                ' Save stays inside the Using block because a Bitmap built from a stream reads from
+                ' that stream.
+                Using bit As Bitmap = New Bitmap(stream, False)
+                    bit.Save(fileName, imageFormat)
+                End Using
+            End Using
+        Finally
+            ' Restore the original render targets
+            m_Device.SetRenderTarget(0, originalRenderTarget)
+            ' Restores the window's own render target and depth buffer, so normal rendering resumes
+            ' after the snapshot.
+            m_Device.DepthStencilSurface = originalDepthStencil
 
-        ' Restore the original render targets
-        m_Device.SetRenderTarget(0, originalRenderTarget)
-        ' Restores the window's own render target and depth buffer, so normal rendering resumes
-        ' after the snapshot.
-        m_Device.DepthStencilSurface = originalDepthStencil
+            tempDepthStencil.Dispose()
+            tempSurface.Dispose()
+            tempTexture.Dispose()
+            originalRenderTarget.Dispose()
+            originalDepthStencil.Dispose()
+        End Try
 
         Return True
     End Function

@@ -209,6 +209,9 @@ Namespace Microsoft.DirectX.Direct3D
             Width = Math.Max(1, surfaceWidth)
             Height = Math.Max(1, surfaceHeight)
         End Sub
+
+        Public Sub Dispose()
+        End Sub
     End Class
 
     Public NotInheritable Class SurfaceLoader
