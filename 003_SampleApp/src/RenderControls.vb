@@ -259,27 +259,27 @@ Module RenderControls
             If RenderPreview2 Is Nothing Then
                 Try
                     RenderPreview2 = New Render(m_sett2, m_AutoRotsett2, m_AutoRotate, m_FillMode, m_PointMode)
+                    AddHandler RenderPreview2.RenderPosSettingsChanged, AddressOf RenderPosSettChanged
                 Catch
                     sysMessages.AddError("Unable to Create Renderer 2")
                 End Try
-                AddHandler RenderPreview2.RenderPosSettingsChanged, AddressOf RenderPosSettChanged
             End If
             ' Renderer 2 draws only into preview, so ppreview is hidden. Renderer 1 uses both
             ' controls.
-            RenderPreview2.StopRender()
+            If Not RenderPreview2 Is Nothing Then RenderPreview2.StopRender()
             Sample.preview.Visible = True
             Sample.ppreview.Visible = False
         Else
             If RenderPreview1 Is Nothing Then
                 Try
                     RenderPreview1 = New Rendering.Render2(Sample.ppreview, Sample.preview, m_sett1, m_AutoRotsett1, m_AutoRotate, m_FillMode, m_PointMode)
+                    AddHandler RenderPreview1.RenderPosSettingsChanged, AddressOf RenderPosSettChanged
+                    AddHandler RenderPreview1.RenderEditModeChanged, AddressOf RenderModeChanged
                 Catch
                     sysMessages.AddError("Unable to Create Renderer 1")
                 End Try
-                AddHandler RenderPreview1.RenderPosSettingsChanged, AddressOf RenderPosSettChanged
-                AddHandler RenderPreview1.RenderEditModeChanged, AddressOf RenderModeChanged
             End If
-            RenderPreview1.StopRender()
+            If Not RenderPreview1 Is Nothing Then RenderPreview1.StopRender()
             Sample.preview.Visible = True
             Sample.ppreview.Visible = True
         End If
@@ -343,10 +343,13 @@ Module RenderControls
                 ' AutoRotate_CheckChanged, including ToggleCtrl, so the view and control panels
                 ' stay in step.
                 If Sample.AutoRotate.Checked Then
+                    Dim manualSett As Structures.RenderPosSettings = m_sett1
                     Sample.AutoRotate.Checked = False
                     Sample.AutoRotateONOFFToolStripMenuItem.Checked = False
                     LastAutoRotateClicked = False
                     SetRendererAutoRotate(False)
+                    m_sett1 = manualSett
+                    If Not RenderPreview1 Is Nothing Then RenderPreview1.CurrentRenderPosSettings = m_sett1
                     ToggleCtrl()
                     If m_AutoRotate = False Then Sample.preview.Focus()
                 End If
