@@ -155,6 +155,20 @@ Public Class PreviewEditTests
     End Sub
 
     <Fact>
+    Public Sub DeleteEdgesTakesOffAFaceWhoseTwoOuterEdgesArePicked()
+        Load("edit_flat.vobj")
+        Edit(f.rdDeleteEdges)
+        ' Edges 5-2 and 1-4 belong to the quad alone: the first takes the quad off, the second is
+        ' then on no face. 5-2 is the object's last edge, so taking it out moves no other edge.
+        Pick(EdgePoint(5, 2))
+        Pick(EdgePoint(1, 4))
+        Assert.Equal(2, RenderingGlobals.iNumSelEdge)
+        DeleteEdge.DeleteEdges()
+        Assert.Equal(2, Obj(0).PolyCount)
+        Assert.Equal("2", f.lblPolys.Text)
+    End Sub
+
+    <Fact>
     Public Sub MakePolygonJoinsThePickedPoints()
         Load("edit_bridge.vobj")
         Edit(f.rdMakePolygon)

@@ -148,7 +148,7 @@ Namespace Rendering
                             Next q1
 
                         End If
-                    Else
+                    ElseIf polylist.Count > 2 Then
                         ' this edge has more than 2 polys associated with it
 
                         ' find the two triangles and delete the rest of the surfaces
