@@ -204,6 +204,49 @@ Public Class PreviewEditTests
         Assert.Equal("5", f.lblPoints.Text)
     End Sub
 
+    <Theory>
+    <InlineData("Hemisphere")>
+    <InlineData("Cylinder")>
+    Public Sub DeletePointJoinsTheFourTrianglesAroundItIntoTheirQuad(ByVal primitive As String)
+        ' With 4 segments, point 0 (the hemisphere's pole, the cylinder's top centre) is a corner
+        ' of four triangles only. The hemisphere makes them with the pole as their last two
+        ' corners, the cylinder with the centre as their first and last.
+        Dim p As VOBJClasses.Base.PrimitivesCreatorBase = New VOBJClasses.Lists.PrimitivesList(True).Find(Function(g) g.ObjectName = primitive)
+        Dim x As VOBJClasses.Structures.NewObjGen = p.Extra
+        If x.Seg1On Then x.Seg1Def = 4
+        If x.Seg2On Then x.Seg2Def = 4
+        p.Extra = x
+        Dim o = p.Generate()
+        ' Taken as loaded from a file, so File > New at the end asks nothing.
+        o.VOBJOrigin = VOBJClasses.Enums.VOBJOrigin.From_VOBJ_File
+        SettingsGeneral.VOBJList.Add(o)
+        RenderControls.BuildListOfVOBJ(0, 0, 1)
+        Dim users = o.Surfaces.Items.Where(Function(s) Corners(s).Contains(0)).ToList()
+        Assert.Equal(4, users.Count)
+        Assert.True(users.All(Function(s) s.isTriangle))
+        ' Each triangle joins two neighbours of point 0; they must be next to each other in the quad.
+        Dim sides As New List(Of String)
+        For Each t In users
+            Dim n() As Integer = Corners(t).Where(Function(c) c <> 0).Distinct().ToArray()
+            sides.Add(n(0) - 1 & "-" & n(1) - 1)
+            sides.Add(n(1) - 1 & "-" & n(0) - 1)
+        Next
+        Dim before As Integer = o.PolyCount
+        Edit(f.rdDeletePoints)
+        ' The point is drawn on the same spot as another, so it is selected as a click on it
+        ' selects it.
+        ObjectSelection.SelectPoint(0)
+        DeletePoint.DeletePoints()
+        ' The first triangle becomes the quad, the other three go; the points behind 0 move down.
+        Assert.Equal(before - 3, Obj(0).PolyCount)
+        Assert.Contains(users(0), Obj(0).Surfaces.Items)
+        Assert.False(users(0).isTriangle)
+        Dim q() As Integer = Corners(users(0))
+        For k As Integer = 0 To 3
+            Assert.Contains(q(k) & "-" & q((k + 1) Mod 4), sides)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ColorizePaintsThePickedFaceWithThePickedColour()
         Load("edit_flat.vobj")

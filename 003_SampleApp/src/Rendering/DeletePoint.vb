@@ -105,7 +105,10 @@ Namespace Rendering
                                     link = -2
                                     link2 = -2
 
-                                    For l = 0 To swapPoint(pcountspnt).EdgeItems.count - 2
+                                    For l = 0 To swapPoint(pcountspnt).EdgeItems.count - 1
+                                        ' A triangle's repeated corner gives an edge from a point to
+                                        ' itself, which links no neighbour.
+                                        If swapPoint(pcountspnt).EdgeItems(l).P1 = swapPoint(pcountspnt).EdgeItems(l).P2 Then Continue For
 
                                         'This breaks down the tri's it is checking against, using the last point records and the current point...one point is connected to the one below another if it is to the left in the array... example: if the point is in P1 then P2 will be connected to the next tri.
 
