@@ -11,6 +11,7 @@ Friend Module KeyboardControl
     Friend Sub CheckForInput()
         'Input Check Basic Functionality
         Dim KeyboardState As KeyboardState
+        If m_mouse Is Nothing OrElse m_keyboard Is Nothing Then Exit Sub
         ' Updates the mouse
         m_mouse.Poll()
         ' The mouse is polled on every call, but keyboard handling runs only once the tick count
@@ -24,10 +25,13 @@ Friend Module KeyboardControl
             If m_keyboard.State(Key.Escape) Then
                 If Not m_mouse Is Nothing Then
                     m_mouse.Dispose()
+                    m_mouse = Nothing
                 End If
                 If Not m_keyboard Is Nothing Then
                     m_keyboard.Dispose()
+                    m_keyboard = Nothing
                 End If
+                Exit Sub
             End If
 
             If 0 <> (m_mouse.State.X Or m_mouse.State.Y) Then
@@ -130,7 +134,10 @@ Friend Module KeyboardControl
                 ' PageUp and PageDown move by the full m_TimeIndex, which is five times the Add
                 ' and Subtract step.
                 If KeyboardState(Key.PageUp) Then
-                    position -= m_TimeIndex
+                    If position - m_TimeIndex > 0.0 Then
+                        position -= m_TimeIndex
+                    Else : position = 0.01
+                    End If
                     SettingsGeneral.RenderPreview1.RaiseChangeEvent()
                     m_OldKey = Key.PageUp
                 End If
@@ -217,7 +224,6 @@ Friend Module KeyboardControl
                 ' replaces the matching selection counter.
                 If KeyboardState(Key.U) _
                     And (m_EditMode = MeshEditModes.MergeTriangles _
-                    Or m_EditMode _
                     Or m_EditMode = MeshEditModes.DeletePolygon) Then
 
                     iNumSelPoly = ObjectSelection.ResetSelectedPoly(m_ppanel)
