@@ -41,6 +41,8 @@ Module MeshLoad
             Dim yOffset As Double = Volist.UniCenterOffV.Y
             Dim zOffset As Double = Volist.UniCenterOffV.Z
 
+            DisposeBrushes(m_SelBrushes)
+            DisposeBrushes(m_SelectedBrushes)
             m_SelBrushes = New List(Of Brush)
             m_SelectedBrushes = New List(Of Brush)
             Dim colbase As Integer = 0
@@ -421,6 +423,13 @@ Module MeshLoad
 
         Return Color.FromArgb(255, r, g, b)
     End Function
+
+    Private Sub DisposeBrushes(ByVal brushes As List(Of Brush))
+        If brushes Is Nothing Then Return
+        For Each br As Brush In brushes
+            br.Dispose()
+        Next
+    End Sub
 
 End Module
 End Namespace
