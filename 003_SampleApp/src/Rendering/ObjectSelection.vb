@@ -318,6 +318,7 @@ Namespace Rendering
             Next
         End If
 
+        path.Dispose()
         Return ReturnVert
     End Function
     ''' <summary>
@@ -338,11 +339,12 @@ Namespace Rendering
     End Function
     Friend Function PointIsOnEdge(ByVal P1 As PointF, ByVal p2 As PointF, ByVal target_point As Point) As Boolean
         ' See if target_point is on this line.
-        Dim outline_path As New GraphicsPath
+        Using outline_path As New GraphicsPath
         outline_path.AddLine(P1, p2)
         ' The hit is tested against the 1-pixel stroke of the red pen, so the target must lie on
         ' the drawn line itself.
         Return outline_path.IsOutlineVisible(target_point, Pens.Red)
+        End Using
     End Function
 #End Region
 #End Region
