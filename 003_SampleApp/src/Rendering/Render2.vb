@@ -473,8 +473,8 @@ Public Class Render2
 
                 ' Repaints at most once per m_RefreshIntervall milliseconds, and only when
                 ' something changed or the message fader is active. bChanged is not cleared here.
-                If Environment.TickCount > m_RefreshTimer And (bChanged Or bMessageFader) Then
-                    m_RefreshTimer = Environment.TickCount + m_RefreshIntervall
+                If ((CLng(Environment.TickCount) - CLng(m_RefreshTimer)) And &HFFFFFFFFL) > m_RefreshIntervall And (bChanged Or bMessageFader) Then
+                    m_RefreshTimer = Environment.TickCount
                     KeepRunning()
                 End If
             End If

@@ -18,6 +18,9 @@ Namespace Rendering
     <Serializable()> _
     Friend Module RenderMesh
 
+        Private ReadOnly m_SelCountFont As New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue)
+        Private ReadOnly m_EditModeFont As New System.Drawing.Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue)
+
         ''' <summary>
         ''' Reprojects every vertex and rebuilds the back-to-front face order. Work happens only
         ''' when the mesh is running and loaded, bChanged is set and the render interval has passed.
@@ -40,10 +43,10 @@ Namespace Rendering
                 iVisFCnt = 0
 
                 If bChanged Then     'if the Vertex Array has been transformed re-calculate the 2d coordinates and store them
-                    If System.Environment.TickCount > m_RenderTimer Then
+                    If ((CLng(System.Environment.TickCount) - CLng(m_RenderTimer)) And &HFFFFFFFFL) > m_RenderIntervall Then
                         ' The timer advances before the Proc check, so a call rejected as a
                         ' collision still uses up this interval.
-                        m_RenderTimer = System.Environment.TickCount + m_RenderIntervall
+                        m_RenderTimer = System.Environment.TickCount
 
                         If Proc = True Then     'Exit this sub if already running! (stop collisions)
                             Exit Sub
@@ -99,7 +102,11 @@ Namespace Rendering
                                 FaceOrder(v) = v
 
                                 'Calculating Cam to Triangle distance for painters algorhytm
-                                FaceDepth(v) = -1 * (RenderVertices(f.P1).vv.Z * 2 + RenderVertices(f.P2).vv.Z + RenderVertices(f.P3).vv.Z)
+                                Try
+                                    FaceDepth(v) = -1 * (RenderVertices(f.P1).vv.Z * 2 + RenderVertices(f.P2).vv.Z + RenderVertices(f.P3).vv.Z)
+                                Catch ex As Exception
+                                    sysMessages.AddError("Recals. Transform. UniObj. Tri Poly: " & v)
+                                End Try
                                 ' Counts every face processed, whether or not it is later drawn.
                                 iVisFCnt += 1
                             Else
@@ -111,7 +118,11 @@ Namespace Rendering
                                 End Try
                                 FaceOrder(v) = v
                                 'Calculating Cam to Quad distance for painters algorhytm
-                                FaceDepth(v) = -1 * (RenderVertices(f.P1).vv.Z + RenderVertices(f.P2).vv.Z + RenderVertices(f.P3).vv.Z + RenderVertices(f.P4).vv.Z)
+                                Try
+                                    FaceDepth(v) = -1 * (RenderVertices(f.P1).vv.Z + RenderVertices(f.P2).vv.Z + RenderVertices(f.P3).vv.Z + RenderVertices(f.P4).vv.Z)
+                                Catch ex As Exception
+                                    sysMessages.AddError("Recals. Transform. UniObj. Quad Poly: " & v)
+                                End Try
                                 iVisFCnt += 1
                             End If
 
@@ -138,12 +149,12 @@ Namespace Rendering
         End Sub
 
         ''' <summary>
-        ''' Paints into an off-screen bitmap the size of the clip rectangle and copies it to the
+        ''' Paints into an off-screen bitmap the size of the control and copies it to the
         ''' screen in one draw. It then starts the next Render.
         ''' </summary>
         Public Sub CanvasPaint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
 
-            Dim offscreenGraphics As New Bitmap(e.ClipRectangle.Width, e.ClipRectangle.Height)
+            Dim offscreenGraphics As New Bitmap(CType(sender, Control).ClientSize.Width, CType(sender, Control).ClientSize.Height)
             Dim DoubleBuffer As Graphics = Graphics.FromImage(offscreenGraphics)
 
             Dim f As RenderFace
@@ -203,27 +214,27 @@ Namespace Rendering
                 ' must be filled before this point.
                 Select Case m_EditMode	' SELECTIONS COUNT DISPLAY
                     Case Is = MeshEditModes.Colorize
-                        DoubleBuffer.DrawString(iNumSelPoly, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                        DoubleBuffer.DrawString(iNumSelPoly, m_SelCountFont, Brushes.Yellow, 300, 10)
                     Case Is = MeshEditModes.DeleteEdges
-                        DoubleBuffer.DrawString(iNumSelEdge, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                        DoubleBuffer.DrawString(iNumSelEdge, m_SelCountFont, Brushes.Yellow, 300, 10)
                     Case Is = MeshEditModes.DeletePoints
-                        DoubleBuffer.DrawString(iNumSelPoint, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                        DoubleBuffer.DrawString(iNumSelPoint, m_SelCountFont, Brushes.Yellow, 300, 10)
                     Case Is = MeshEditModes.DeletePolygon
-                        DoubleBuffer.DrawString(iNumSelPoly, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                        DoubleBuffer.DrawString(iNumSelPoly, m_SelCountFont, Brushes.Yellow, 300, 10)
                     Case Is = MeshEditModes.MakePolygons
-                        DoubleBuffer.DrawString(iNumSelPoint, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                        DoubleBuffer.DrawString(iNumSelPoint, m_SelCountFont, Brushes.Yellow, 300, 10)
                     Case Is = MeshEditModes.MergeTriangles
-                        DoubleBuffer.DrawString(iNumSelPoly, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                        DoubleBuffer.DrawString(iNumSelPoly, m_SelCountFont, Brushes.Yellow, 300, 10)
                     Case Is = MeshEditModes.DragVertices
                         If VertexOver <> -1 Then
-                            DoubleBuffer.DrawString(Sample.viewVertexOver.Text, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                            DoubleBuffer.DrawString(Sample.viewVertexOver.Text, m_SelCountFont, Brushes.Yellow, 300, 10)
                         End If
                     Case Is = MeshEditModes.EditAlpha
                         If FaceOver <> -1 Then
-                            DoubleBuffer.DrawString(Sample.viewAlpha.Text, New System.Drawing.Font("Arial", 20, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.Yellow, 300, 10)
+                            DoubleBuffer.DrawString(Sample.viewAlpha.Text, m_SelCountFont, Brushes.Yellow, 300, 10)
                         End If
                 End Select    ' EDIT MODE BOX
-                DoubleBuffer.DrawString(m_EditModeTxt, New System.Drawing.Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Point, Byte.MinValue), Brushes.White, 85, 10)
+                DoubleBuffer.DrawString(m_EditModeTxt, m_EditModeFont, Brushes.White, 85, 10)
 
                 If Not r_FillMode = 1 Then    ' 2D polygon Meshrendering Modes	
                     penBlueLine = New Pen(Color.FromArgb(&HFF, 255, 255, 255))	' Line Color Line Strength Polyhedron Outlines
@@ -247,8 +258,10 @@ Namespace Rendering
                                         ElseIf m_EditMode = MeshEditModes.Colorize Then
                                             ' Colorize previews the current grid colour at full
                                             ' alpha with a black outline.
-                                            DoubleBuffer.FillPolygon(New System.Drawing.SolidBrush(Color.FromArgb(&HFF, Sample.ColorGrid1.CurrentColor.R, Sample.ColorGrid1.CurrentColor.G, Sample.ColorGrid1.CurrentColor.B)), f.points)
-                                            DoubleBuffer.DrawLines(New Pen(Color.FromArgb(&HFF, 0, 0, 0)), f.dp)
+                                            Using selBrush As New System.Drawing.SolidBrush(Color.FromArgb(&HFF, Sample.ColorGrid1.CurrentColor.R, Sample.ColorGrid1.CurrentColor.G, Sample.ColorGrid1.CurrentColor.B)), selPen As New Pen(Color.FromArgb(&HFF, 0, 0, 0))
+                                                DoubleBuffer.FillPolygon(selBrush, f.points)
+                                                DoubleBuffer.DrawLines(selPen, f.dp)
+                                            End Using
                                         End If
                                     End If
                                     ' The selection tint is drawn after the hover tint, so it
@@ -288,6 +301,8 @@ Namespace Rendering
                             End Select
                         End If
                     Next v
+                    br.Dispose()
+                    br2.Dispose()
 
                     ' Edge and vertex markers are drawn after all faces, so no face covers them.
                     If m_EditMode = MeshEditModes.DeleteEdges Then	' Render Mesh Edge Selections (Hard/Open)
