@@ -422,6 +422,7 @@ Namespace Rendering
             If m_col <> Value Then
                 m_col = Value
                 m_alpha = Value.A
+                If m_Brush IsNot Nothing Then m_Brush.Dispose()
                 m_Brush = New SolidBrush(m_col)
             End If
         End Set
