@@ -50,7 +50,9 @@ Friend Module TextFader
             End If
             ' Alpha stays 255; the fade comes only from blending the colour between cFadeFrom and
             ' cFadeTo. Text is drawn on every call, not only on steps.
-            g.DrawString(sFaderText, New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.FromArgb(255, cFadeCurrent.R, cFadeCurrent.G, cFadeCurrent.B)), 200, 435)
+            Using fntFader As New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), brFader As New SolidBrush(Color.FromArgb(255, cFadeCurrent.R, cFadeCurrent.G, cFadeCurrent.B))
+                g.DrawString(sFaderText, fntFader, brFader, 200, 435)
+            End Using
             ' Set every frame while active so the view keeps redrawing.
             bChanged = True
         End If
