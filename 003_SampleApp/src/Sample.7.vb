@@ -60,6 +60,7 @@ Partial Public Class Sample
         Set(value As Color)
             ' Rebuilds the pen and repaints so the new colour shows at once.
             m_borderColor = Value
+            If pen IsNot Nothing Then pen.Dispose()
             pen = New Pen(m_borderColor, penWidth)
             Invalidate()
         End Set
