@@ -158,7 +158,11 @@ Partial Public Class Sample
         HelpProvider1.SetHelpNavigator(lstPrimitives, HelpNavigator.Topic)
         ' Spaces are removed from the object name to build the help page. For example, a name
         ' "Twisted Tube" maps to "/ObjectGenerator/TwistedTube.html".
-        HelpProvider1.SetHelpKeyword(lstPrimitives, "/ObjectGenerator/" & Replace(PrimitivesList.Item(m_SelObject).ObjectName, " ", "", 1, -1, CompareMethod.Text) & ".html")
+        Try
+            HelpProvider1.SetHelpKeyword(lstPrimitives, "/ObjectGenerator/" & Replace(PrimitivesList.Item(m_SelObject).ObjectName, " ", "", 1, -1, CompareMethod.Text) & ".html")
+        Catch ex As Exception
+            sysMessages.AddError("Error During Primitives Generator Help Init")
+        End Try
 
         InitTabControlPart2()
         InitExtendedInterface()
@@ -201,6 +205,7 @@ Partial Public Class Sample
 
         For x As Integer = 0 To n - 1
             cmdstring = My.Application.CommandLineArgs.Item(x)
+            QR = False
             ' An argument counts as a switch only if it starts with "/" and has a colon at
             ' position 3 or later. InStr is 1-based, so "/:x" is rejected. sMsg keeps the text up
             ' to and including the colon.
@@ -620,6 +625,7 @@ Partial Public Class Sample
         ' gradient runs from white to light gray across the control's width.
         gbrush = New LinearGradientBrush(New Point(0, 0), New Point(sender.Width, 0), Color.White, Color.FromArgb(255, 192, 192, 192))
         e.Graphics.FillRectangle(gbrush, rect)
+        gbrush.Dispose()
     End Sub
 
 #End Region
