@@ -60,6 +60,8 @@ Partial Public Class Sample
                 'Etwas andere farben beim selectierten tab
                 Dim hatchBrush As Drawing2D.HatchBrush = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent90, Color.Gray)
                 Dim hatchBrush1 As Drawing2D.HatchBrush = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent90, Color.Black)
+                hatchBrush.Dispose()
+                hatchBrush1.Dispose()
                 Dim brushfore As SolidBrush = New SolidBrush(TabControl1.TabPages(e.Index).ForeColor)
                 bForeColor = brushfore
                 brush = Brushes.Silver
@@ -103,6 +105,8 @@ Partial Public Class Sample
                 'Andere farbe auch beim anderen
                 Dim hatchBrush As Drawing2D.HatchBrush = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent90, Color.DarkGray)
                 Dim hatchBrush1 As Drawing2D.HatchBrush = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent90, Color.Gray)
+                hatchBrush.Dispose()
+                hatchBrush1.Dispose()
                 bForeColor = Brushes.LightGray
                 brush = Brushes.Aqua
                 Dim oPen As Pen = Pens.DarkBlue
@@ -140,6 +144,13 @@ Partial Public Class Sample
             Dim ic As Image = MsgTabsIcons.Images(TabControl1.TabPages(e.Index).ImageKey)
             e.Graphics.DrawImage(ic, rectCur.Left + 6, rectCur.Top + 6)
             sFormat.Dispose()
+            counterfont.Dispose()
+            ft.Dispose()
+            brLinGrBrush.Dispose()
+            backBrush.Dispose()
+            If (e.State = DrawItemState.Selected) Then
+                bForeColor.Dispose()
+            End If
         Catch ex As Exception
 
         End Try
@@ -363,7 +374,10 @@ Partial Public Class Sample
 
         ' Setting Region clips the window to the rounded outline, so pixels outside the
         ' corners are neither drawn nor hit by the mouse.
+        Dim oldRegion As Region = Me.Region
         Me.Region = New Region(path)
+        If oldRegion IsNot Nothing Then oldRegion.Dispose()
+        path.Dispose()
     End Sub
 
     ''' <summary>
@@ -374,7 +388,7 @@ Partial Public Class Sample
         graphics.DrawArc(pen, New Rectangle(0, 0, Edge, Edge), 180, 90)
         ' The -1 offsets keep the 1 px pen on the last visible pixel column and row, which are
         ' Width - 1 and Height - 1.
-        graphics.DrawArc(pen, New Rectangle(Me.Width - Edge - 1, -1, Edge, Edge), 270, 90)
+        graphics.DrawArc(pen, New Rectangle(Me.Width - Edge - 1, 0, Edge, Edge), 270, 90)
         graphics.DrawArc(pen, New Rectangle(Me.Width - Edge - 1, Me.Height - Edge - 1, Edge, Edge), 0, 90)
         graphics.DrawArc(pen, New Rectangle(0, Me.Height - Edge - 1, Edge, Edge), 90, 90)
 
