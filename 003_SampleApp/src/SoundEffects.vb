@@ -33,6 +33,7 @@ Public Class SoundEffects
             m_3dBuffer.MaxDistance = 10000
         Catch
             'Maybe sound is not supported, IO error getting sound file
+            Return
         End Try
 
         ' Dim effect(0) gives an array of one element, which holds the single reverb.
@@ -78,12 +79,13 @@ Public Class SoundEffects
         ' Add (possibly) multiple effects to buffer (all or nothing)
 
         ' Stop current effect
+        Dim wasPlaying As Boolean = m_secondaryBuffer.Status.Playing
         StopEffect()
 
         Dim UserEffectResults() As EffectsReturnValue
         UserEffectResults = m_secondaryBuffer.SetEffects(effectDescription)
 
-        Play()
+        If wasPlaying Then Play()
 
         Return True
 

@@ -49,13 +49,30 @@ Namespace Microsoft.DirectX.DirectSound
         Public Property Mute3DAtMaximumDistance As Boolean
     End Class
 
+    Public Structure BufferStatus
+        Public Playing As Boolean
+    End Structure
+
+    ''' <summary>
+    ''' Status.Playing is True from Play until Stop.
+    ''' </summary>
     Public Class Buffer
         Implements IDisposable
 
+        Private m_status As BufferStatus
+
+        Public ReadOnly Property Status As BufferStatus
+            Get
+                Return m_status
+            End Get
+        End Property
+
         Public Sub Play(ByVal priority As Integer, ByVal flags As BufferPlayFlags)
+            m_status.Playing = True
         End Sub
 
         Public Sub [Stop]()
+            m_status.Playing = False
         End Sub
 
         Public Sub SetCurrentPosition(ByVal newPosition As Integer)
