@@ -24,6 +24,7 @@ Friend Class SoundListener
         Dim matW As Matrix = Matrix.RotationYawPitchRoll(yaw, pitch, roll)
         m_listenerSettings.OrientFront = Vector3.TransformCoordinate(m_front, matW)
         m_listenerSettings.OrientTop = Vector3.TransformCoordinate(m_top, matW)
+        m_listener3d.Orientation = New Listener3DOrientation(m_listenerSettings.OrientFront, m_listenerSettings.OrientTop)
         ' Changes made through the listener are deferred and take effect together at this commit.
         m_listener3d.CommitDeferredSettings()
     End Sub
