@@ -102,6 +102,11 @@ Public MustInherit Class UnitBase
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
         If Not Me._disposed Then
             m_mesh.Dispose()
+            If Not m_meshTextures Is Nothing Then
+                For Each t As Texture In m_meshTextures
+                    If Not t Is Nothing Then t.Dispose()
+                Next t
+            End If
         End If
         Me._disposed = True
     End Sub
@@ -115,8 +120,8 @@ Public MustInherit Class UnitBase
         m_mesh = Mesh.FromFile(m_meshFile, MeshFlags.Managed, m_device, materials)
 
         If (Not materials Is Nothing) AndAlso (materials.Length > 0) Then
-            m_meshTextures = New Texture(materials.Length) {}
-            m_meshMaterials = New Material(materials.Length) {}
+            m_meshTextures = New Texture(materials.Length - 1) {}
+            m_meshMaterials = New Material(materials.Length - 1) {}
             For i As Integer = 0 To materials.Length - 1
                 m_meshMaterials(i) = materials(i).Material3D
                 ' Ambient is copied from diffuse so that ambient light tints each subset in its
