@@ -187,6 +187,25 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub AddAnimPointsRefusesAZeroIntervalAndReturns()
+        Dim ed = OpenRawEditor("anim_pyramid.vobj")
+        Try
+            ed.btnAnimY.PerformClick()
+            ed.GridAnimY.ContextMenuStrip.Items(0).PerformClick()
+            ed.inAnimFrom.Text = "1"
+            ed.inAnimTo.Text = "3"
+            ed.inAnimInterval.Text = "0"
+            ed.btnAAdd.PerformClick()
+            ' The interval box is marked and nothing is added; the panel stays open.
+            Assert.NotEqual(Color.White.ToArgb(), ed.inAnimInterval.BackColor.ToArgb())
+            Assert.True(ed.inpAddAnim.Visible)
+            Assert.Equal("1", ed.cntAnimY.Text)
+        Finally
+            ed.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnAddedAnimRowRaisesItsPointsCounter()
         Dim ed = OpenRawEditor("anim_pyramid.vobj")
         Try

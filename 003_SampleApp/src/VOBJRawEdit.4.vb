@@ -358,6 +358,7 @@ Partial Class VOBJRawEdit
         ' To must be an existing point index. It may lie below From only when the interval is
         ' negative.
         If uptoindex > oVOBJin.DataCount - 1 Or (uptoindex < idfrom And interval >= 0) Then TextInputError(inAnimTo) : aErrors = True
+        If interval = 0 Then TextInputError(inAnimInterval) : aErrors = True
         If uptoindex > idfrom Then
           uptoloop = uptoindex - idfrom
         Else
@@ -540,8 +541,8 @@ End Class
       Dim pos As SourceGrid2.Position = e.Position
       ' Clicking the ">" cell in column 0 selects its whole row.
       If pos.Column = 0 Then
+        Grid.Selection.SelectionMode = SourceGrid2.GridSelectionMode.Row
         e.Grid.Rows(e.Position.Row).Select = True
-        Grid.Selection.SelectionMode = SourceGrid2.GridSelectionMode.Col
       End If
     End Sub
   End Class

@@ -34,10 +34,11 @@ Namespace SourceGrid2
         EnableAutoSize = 1
     End Enum
 
-    ''' <summary>What a mouse click selects: the cell, or the whole column.</summary>
+    ''' <summary>What a mouse click selects: the cell, the whole row or the whole column.</summary>
     Public Enum GridSelectionMode
         Cell = 0
         Col = 1
+        Row = 2
     End Enum
 
 End Namespace

@@ -613,7 +613,7 @@ Namespace SourceGrid2
 
         ''' <summary>
         ''' A click on the DataGridView cell (viewRow, col); viewRow -1 is the column header, which
-        ''' stands for the first fixed row. In Col selection mode the whole column is selected; then
+        ''' stands for the first fixed row. In Col or Row selection mode the whole column or row is selected; then
         ''' the cell's OnClick runs.
         ''' </summary>
         Private Sub ClickCell(ByVal viewRow As Integer, ByVal col As Integer)
@@ -630,6 +630,8 @@ Namespace SourceGrid2
                     For Each r As DataGridViewRow In m_View.Rows
                         r.Cells(col).Selected = True
                     Next
+                ElseIf m_Selection.SelectionMode = GridSelectionMode.Row Then
+                    m_View.Rows(viewRow).Selected = True
                 End If
             End If
             If cell IsNot Nothing Then cell.OnClick(New PositionEventArgs(New Position(row, col), Me))
