@@ -65,7 +65,7 @@ Public Class PartialPathDisplayLabel
 #Region " Methods "
     Private eventshandlers As ArrayList = New ArrayList()
 
-    Private Sub TestControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PartialPathDisplayLabel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Repaints on every resize, so the shortened path is recomputed for the new width.
         Me.ResizeRedraw = True
     End Sub

@@ -52,7 +52,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
         ' btnclose has no Handles clause, so this is its only click wiring.
-        AddHandler btnclose.Click, AddressOf Button1_Click
+        AddHandler btnclose.Click, AddressOf btnclose_Click
     End Sub
     Private Sub About_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
@@ -81,7 +81,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Sub
     Private Sub About_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.Close()
     End Sub
     Private Function GetLeftUpper(ByVal e As Integer) As Rectangle

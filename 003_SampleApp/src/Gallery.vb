@@ -210,7 +210,7 @@ Public Class Gallery
 
 
 
-    Private Sub GButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         If Not GalleryRenderPreview Is Nothing Then
             GalleryRenderPreview.StopRender()
             GalleryRenderPreview = Nothing
@@ -387,7 +387,7 @@ Public Class Gallery
 
     End Sub
 
-    Private Sub Fader_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles GalleryFader.Tick
+    Private Sub GalleryFader_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles GalleryFader.Tick
 
 
     End Sub

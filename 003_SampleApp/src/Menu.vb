@@ -13,11 +13,11 @@ Public Module Menu
         ' the setting.
         SetDupeObjectSkipMode(Not (Sample.mSkipDupeObjsToolStripMenuItem.Checked))
     End Sub
-    Public Sub mShowWarnings_Click_1(sender As System.Object, e As System.EventArgs)
+    Public Sub mShowWarnings_Click(sender As System.Object, e As System.EventArgs)
         SetWarningMode(Not (Sample.mShowWarnings.Checked))
     End Sub
 
-    Public Sub mDebugMode_Click_1(sender As System.Object, e As System.EventArgs)
+    Public Sub mDebugMode_Click(sender As System.Object, e As System.EventArgs)
         SetDebugMode(Not (Sample.mDebugMode.Checked))
     End Sub
 

@@ -173,8 +173,8 @@ Partial Public Class Sample
             AddHandler m.Click, AddressOf mOverWchange
         Next
         AddHandler mSkipDupeObjsToolStripMenuItem.Click, AddressOf mSkipDupeObjsToolStripMenuItem_Click
-        AddHandler mDebugMode.Click, AddressOf mDebugMode_Click_1
-        AddHandler mShowWarnings.Click, AddressOf mShowWarnings_Click_1
+        AddHandler mDebugMode.Click, AddressOf mDebugMode_Click
+        AddHandler mShowWarnings.Click, AddressOf mShowWarnings_Click
         AddHandler mDirectXRender.Click, AddressOf mDirectXRender_click
         AddHandler SettingsList.SelectedIndexChanged, AddressOf SettingsList_SelectedIndexChanged
         AddHandler SettingsList.KeyDown, AddressOf DeleteVOBJSetting
