@@ -147,14 +147,14 @@ Public Module OkinoSupport
         Dim ituuid As String = ""
         Dim exportedext As String = "OBJ"
         Dim matext As String = "MTL"
-        Dim impuuid As String
+        Dim objExporterGuid As String
         ' OkinoExport uses the same folder name, and both delete the folder with its contents
         ' before use, so one run removes whatever the other left there.
         Dim tmpdir = IO.Path.Combine(IO.Path.GetTempPath, "VOBJClassConverterTemp")
         Dim cimname As String = "Wavefront"
 
         ' Using Polytrans and Wavefront OBJ
-        impuuid = "{C0E402F6-6796-4284-A8FC-FCCFBEE6EF84}"
+        objExporterGuid = "{C0E402F6-6796-4284-A8FC-FCCFBEE6EF84}"
         ituuid = DetermineOkinoImporter(filen)
         If ituuid <> "" Then
             sysMessages.AddInfo("Using Oniko Polytrans Importer: [i]" & OkinoImporters.GetByGuid(ituuid).Name & "[/i] via " & cimname & " " & exportedext)
@@ -178,7 +178,7 @@ Public Module OkinoSupport
                         totc.OutputDirectory = tmpdir
                         totc.ImporterGuid = ituuid
                         totc.Async = True
-                        totc.ExporterGuid = impuuid
+                        totc.ExporterGuid = objExporterGuid
                         Dim septc As New OkinoConv_BatchConvertRenderOpt
                         Dim resltc As New OkinoConv_BatchConvertResult
                         Dim tmparray(3) As Object
@@ -195,7 +195,7 @@ Public Module OkinoSupport
 
                         Dim exptar(0) As Object
                         exptar(0) = 1
-                        .Export3DModel(exportfile, impuuid, 1, exptar)
+                        .Export3DModel(exportfile, objExporterGuid, 1, exptar)
                         ' The export is not confirmed before the existence check below, so this
                         ' fixed 3 second pause on the calling thread gives the output file time to
                         ' appear. A conversion that takes longer is reported as failed, even if
@@ -241,16 +241,14 @@ Public Module OkinoSupport
         ' For outfile "D:\out\ship.fbx" this gives "<temp>\VOBJClassConverterTemp\ship.obj".
         Dim interfile As String = IO.Path.Combine(tmpdir, IO.Path.GetFileNameWithoutExtension(outfile) & ".obj")
 
-        ' impuuid receives the target exporter's GUID and is passed as ExporterGuid. expuuid is
-        ' the fixed OBJ GUID and is passed as ImporterGuid.
-        Dim impuuid, expuuid As String
-        impuuid = ""
-        expuuid = "{B38F3C58-FDA7-4930-8F2E-F1612B01DC8B}" 'Using Polytrans and Wavefront OBJ
+        Dim exporterGuid, objImporterGuid As String
+        exporterGuid = ""
+        objImporterGuid = "{B38F3C58-FDA7-4930-8F2E-F1612B01DC8B}" 'Using Polytrans and Wavefront OBJ
         Try
             Dim expcta As List(Of OkinoConvImpExp) = OkinoExporters.GetByExt(ext)
             If expcta.Count > 0 Then
                 ' When several exporters share one extension, the first in list order is used.
-                impuuid = expcta(0).Guid
+                exporterGuid = expcta(0).Guid
             End If
         Catch ex As Exception
 
@@ -258,7 +256,7 @@ Public Module OkinoSupport
 
         ' Without a matching exporter nothing is written, not even the intermediate OBJ, and no
         ' message is shown.
-        If impuuid <> "" Then
+        If exporterGuid <> "" Then
 
             Try
                 'Export VOBJ as OBJ with OBJ Super Object Export
@@ -283,8 +281,8 @@ Public Module OkinoSupport
                             ' Only the directory of outfile is handed to the server; its file name
                             ' is not passed.
                             totc.OutputDirectory = IO.Path.GetDirectoryName(outfile)
-                            totc.ImporterGuid = expuuid
-                            totc.ExporterGuid = impuuid
+                            totc.ImporterGuid = objImporterGuid
+                            totc.ExporterGuid = exporterGuid
                             ' The constructor default for CreateBackup is True, so it is cleared
                             ' here explicitly.
                             totc.CreateBackup = False
@@ -293,7 +291,7 @@ Public Module OkinoSupport
                             Dim septc As New OkinoConv_BatchConvertRenderOpt
                             Dim resltc As New OkinoConv_BatchConvertResult
 
-                            sysMessages.AddInfo("Exporting File to [i]" & OkinoExporters.GetByGuid(impuuid).Name & "[/i] Using Okino Polytrans")
+                            sysMessages.AddInfo("Exporting File to [i]" & OkinoExporters.GetByGuid(exporterGuid).Name & "[/i] Using Okino Polytrans")
                             ' Async is left at its default of False here. The returned array
                             ' replaces resltc's own array, and Success is its element 0.
                             resltc.Items = .Submit3DModelForBatchConversion(1, totc.Items, septc.Items)
