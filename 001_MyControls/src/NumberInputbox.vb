@@ -82,7 +82,7 @@ Public Class NumberInputbox
     <System.ComponentModel.Category("Format")> _
     Public Property datatype() As Globals.intDataTypes
         Get
-            Return CType(m_DataType, Globals.intDataTypes)
+            Return m_DataType
         End Get
 
         Set(ByVal Value As Globals.intDataTypes)

@@ -69,9 +69,9 @@ Public Class SoundEffects
     Public Sub Play()
         ' The looping flag is read only here, so set IsLooping before calling Play.
         If m_isLooping Then
-            CType(Me.m_secondaryBuffer, Buffer).Play(0, BufferPlayFlags.Looping)
+            Me.m_secondaryBuffer.Play(0, BufferPlayFlags.Looping)
         Else
-            CType(Me.m_secondaryBuffer, Buffer).Play(0, BufferPlayFlags.Default)
+            Me.m_secondaryBuffer.Play(0, BufferPlayFlags.Default)
         End If
     End Sub
     ''' <summary>
@@ -80,8 +80,8 @@ Public Class SoundEffects
     Public Sub StopEffect()
         ' Stop alone keeps the play cursor. Resetting it to 0 makes the next Play start from
         ' the beginning.
-        CType(Me.m_secondaryBuffer, Buffer).[Stop]()
-        CType(Me.m_secondaryBuffer, Buffer).SetCurrentPosition(0)
+        Me.m_secondaryBuffer.[Stop]()
+        Me.m_secondaryBuffer.SetCurrentPosition(0)
     End Sub
     ''' <summary>
     ''' Adds an effect to this sound buffer.

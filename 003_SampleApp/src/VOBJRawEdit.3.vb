@@ -45,22 +45,22 @@ Partial Class VOBJRawEdit
 
             ' A point cell ranges from 0 to DataCount - 1. Its tooltip lists the point's
             ' coordinates, so point (1, 2.5, -3) shows "1, 2.5, -3".
-            SetSG2Cell(GridPoly, CNt, 2, P1, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(CStr(oVOBJin.Points(P1, False).X) & ", " & CStr(oVOBJin.Points(P1, False).Y) & ", " & CStr(oVOBJin.Points(P1, False).Z))))
+            SetSG2Cell(GridPoly, CNt, 2, P1, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(oVOBJin.Points(P1, False).X) & ", " & CStr(oVOBJin.Points(P1, False).Y) & ", " & CStr(oVOBJin.Points(P1, False).Z)))
 
             ' Point P sits in GridData row P + 1. A point used twice in one polygon is counted
             ' twice.
             GridData.GetCell(P1 + 1, iPolyU).IncrementValue()
 
-            SetSG2Cell(GridPoly, CNt, 3, P2, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(CStr(oVOBJin.Points(P2, False).X) & ", " & CStr(oVOBJin.Points(P2, False).Y) & ", " & CStr(oVOBJin.Points(P2, False).Z))))
+            SetSG2Cell(GridPoly, CNt, 3, P2, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(oVOBJin.Points(P2, False).X) & ", " & CStr(oVOBJin.Points(P2, False).Y) & ", " & CStr(oVOBJin.Points(P2, False).Z)))
 
             GridData.GetCell(P2 + 1, iPolyU).IncrementValue()
 
-            SetSG2Cell(GridPoly, CNt, 4, P3, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(CStr(oVOBJin.Points(P3, False).X) & ", " & CStr(oVOBJin.Points(P3, False).Y) & ", " & CStr(oVOBJin.Points(P3, False).Z))))
+            SetSG2Cell(GridPoly, CNt, 4, P3, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(oVOBJin.Points(P3, False).X) & ", " & CStr(oVOBJin.Points(P3, False).Y) & ", " & CStr(oVOBJin.Points(P3, False).Z)))
 
             GridData.GetCell(P3 + 1, iPolyU).IncrementValue()
 
 
-            SetSG2Cell(GridPoly, CNt, 5, P4, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(CStr(oVOBJin.Points(P4, False).X) & ", " & CStr(oVOBJin.Points(P4, False).Y) & ", " & CStr(oVOBJin.Points(P4, False).Z))))
+            SetSG2Cell(GridPoly, CNt, 5, P4, GetType(Integer), l_TextBoxPoint, , 0, 0, oVOBJin.DataCount - 1, (CStr(oVOBJin.Points(P4, False).X) & ", " & CStr(oVOBJin.Points(P4, False).Y) & ", " & CStr(oVOBJin.Points(P4, False).Z)))
 
             GridData.GetCell(P4 + 1, iPolyU).IncrementValue()
 

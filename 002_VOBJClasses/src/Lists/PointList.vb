@@ -230,8 +230,7 @@ Namespace Lists
             Get
                 ' Example: MaxSize 250 gives 0.02. With MaxSize 0, as for an empty list, Double
                 ' division gives infinity instead of an exception.
-                Dim scale As Double = Math.Round(5 / m_MaxSize, 10)
-                Return scale
+                Return Math.Round(5 / m_MaxSize, 10)
             End Get
         End Property
 #End Region

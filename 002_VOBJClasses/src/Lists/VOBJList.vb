@@ -1145,7 +1145,7 @@ Namespace Lists
                     ' If GetMaxValue gives 6 and UniscaleMax is 5, the factor is 5 / 6 rounded to
                     ' six places, 0.833333. UniscaleMax is only read here, so changing it has no
                     ' effect until the next recalculation.
-                    m_UniScaleFactor = CDbl(Math.Round(m_UniscaleMax / CDbl(tempUnisF), 6))
+                    m_UniScaleFactor = Math.Round(m_UniscaleMax / tempUnisF, 6)
                     ' Rounding to six places gives 0 when the extent is more than about two
                     ' million times UniscaleMax; the tiny value keeps the factor nonzero.
                     If m_UniScaleFactor = 0 Then

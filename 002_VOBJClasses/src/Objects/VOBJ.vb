@@ -1232,7 +1232,7 @@ Namespace Objects
                         If (m_Name.Length <= 48) And (m_Name + "," + ParseValue(VOBJLine, "Name")).Length <= 48 Then
                            Name = m_Name + "," + ParseValue(VOBJLine, "Name")
                         Else
-                           Name = CStr(CStr(m_Name + "," + ParseValue(VOBJLine, "Name")).Substring(0, 45)) + "..."
+                           Name = CStr(m_Name + "," + ParseValue(VOBJLine, "Name")).Substring(0, 45) + "..."
                         End If
                      End If
                   Case 2

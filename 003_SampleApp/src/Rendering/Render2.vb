@@ -415,19 +415,13 @@ Public Class Render2
                     ConfigureInputDevices()
                     HiResTimer.Start()
                 Catch e As Exception
-                    Dim Xerror As Exception
-                    Xerror = e
                 End Try
                 Try
                 Catch e As Exception
-                    Dim Xerror As Exception
-                    Xerror = e
                 End Try
                 Try
                     AddHandler Application.Idle, AddressOf OnApplicationIdle
                 Catch e As Exception
-                    Dim Xerror As Exception
-                    Xerror = e
                 End Try
 
             End If
@@ -450,16 +444,12 @@ Public Class Render2
         m_ppanel.Refresh()
         Try
         Catch e As Exception
-            Dim Xerror As Exception
-            Xerror = e
         End Try
         Try
             ' Removing a handler that is not attached does nothing, so a second StopRender call
             ' has no further effect here.
             RemoveHandler Application.Idle, AddressOf OnApplicationIdle
         Catch e As Exception
-            Dim Xerror As Exception
-            Xerror = e
         End Try
     End Sub
 

@@ -112,7 +112,7 @@ Namespace Import.Imports
                 If str = "" Then
                     Flag = m_isFormat
                 Else
-                    If CStr(Left(str, "4")) = "BB3D" Then Flag = True
+                    If Left(str, "4") = "BB3D" Then Flag = True
                 End If
 
                 If Flag = True Then

@@ -839,7 +839,7 @@ ccont:
         'qui gestiamo anche la trasparenza
         sStr = Trim(Replace(sStr, "transparency ", "", , , CompareMethod.Text))
         If IsNumeric(sStr) Then
-            WRLGetTansp = CDbl(Math.Abs(CDbl(Math.Round(CDbl(sStr), 4)) - 1)) * 255
+            WRLGetTansp = Math.Abs(Math.Round(CDbl(sStr), 4) - 1) * 255
             WRLGetTansp = Math.Round(CDbl(WRLGetTansp), 0)
 
         Else
