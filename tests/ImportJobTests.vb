@@ -46,7 +46,7 @@ Public Class ImportJobTests
         Application.DoEvents()
     End Sub
 
-#Region "J2 New"
+#Region "New"
     <Fact>
     Public Sub NewEmptiesListInfoPreviewAndMessages()
         LoadAndSave.LoadFile(LibraryTests.Data("pyramid.vobj"))
@@ -67,7 +67,7 @@ Public Class ImportJobTests
     End Sub
 #End Region
 
-#Region "J3 Load"
+#Region "Load"
     ''' <summary>
     ''' LoadFile fills the import defaults from the panel. Centre and auto-scale move and size the
     ''' loaded points (a 0..2 tetrahedron; auto-scale gives 1000 units; the objects of a file
@@ -194,7 +194,7 @@ Public Class ImportJobTests
     End Sub
 #End Region
 
-#Region "J3 Recent files"
+#Region "Recent files"
     ''' <summary>
     ''' A loaded file becomes item 1 of File > Recent, and a click on it loads it again.
     ''' </summary>
@@ -241,7 +241,7 @@ Public Class ImportJobTests
     End Sub
 #End Region
 
-#Region "J19 Import Default Settings"
+#Region "Import Default Settings"
     ''' <summary>
     ''' Options > Import Default Settings shows the panel; a click on a switch saves the whole set
     ''' under the ImportDefaults section, the switch as 1 or 0.

@@ -2,7 +2,7 @@ Imports SampleApp
 Imports VOBJClasses.Objects
 
 ''' <summary>
-''' J12, J13, J18: the Edit menu and Manipulation panel on the selected object, the object list
+''' The Edit menu and Manipulation panel on the selected object, the object list
 ''' and the auto-manipulation presets, each through the control that starts it on the program's
 ''' main form (ProgramTests.MainForm). Each test starts and ends with an empty list, its objects
 ''' marked saved first so File > New asks nothing.

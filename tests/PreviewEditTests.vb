@@ -3,7 +3,7 @@ Imports SampleApp
 Imports SampleApp.Rendering
 
 ''' <summary>
-''' The preview (J16) and the mesh edit mode (J17) on the program's main form. Objects come from
+''' The preview and the mesh edit mode on the program's main form. Objects come from
 ''' tests/data through LoadAndSave.LoadFile; the edit view is entered with btnEditMode; faces, edges
 ''' and points are picked at the renderer's own projection through the preview panel's mouse events;
 ''' an edit is then made by the routine its key (D or M) calls. Every test starts and ends with an
@@ -108,7 +108,7 @@ Public Class PreviewEditTests
     End Function
 #End Region
 
-#Region "Mesh edit mode (J17)"
+#Region "Mesh edit mode"
     <Fact>
     Public Sub DeletePolygonsRemovesThePickedFaces()
         Load("edit_flat.vobj")
@@ -393,7 +393,7 @@ Public Class PreviewEditTests
     End Sub
 #End Region
 
-#Region "Preview (J16)"
+#Region "Preview"
     <Theory>
     <InlineData("RenderSpecialToolStripMenuItem", "rdRenderSpecial", 0)>
     <InlineData("RenderPointsToolStripMenuItem", "rdRenderPoints", 1)>

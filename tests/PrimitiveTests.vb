@@ -6,7 +6,7 @@ Imports VOBJClasses.Objects
 Imports VOBJClasses.Structures
 
 ''' <summary>
-''' Create menu, generator panel and Generate Primitive (J15), and the primitives' Generate.
+''' Create menu, generator panel and Generate Primitive, and the primitives' Generate.
 ''' </summary>
 Public Class PrimitiveTests
 

@@ -56,7 +56,7 @@ Public Class SaveJobTests
             OrderBy(Function(s) s).ToList()
     End Function
 
-#Region "J6 Save As"
+#Region "Save As"
     ''' <summary>
     ''' Save As in each format of its dialog (the format code its FilterIndex gives): the file
     ''' starts as the format says, the object it came from keeps its polygons, and where an importer
@@ -101,7 +101,7 @@ Public Class SaveJobTests
     End Sub
 #End Region
 
-#Region "J5 Save"
+#Region "Save"
     ''' <summary>
     ''' File > Save is enabled once an object is selected and writes it back to its source file; a
     ''' multi-object source gets the whole list back through SaveAsMultiObject.
@@ -152,7 +152,7 @@ Public Class SaveJobTests
     End Sub
 #End Region
 
-#Region "J7 Save All"
+#Region "Save All"
     ''' <summary>
     ''' Save All writes every object into one multi-object file (mVOBJ, or mOBJ for 3D Ball
     ''' objects) and File > Load reads the same objects back.
@@ -178,7 +178,7 @@ Public Class SaveJobTests
     End Sub
 #End Region
 
-#Region "J8 Convert to 3DBall"
+#Region "Convert to 3DBall"
     ''' <summary>
     ''' Convert to 3DBall writes the selected vector object as a 3D Ball object with the same points
     ''' and leaves the object in the list a vector object.
@@ -207,7 +207,7 @@ Public Class SaveJobTests
     End Sub
 #End Region
 
-#Region "J9-J11 Batch"
+#Region "Batch"
     ''' <summary>
     ''' The VOBJ batch items (one handler, the format from the Tag) write each .vobj of the folder
     ''' in the Tag's format, with the extension that format uses.
@@ -315,7 +315,7 @@ Public Class SaveJobTests
     End Sub
 #End Region
 
-#Region "J20 overwrite policy"
+#Region "overwrite policy"
     ''' <summary>
     ''' Each Options > Overwrite item sets the policy the writers follow when the output exists:
     ''' Save As (VOBJ.Output) and the batch (its own Skip check, then the same writer).
@@ -368,7 +368,7 @@ Public Class SaveJobTests
     End Sub
 #End Region
 
-#Region "J4 external converter"
+#Region "external converter"
     ''' <summary>
     ''' The converter path of the Load dialog (its second filter) imports through the converter
     ''' server, and a converter format of Save As exports through it.

@@ -103,7 +103,7 @@ Public Class ToolsTests
         End Sub
     End Class
 
-#Region "J14 raw data editor"
+#Region "raw data editor"
     ''' <summary>Edit > Manual Edit Object on the loaded object; the caller closes the editor.</summary>
     Private Shared Function OpenRawEditor(ByVal file As String) As VOBJRawEdit
         Dim f = CleanForm()
@@ -262,7 +262,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J20 Options"
+#Region "Options"
     <Theory>
     <InlineData(True, 5)>
     <InlineData(False, 10)>
@@ -316,7 +316,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J21 Gallery"
+#Region "Gallery"
     <Fact>
     Public Sub GalleryListsTheFolderAndLoadsTheQueueOnClose()
         Dim f = CleanForm()
@@ -370,7 +370,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J22 About"
+#Region "About"
     <Fact>
     Public Sub AboutShowsTheProgramsVersion()
         Dim f = CleanForm()
@@ -380,7 +380,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J23 Updates and Extras"
+#Region "Updates and Extras"
     <Fact>
     Public Sub UpdatesAndExtrasKeepsTheSwitchChecksDownloadsAndRegisters()
         Dim f = CleanForm()
@@ -451,7 +451,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J24 Messages"
+#Region "Messages"
     <Fact>
     Public Sub InfoAndErrorMessagesFillTheInfoPaneAndClearAllEmptiesThePanes()
         Dim f = CleanForm()
@@ -498,7 +498,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J25 Window"
+#Region "Window"
     Private Shared Sub RaiseMouse(ByVal c As Control, ByVal method As String)
         GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
     End Sub
@@ -535,7 +535,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J26 Secret panel"
+#Region "Secret panel"
     <Fact>
     Public Sub TheSecretButtonShowsWithItsSettingAndOpensThePanel()
         Dim f = CleanForm()
@@ -557,7 +557,7 @@ Public Class ToolsTests
     End Sub
 #End Region
 
-#Region "J27 Help"
+#Region "Help"
     <Fact>
     Public Sub HelpFileCallsHtmlHelpWithTheHelpFilePath()
         Dim f = CleanForm()
