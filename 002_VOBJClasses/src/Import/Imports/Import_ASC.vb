@@ -130,10 +130,10 @@ Namespace Import.Imports
                 Dim FoundVertex As Boolean
                 Dim FoundFace As Boolean
                 Dim NewPoint As VOBJClasses.Objects.VVertex
-                Dim AllwoFace As VOBJClasses.Objects.Polygon
+                Dim pendingTriangle As VOBJClasses.Objects.Polygon
 
                 Dim PCount As Integer = 0
-                Dim LWO As VOBJClasses.Objects.VOBJ = Nothing
+                Dim ascObject As VOBJClasses.Objects.VOBJ = Nothing
                 Dim outCnt As Integer = 0
                 Dim ObjectCnt As Integer = 0
                 Dim Name As String = ""
@@ -206,16 +206,16 @@ Namespace Import.Imports
                                 HasAmbientLight = True
                                 ' An ambient light line starts a new object and resets all
                                 ' per-object counters and pending-triangle state.
-                                LWO = New VOBJClasses.Objects.VOBJ
-                                LWO.VOBJOrigin = VOBJClasses.Enums.VOBJOrigin.From_Other_Mesh
-                                LWO.FX = "Vector"
-                                LWO.Name() = ""
+                                ascObject = New VOBJClasses.Objects.VOBJ
+                                ascObject.VOBJOrigin = VOBJClasses.Enums.VOBJOrigin.From_Other_Mesh
+                                ascObject.FX = "Vector"
+                                ascObject.Name() = ""
 
                                 CurrentColor = New VOBJClasses.Objects.VColor(1, Def.Color, "")
 
                                 CurrentColor.Alpha = Def.Alpha
 
-                                LWO.Colors.AddByRef(CurrentColor)
+                                ascObject.Colors.AddByRef(CurrentColor)
 
                                 ReadVertexList = False
                                 HasPoly = False
@@ -250,15 +250,15 @@ Namespace Import.Imports
                                     subs(1) = Math.Round(255 * CDbl(subs(1)), 0)
                                     subs(2) = Math.Round(255 * CDbl(subs(2)), 0)
 
-                                    NextSurface = New VOBJClasses.Objects.VColor(LWO.Colors.Count, CInt(subs(0)), CInt(subs(1)), CInt(subs(2)), "")
+                                    NextSurface = New VOBJClasses.Objects.VColor(ascObject.Colors.Count, CInt(subs(0)), CInt(subs(1)), CInt(subs(2)), "")
                                     NextSurface.Alpha = CurrentColor.Alpha
                                     NewSurface = New VOBJClasses.Objects.VColor(1, 255, 255, 255, "")
-                                    NewSurface = LWO.Colors.Find(NextSurface)
+                                    NewSurface = ascObject.Colors.Find(NextSurface)
 
                                     ' When Find yields a colour with the same ID as the current
                                     ' one, nothing is added and the current colour stays.
                                     If NewSurface.ID(False) <> CurrentColor.ID(False) Then
-                                        LWO.Colors.AddByRef(NewSurface)
+                                        ascObject.Colors.AddByRef(NewSurface)
                                         CurrentColor = NewSurface
                                     End If
 
@@ -282,20 +282,20 @@ Namespace Import.Imports
                                 ' with its held-back triangle.
                                 If HasAmbientLight = False Or FaceCnt > 0 Then 'Found Layer
                                     If FaceCnt > 0 Then
-                                        If A1 <> -1 Then LWO.Surfaces.AddByRef(New VOBJClasses.Objects.Polygon(LWO.PolyCount, LWO.Points(A1, True), LWO.Points(B1, True), LWO.Points(C1, True), LWO.Points(A1, True), CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung))
-                                        If LWO.Name() = "" Then LWO.Name() = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
-                                        m_VOBJList.Add(LWO)
+                                        If A1 <> -1 Then ascObject.Surfaces.AddByRef(New VOBJClasses.Objects.Polygon(ascObject.PolyCount, ascObject.Points(A1, True), ascObject.Points(B1, True), ascObject.Points(C1, True), ascObject.Points(A1, True), CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung))
+                                        If ascObject.Name() = "" Then ascObject.Name() = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
+                                        m_VOBJList.Add(ascObject)
                                     End If
-                                    LWO = New VOBJClasses.Objects.VOBJ
-                                    LWO.VOBJOrigin = VOBJClasses.Enums.VOBJOrigin.From_Other_Mesh
-                                    LWO.FX = "Vector"
-                                    LWO.Name = ObjName
+                                    ascObject = New VOBJClasses.Objects.VOBJ
+                                    ascObject.VOBJOrigin = VOBJClasses.Enums.VOBJOrigin.From_Other_Mesh
+                                    ascObject.FX = "Vector"
+                                    ascObject.Name = ObjName
 
                                     CurrentColor = New VOBJClasses.Objects.VColor(1, Def.Color, "")
 
                                     CurrentColor.Alpha = Def.Alpha
 
-                                    LWO.Colors.AddByRef(CurrentColor)
+                                    ascObject.Colors.AddByRef(CurrentColor)
 
                                     ReadVertexList = False
                                     HasPoly = False
@@ -311,7 +311,7 @@ Namespace Import.Imports
                                     tmpVertexA = -1
 
                                 Else
-                                    LWO.Name() = ObjName
+                                    ascObject.Name() = ObjName
                                 End If
                                 AlignedPoints = 0
 
@@ -322,7 +322,7 @@ Namespace Import.Imports
                                 ' A fresh default colour is made current but not added to Colors
                                 ' here. It takes the ID of the last stored colour, so a new face
                                 ' colour (next free ID) is told apart from it.
-                                CurrentColor = New VOBJClasses.Objects.VColor(LWO.ColorCount, Def.Color, "")
+                                CurrentColor = New VOBJClasses.Objects.VColor(ascObject.ColorCount, Def.Color, "")
                                 CurrentColor.Alpha = m_Defaults.Alpha
                                 ObjName = ""
 
@@ -406,7 +406,7 @@ Namespace Import.Imports
                                             NewPoint.Y = CDbl(subs(2))
                                             NewPoint.Z = CDbl(subs(3))
 
-                                            LWO.Points.AddByRef(NewPoint)
+                                            ascObject.Points.AddByRef(NewPoint)
 
                                             PointCnt += 1
                                             Anweisung = ""
@@ -458,17 +458,17 @@ Namespace Import.Imports
                                                 End If
                                                 If matches(i)(0) = "POLY1" Then
                                                     tmpVertexA = matches(i)(1)
-                                                    pVertexA = LWO.Points(tmpVertexA, True)
+                                                    pVertexA = ascObject.Points(tmpVertexA, True)
 
                                                 End If
                                                 If matches(i)(0) = "POLY2" Then
                                                     tmpVertexB = matches(i)(1)
-                                                    pVertexB = LWO.Points(tmpVertexB, True)
+                                                    pVertexB = ascObject.Points(tmpVertexB, True)
 
                                                 End If
                                                 If matches(i)(0) = "POLY3" Then
                                                     tmpVertexC = matches(i)(1)
-                                                    pVertexC = LWO.Points(tmpVertexC, True)
+                                                    pVertexC = ascObject.Points(tmpVertexC, True)
                                                 End If
 
                                             Next
@@ -535,12 +535,12 @@ Namespace Import.Imports
                                                     ' leaves the current colour unchanged.
                                                     If R <> -1 And G <> -1 And B <> -1 Then
                                                         sysMessages.AddDebug("Color: R=" & CStr(R) & ", G:" & CStr(G) & ", B:" & CStr(B))
-                                                        NextSurface = New VOBJClasses.Objects.VColor(LWO.ColorCount + 1, CInt(R), CInt(G), CInt(B), "")
+                                                        NextSurface = New VOBJClasses.Objects.VColor(ascObject.ColorCount + 1, CInt(R), CInt(G), CInt(B), "")
                                                         NewSurface = New VOBJClasses.Objects.VColor(1, 255, 255, 255, "")
-                                                        NewSurface = LWO.Colors.Find(NextSurface)
+                                                        NewSurface = ascObject.Colors.Find(NextSurface)
 
                                                         If NewSurface.ID(False) <> CurrentColor.ID(False) Then
-                                                            LWO.Colors.AddByRef(NewSurface)
+                                                            ascObject.Colors.AddByRef(NewSurface)
                                                             CurrentColor = NewSurface
                                                         End If
                                                     End If
@@ -557,22 +557,22 @@ Namespace Import.Imports
                                             ' Each face is first built as a triangle, with D
                                             ' repeating A. It is kept as PolyNew so the next face
                                             ' can compare colours with it.
-                                            AllwoFace = New VOBJClasses.Objects.Polygon(LWO.PolyCount, pVertexA, pVertexB, pVertexC, pVertexA, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
+                                            pendingTriangle = New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexA, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
                                             IsQuad = False
                                             ' The previous triangle is held back and only written
                                             ' now, once it is known whether this face completes it
                                             ' into a quad.
                                             If A1 <> -1 And B1 <> -1 And C1 <> -1 Then
-                                                pVertexA = LWO.Points(A1, True)
-                                                pVertexB = LWO.Points(B1, True)
-                                                pVertexC = LWO.Points(C1, True)
+                                                pVertexA = ascObject.Points(A1, True)
+                                                pVertexB = ascObject.Points(B1, True)
+                                                pVertexC = ascObject.Points(C1, True)
 
                                                 ' Joins when this face shares the previous
                                                 ' triangle's A–C edge in order, adds a new vertex,
                                                 ' and has the same colour. For example, 0,1,2
                                                 ' followed by 0,2,3 gives the quad 0,1,2,3.
                                                 If A1 = tmpVertexA And C1 = tmpVertexB And B1 <> tmpVertexC And CurrentColor.ID(False) = PolyNew.ColorID Then
-                                                    pVertexD = LWO.Points(tmpVertexC, True)
+                                                    pVertexD = ascObject.Points(tmpVertexC, True)
                                                     IsQuad = True
                                                 Else
 
@@ -581,8 +581,8 @@ Namespace Import.Imports
                                                     pVertexD = pVertexA
 
                                                 End If
-                                                Dim Alllin As New VOBJClasses.Objects.Polygon(LWO.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
-                                                LWO.Surfaces.AddByRef(Alllin)
+                                                Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
+                                                ascObject.Surfaces.AddByRef(newPolygon)
                                                 LastPolygonNeededFor += 1
                                                 Anweisung = ""
                                             End If
@@ -590,7 +590,7 @@ Namespace Import.Imports
                                             ' After a join nothing is pending, so the next face
                                             ' starts a new pair.
                                             If IsQuad Then
-                                                AllwoFace = Nothing
+                                                pendingTriangle = Nothing
                                                 PolyNew = Nothing
                                                 A1 = -1
                                                 B1 = -1
@@ -599,7 +599,7 @@ Namespace Import.Imports
                                             Else
                                                 ' This triangle becomes the pending one for the next
                                                 ' face.
-                                                PolyNew = AllwoFace
+                                                PolyNew = pendingTriangle
                                                 A1 = tmpVertexA
                                                 B1 = tmpVertexB
                                                 C1 = tmpVertexC
@@ -629,17 +629,17 @@ Namespace Import.Imports
 
                 ' Writes the triangle still held back when the file ends.
                 If A1 <> -1 And B1 <> -1 And C1 <> -1 Then
-                    pVertexA = LWO.Points(A1, True)
-                    pVertexB = LWO.Points(B1, True)
-                    pVertexC = LWO.Points(C1, True)
+                    pVertexA = ascObject.Points(A1, True)
+                    pVertexB = ascObject.Points(B1, True)
+                    pVertexC = ascObject.Points(C1, True)
                     If A1 = tmpVertexA And C1 = tmpVertexB And B1 <> tmpVertexC And CurrentColor.ID(False) = PolyNew.ColorID Then
-                        pVertexD = LWO.Points(tmpVertexC, True)
+                        pVertexD = ascObject.Points(tmpVertexC, True)
                         IsQuad = True
                     Else
                         pVertexD = pVertexA
                     End If
-                    Dim Alllin As New VOBJClasses.Objects.Polygon(LWO.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
-                    LWO.Surfaces.AddByRef(Alllin)
+                    Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
+                    ascObject.Surfaces.AddByRef(newPolygon)
 
                     LastPolygonNeededFor += 1
                     FaceCnt += 1
@@ -648,12 +648,12 @@ Namespace Import.Imports
                 End If
                 ' Runs only if nothing was written: the last face is written above or joined in the loop.
                 If tmpVertexA <> -1 And tmpVertexB <> -1 And tmpVertexC <> -1 And LastPolygonNeededFor = 0 Then
-                    pVertexA = LWO.Points(tmpVertexA, True)
-                    pVertexB = LWO.Points(tmpVertexB, True)
-                    pVertexC = LWO.Points(tmpVertexC, True)
+                    pVertexA = ascObject.Points(tmpVertexA, True)
+                    pVertexB = ascObject.Points(tmpVertexB, True)
+                    pVertexC = ascObject.Points(tmpVertexC, True)
                     pVertexD = pVertexA
-                    Dim Alllin As New VOBJClasses.Objects.Polygon(LWO.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
-                    LWO.Surfaces.AddByRef(Alllin)
+                    Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
+                    ascObject.Surfaces.AddByRef(newPolygon)
                     LastPolygonNeededFor += 1
                     FaceCnt += 1
                     Anweisung = ""
@@ -663,13 +663,13 @@ Namespace Import.Imports
                 'Process Last Mesh?
                 If FaceCnt > 0 Then 'New mesh
 
-                    If LWO.Name() = "" Then
+                    If ascObject.Name() = "" Then
                         ' An unnamed object takes the file name plus a running number. For
                         ' example, "cube.asc" with an empty list gives "cube1".
-                        LWO.Name() = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
+                        ascObject.Name() = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
                     End If
 
-                    m_VOBJList.Add(LWO)
+                    m_VOBJList.Add(ascObject)
 
                 End If
 
