@@ -95,30 +95,30 @@ Public Class BatchProcessing
     Private Sub ExtendedDraw(ByVal e As System.Windows.Forms.PaintEventArgs)
         e.Graphics.SmoothingMode = Drawing.Drawing2D.SmoothingMode.AntiAlias
 
-        Dim Pathy As Drawing.Drawing2D.GraphicsPath = _
+        Dim borderPath As Drawing.Drawing2D.GraphicsPath = _
             New Drawing.Drawing2D.GraphicsPath
 
         'Start out by labeling this as a new figure
         'without a starting point, then draw each
         'of the four corners, and connecting lines.
-        Pathy.StartFigure()
-        Pathy.StartFigure()
+        borderPath.StartFigure()
+        borderPath.StartFigure()
         ' GraphicsPath joins each new segment to the previous end point, so the outline stays one
         ' connected figure.
-        Pathy.AddArc(Me.GetLeftUpper(Me.Edge), 180, 90)
-        Pathy.AddLine(Me.Edge, 0, Me.Width - Me.Edge, 0)
-        Pathy.AddArc(Me.GetRightUpper(Me.Edge), 270, 90)
-        Pathy.AddLine(Me.Width, Me.Edge, Me.Width, Me.Height - Me.Edge)
-        Pathy.AddArc(Me.GetRightLower(Me.Edge), 0, 90)
-        Pathy.AddLine(Me.Width - Me.Edge, Me.Height, Me.Edge, Me.Height)
-        Pathy.AddArc(Me.GetLeftLower(Me.Edge), 90, 90)
-        Pathy.AddLine(0, Me.Height - Me.Edge, 0, Me.Edge)
+        borderPath.AddArc(Me.GetLeftUpper(Me.Edge), 180, 90)
+        borderPath.AddLine(Me.Edge, 0, Me.Width - Me.Edge, 0)
+        borderPath.AddArc(Me.GetRightUpper(Me.Edge), 270, 90)
+        borderPath.AddLine(Me.Width, Me.Edge, Me.Width, Me.Height - Me.Edge)
+        borderPath.AddArc(Me.GetRightLower(Me.Edge), 0, 90)
+        borderPath.AddLine(Me.Width - Me.Edge, Me.Height, Me.Edge, Me.Height)
+        borderPath.AddArc(Me.GetLeftLower(Me.Edge), 90, 90)
+        borderPath.AddLine(0, Me.Height - Me.Edge, 0, Me.Edge)
         'Line back to original point.
-        Pathy.CloseFigure()
+        borderPath.CloseFigure()
 
         'Set this to the Region of the window.
-        Me.Region = New Drawing.Region(Pathy)
-        Pathy.Dispose()
+        Me.Region = New Drawing.Region(borderPath)
+        borderPath.Dispose()
     End Sub
 
     Private Sub DrawSingleBorder(ByVal graphics As System.Drawing.Graphics)

@@ -179,7 +179,7 @@ Public Module OkinoSupport
                         totc.ImporterGuid = ituuid
                         totc.Async = True
                         totc.ExporterGuid = objExporterGuid
-                        Dim septc As New OkinoConv_BatchConvertRenderOpt
+                        Dim renderOptions As New OkinoConv_BatchConvertRenderOpt
                         Dim resltc As New OkinoConv_BatchConvertResult
                         Dim tmparray(3) As Object
                         tmparray(0) = 1
@@ -193,9 +193,9 @@ Public Module OkinoSupport
                         ' "a.b.3ds" only the last extension is replaced, giving "a.b.OBJ".
                         Dim exportfile As String = IO.Path.ChangeExtension(IO.Path.Combine(tmpdir, IO.Path.GetFileName(filen)), exportedext)
 
-                        Dim exptar(0) As Object
-                        exptar(0) = 1
-                        .Export3DModel(exportfile, objExporterGuid, 1, exptar)
+                        Dim exportOptions(0) As Object
+                        exportOptions(0) = 1
+                        .Export3DModel(exportfile, objExporterGuid, 1, exportOptions)
                         ' The export is not confirmed before the existence check below, so this
                         ' fixed 3 second pause on the calling thread gives the output file time to
                         ' appear. A conversion that takes longer is reported as failed, even if
@@ -245,10 +245,10 @@ Public Module OkinoSupport
         exporterGuid = ""
         objImporterGuid = "{B38F3C58-FDA7-4930-8F2E-F1612B01DC8B}" 'Using Polytrans and Wavefront OBJ
         Try
-            Dim expcta As List(Of OkinoConvImpExp) = OkinoExporters.GetByExt(ext)
-            If expcta.Count > 0 Then
+            Dim exporters As List(Of OkinoConvImpExp) = OkinoExporters.GetByExt(ext)
+            If exporters.Count > 0 Then
                 ' When several exporters share one extension, the first in list order is used.
-                exporterGuid = expcta(0).Guid
+                exporterGuid = exporters(0).Guid
             End If
         Catch ex As Exception
 
@@ -288,13 +288,13 @@ Public Module OkinoSupport
                             totc.CreateBackup = False
                             totc.MergeIntoSingleObject = True
                             ' The render options go to the server with their constructor defaults.
-                            Dim septc As New OkinoConv_BatchConvertRenderOpt
+                            Dim renderOptions As New OkinoConv_BatchConvertRenderOpt
                             Dim resltc As New OkinoConv_BatchConvertResult
 
                             sysMessages.AddInfo("Exporting File to [i]" & OkinoExporters.GetByGuid(exporterGuid).Name & "[/i] Using Okino Polytrans")
                             ' Async is left at its default of False here. The returned array
                             ' replaces resltc's own array, and Success is its element 0.
-                            resltc.Items = .Submit3DModelForBatchConversion(1, totc.Items, septc.Items)
+                            resltc.Items = .Submit3DModelForBatchConversion(1, totc.Items, renderOptions.Items)
 
                             ' Success starts at -1 before the call. Any value other than 1 is
                             ' reported as a failure.

@@ -166,12 +166,12 @@ Partial Class VOBJRawEdit
         _editorCombo.StandardValues = Values
         _editorCombo.StandardValuesExclusive = True
         _editorCombo.AllowStringConversion = False
-        Dim ManeValue As New ValueMapping
+        Dim comboMapping As New ValueMapping
         Dim DisplayValues() As String = {"Swing (0)", "Jump (1)", "Reversed Jump (2)"}
         ' Values and labels pair by position, so both arrays must keep the same length and order.
-        ManeValue.ValueList = Values
-        ManeValue.DisplayStringList = DisplayValues
-        ManeValue.BindValidator(_editorCombo)
+        comboMapping.ValueList = Values
+        comboMapping.DisplayStringList = DisplayValues
+        comboMapping.BindValidator(_editorCombo)
 
         Grid(Cnt, 5) = New Cells.Cell(AType, _editorCombo)
 

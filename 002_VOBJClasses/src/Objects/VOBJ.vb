@@ -1719,9 +1719,9 @@ Namespace Objects
             Dim goo As Geomview
             Dim fo1 As VRML
             Dim fo2 As VRML2
-            Dim fo3a As PolygonFileFormat_ASCII
-            Dim fo3b() As Byte
-            Dim fo3aa As PolygonFileFormat_BIN
+            Dim plyAscii As PolygonFileFormat_ASCII
+            Dim plyBytes() As Byte
+            Dim plyBinary As PolygonFileFormat_BIN
 
             ' Format names are matched in lower case. An unknown name writes nothing and still
             ' returns "".
@@ -1773,17 +1773,17 @@ Namespace Objects
                      OutFInfo = StringFn.WriteFile(Path.Combine(Path.GetDirectoryName(filename), Path.GetFileNameWithoutExtension(filename) + ".wrl"), oOut, False, overw, m_NoInfoMessages, False)
                   End If
                Case "ply"
-                  fo3a = New PolygonFileFormat_ASCII(m_Polygons, m_Points, 0)
-                  oOut = fo3a(m_Name)
+                  plyAscii = New PolygonFileFormat_ASCII(m_Polygons, m_Points, 0)
+                  oOut = plyAscii(m_Name)
                   If oOut <> "" Then
                      OutFInfo = StringFn.WriteFile(Path.Combine(Path.GetDirectoryName(filename), Path.GetFileNameWithoutExtension(filename) + ".ply"), oOut, False, overw, m_NoInfoMessages, False)
                   End If
                Case "plyb"
-                  fo3aa = New PolygonFileFormat_BIN(m_Polygons, m_Points, 0, m_Name)
-                  fo3b = fo3aa("object")
-                  If fo3b.Length > 0 Then
+                  plyBinary = New PolygonFileFormat_BIN(m_Polygons, m_Points, 0, m_Name)
+                  plyBytes = plyBinary("object")
+                  If plyBytes.Length > 0 Then
                      ' "plyb" writes to the same ".ply" name as "ply".
-                     OutFInfo = StringFn.WriteFile(Path.Combine(Path.GetDirectoryName(filename), Path.GetFileNameWithoutExtension(filename) + ".ply"), fo3b, False, overw, m_NoInfoMessages, True)
+                     OutFInfo = StringFn.WriteFile(Path.Combine(Path.GetDirectoryName(filename), Path.GetFileNameWithoutExtension(filename) + ".ply"), plyBytes, False, overw, m_NoInfoMessages, True)
                   End If
             End Select
             Return ""

@@ -78,7 +78,7 @@ Namespace Import.Imports
 
             If m_isFormat = True Then
                 m_VOBJList = New VOBJClasses.Lists.VOBJList
-                Dim thingy As Object
+                Dim lines As Object
                 Dim i, u, w, strt, nd, FirstP, FirstE, FirstF, VCount, ECount, FCount As Integer
                 Dim isJunkData As Boolean
                 Dim Vt, Ed, Fc As Integer
@@ -139,11 +139,11 @@ Namespace Import.Imports
                 aStr = MACleanup(aStr)
                 aStr = VOBJClasses.Support.StringFn.GeneralCleanUp(aStr)
 
-                thingy = Split(aStr, vbCrLf)
+                lines = Split(aStr, vbCrLf)
 
                 'First line is your header.
-                For i = 0 To UBound(thingy)
-                    sstr = Trim(thingy(i))
+                For i = 0 To UBound(lines)
+                    sstr = Trim(lines(i))
                     aStrL = LCase(sstr)
                     ' Each line is handled by one branch at most. The branches rewrite sstr, so a
                     ' later test run on the cut-down text could match by mistake.
