@@ -10,7 +10,7 @@ Imports VOBJClasses.Support
 ''' shows the file dialog, LoadFile, the routine it calls with the chosen name, is called instead.
 ''' Each test starts and ends with the list emptied by File > New and the import defaults off.
 ''' </summary>
-Public Class ImportJobTests
+Public Class NewAndLoadTests
     Implements IDisposable
 
     Private ReadOnly f As Sample

@@ -7,7 +7,7 @@ Imports VOBJClasses.Objects
 ''' external converter, each on the program's main form (ProgramTests.MainForm). Where a handler
 ''' shows a file or folder dialog, the routine it calls with the chosen name is called instead.
 ''' </summary>
-Public Class SaveJobTests
+Public Class SaveTests
 
     ''' <summary>
     ''' The main form emptied by File > New, with Overwrite as the policy. Objects New would ask
