@@ -1,7 +1,7 @@
 Imports MyControls
 
 ''' <summary>
-''' 001's input controls as the program's panels use them: validation flags, value events and
+''' The input controls as the program's panels use them: validation flags, value events and
 ''' the colour grid filled from an object.
 ''' </summary>
 Public Class ControlsTests

@@ -1,6 +1,6 @@
 ' Stand-in for COMSRVLib, the COM server (ConvertIO) of Okino PolyTrans, an external 3D converter
 ' program that cannot be had on this platform. Written for this project from its callers,
-' 003_SampleApp/src/OkinoSupport.vb and OkinoConvImpExp.vb, and holding only the members they call.
+' SampleApp/src/OkinoSupport.vb and OkinoConvImpExp.vb, and holding only the members they call.
 ' It is a plain host: it lists one importer and one exporter, both Wavefront OBJ (with the GUIDs
 ' the callers use for OBJ), and "converts" a Wavefront OBJ by copying the file to where the caller
 ' expects the output. The arrays it hands back have the layouts of the caller's OkinoConv_* classes.

@@ -1,6 +1,6 @@
 ' Stand-in for the Microsoft Script Control (msscript.ocx, interop namespace MSScriptControl), which
 ' cannot be had on this platform. Written for this project from its only caller,
-' VOBJClasses.Import.Parsing.Matches.EvaluateAlpha (002_VOBJClasses/src/Import/Parsing/Matches.vb),
+' VOBJClasses.Import.Parsing.Matches.EvaluateAlpha (VOBJClasses/src/Import/Parsing/Matches.vb),
 ' which sets Language = "VBScript" and calls Eval on an arithmetic formula such as "(255 * 0.5)".
 ' The evaluation itself is handed to System.Data.DataTable.Compute; the VBScript operators that
 ' DataTable expressions lack or treat differently are rewritten first (see VBScriptExpression).

@@ -1,5 +1,5 @@
 ' Stand-in for SourceGrid2 (a WinForms grid library that cannot be had here), written for this
-' project from its callers in 003_SampleApp (VOBJRawEdit*.vb): the cells. A cell holds a value, its
+' project from its callers in SampleApp (VOBJRawEdit*.vb): the cells. A cell holds a value, its
 ' colours, font, alignment and tooltip, and a data model (editor); a grid shows the cells placed in
 ' it and redraws a cell when any of these change. Cell and Button live in SourceGrid2.Cells;
 ' ColumnHeader lives in SourceGrid2.Cells.Real, which has no Cell of its own, so files that import

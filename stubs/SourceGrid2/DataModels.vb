@@ -1,5 +1,5 @@
 ' Stand-in for SourceGrid2 (a WinForms grid library that cannot be had here), written for this
-' project from its callers in 003_SampleApp (VOBJRawEdit*.vb): the data models (editors) of the
+' project from its callers in SampleApp (VOBJRawEdit*.vb): the data models (editors) of the
 ' cells. A model checks what the user types against its IValidator limits and converts it to the
 ' cell's value type; EditorComboBox offers a fixed list of values, shown through a ValueMapping
 ' when one is bound to it.

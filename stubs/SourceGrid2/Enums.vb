@@ -1,5 +1,5 @@
 ' Stand-in for SourceGrid2 (a WinForms grid library that cannot be had here), written for this
-' project from its callers in 003_SampleApp (VOBJRawEdit*.vb). The enums hold only the members
+' project from its callers in SampleApp (VOBJRawEdit*.vb). The enums hold only the members
 ' that the callers name.
 
 Namespace SourceGrid2

@@ -1,5 +1,5 @@
 ' Stand-in for SourceGrid2 (a WinForms grid library that cannot be had here), written for this
-' project from its callers in 003_SampleApp (VOBJRawEdit*.vb, VOBJRawEdit.designer.vb). Grid is a
+' project from its callers in SampleApp (VOBJRawEdit*.vb, VOBJRawEdit.designer.vb). Grid is a
 ' Panel holding a plain WinForms DataGridView, docked to fill it, that shows the grid's cells:
 ' - Grid(row, col) gets and sets Cell objects; the grid keeps them (the model) and mirrors each one
 '   into the DataGridView: value text, colours, font, alignment, tooltip;

@@ -1,5 +1,5 @@
 ' Stand-in for SourceGrid2 (a WinForms grid library that cannot be had here), written for this
-' project from its callers in 003_SampleApp (VOBJRawEdit*.vb): the behaviour and visual models a
+' project from its callers in SampleApp (VOBJRawEdit*.vb): the behaviour and visual models a
 ' cell can carry. A cell with the Button behaviour is shown as a button; a cell with the Header
 ' visual model is shown in the header colour; Common's focus colours are the cell's selection colours.
 

@@ -1,5 +1,5 @@
 ' Stand-in for SourceGrid2 (a WinForms grid library that cannot be had here), written for this
-' project from its callers in 003_SampleApp (VOBJRawEdit*.vb): cell positions and the event
+' project from its callers in SampleApp (VOBJRawEdit*.vb): cell positions and the event
 ' arguments and delegates of the grid's events.
 
 Namespace SourceGrid2

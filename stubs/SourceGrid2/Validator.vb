@@ -1,5 +1,5 @@
 ' Stand-in for SourceLibrary (the helper library shipped with SourceGrid2, which cannot be had
-' here), written for this project from its callers in 003_SampleApp (VOBJRawEdit.GridRows.vb, VOBJRawEdit.Events.vb):
+' here), written for this project from its callers in SampleApp (VOBJRawEdit.GridRows.vb, VOBJRawEdit.Events.vb):
 ' the validator interface of the grid's data models and the value-to-text mapping of a combo editor.
 
 Imports SourceGrid2.DataModels
