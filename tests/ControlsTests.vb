@@ -35,6 +35,15 @@ Public Class ControlsTests
         Assert.True(n.intValidate())
     End Sub
 
+    ' A shadow is 0 to 100, as the polygons keep it.
+    <Fact>
+    Public Sub ShadowBoxRefusesValuesAbove100()
+        Dim t As New TextInputbox With {.datatype = Globals.DataTypes.Shadow, .Text = "150"}
+        Assert.False(t.ValidateData())
+        t.Text = "100"
+        Assert.True(t.ValidateData())
+    End Sub
+
     <Fact>
     Public Sub ThreeValuesAndAnglesRaiseValueChangedWithTypedValues()
         Dim t As New ThreeValWithAuto
