@@ -154,6 +154,7 @@ Namespace Import.Imports
             End If
 
             If m_isFormat = True Then
+                m_VOBJList = New VOBJClasses.Lists.VOBJList
                 Convert()
                 If m_VOBJList.Count > 0 Then
                     Me.SetVOBJList(m_VOBJList)

@@ -79,7 +79,7 @@ Namespace Import.Imports
             m_isFormat = Not isFormat(m_Defaults.ImportData) Is Nothing
 
             If m_isFormat = True Then
-                If m_VOBJList Is Nothing Then m_VOBJList = New Lists.VOBJList
+                m_VOBJList = New Lists.VOBJList
                 If m_Defaults.ImportFileName = "" Or File.Exists(m_Defaults.ImportFileName) = False Then
                     Return m_VOBJList
                 End If

@@ -105,6 +105,7 @@ Namespace Import.Imports
     ' A positive check stays cached in m_isFormat for later calls on this instance.
     If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
     If m_isFormat Then
+        m_VOBJList = New VOBJClasses.Lists.VOBJList()
       ov = New VOBJ
       ov.FX = "Vector"  'default Effect
       WorkColor = New VColor(1, Def.Color)

@@ -128,7 +128,7 @@ Namespace Import.Imports
             ' recorded earlier, Import returns Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
-                If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
+                m_VOBJList = New VOBJClasses.Lists.VOBJList
                 If ObjDev.CustomMatDefName <> "" Then
                     Try
                         Dim temp() As Object = Nothing

@@ -121,7 +121,7 @@ Namespace Import.Imports
             ' Pumps the Windows message queue so the UI can repaint during a long load; UI
             ' handlers may run before the object is added.
             System.Windows.Forms.Application.DoEvents()
-            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             m_VOBJList.Add(tobj)
         Else
             ' Unrecognised data yields Nothing to the caller, and the list field is recreated

@@ -150,7 +150,7 @@ Public Class Import_3DS
         m_Defaults = Def
         If Not Me.isFormat(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
         If m_isFormat Then
-            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             Convert()
             If m_VOBJList.Count > 0 Then
                 SetVOBJList(m_VOBJList)

@@ -121,6 +121,7 @@ Namespace Import.Imports
             End If
 
             If m_isFormat Then
+                m_VOBJList = New Lists.VOBJList()
                 Dim tmp As String, tmp2 As String
                 Dim subs() As String 'and even sub Arrays...
                 Dim n As Integer

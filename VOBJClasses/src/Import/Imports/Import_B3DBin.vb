@@ -185,6 +185,7 @@ Namespace Import.Imports
             m_Defaults = Def
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
+                m_VOBJList = New VOBJClasses.Lists.VOBJList
                 Me.Convert()
                 If m_VOBJList.Count > 0 Then
                     Me.SetVOBJList(m_VOBJList)

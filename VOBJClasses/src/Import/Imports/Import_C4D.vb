@@ -181,6 +181,7 @@ Namespace Import.Imports
         m_Defaults = Def
         If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
+            m_VOBJList = New Lists.VOBJList
             Convert()
 
             If m_VOBJList.Count > 0 Then

@@ -135,6 +135,7 @@ Namespace Import.Imports
         Dim bFirstTurn As Boolean = True
 
         If m_isFormat = True Then
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             Dim vobj As VOBJClasses.Objects.VOBJ
             vobj = New VOBJClasses.Objects.VOBJ
             vobj.FX = "Vector"

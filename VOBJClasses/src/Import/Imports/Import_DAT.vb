@@ -101,6 +101,7 @@ Friend Class Import_DAT
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                m_VOBJList = New VOBJList
                 ' Each ZONE is one object: N point lines (x y z first), then E lines of 1-based
                 ' point numbers (F=FEPOINT; ET=TRIANGLE gives 3, QUADRILATERAL 4).
                 Dim obj As Objects.VOBJ = Nothing

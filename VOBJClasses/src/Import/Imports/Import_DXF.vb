@@ -84,7 +84,7 @@ Namespace Import.Imports
         Me.m_isFormat = False
         If Me.isFormat(Me.m_Defaults.ImportData) IsNot Nothing Then Me.m_isFormat = True
         If Me.m_isFormat = True Then
-            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             ' Group code and value lines alternate. A 3DFACE runs to the next code 0; codes 10/20/30
             ' .. 13/23/33 give its four corners, and a 4th corner equal to the 3rd makes a triangle.
             Dim lines() As String = Split(CStr(Me.m_Defaults.ImportData), vbCrLf)

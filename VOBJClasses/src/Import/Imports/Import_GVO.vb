@@ -130,6 +130,7 @@ Namespace Import.Imports
             Me.m_Defaults = Def
             Me.m_isFormat = Not Me.isFormat(Me.m_Defaults.ImportData) Is Nothing
             If Me.m_isFormat Then
+                Me.m_VOBJList = New VOBJList
                 Me.Convert()
                 ' An empty list after Convert means the file was missing or held no usable
                 ' polygons, and no post-processing is done.

@@ -164,7 +164,7 @@ Namespace Import.Imports
                 m_isFormat = True
             End If
             If m_isFormat Then
-                If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList()
+                m_VOBJList = New VOBJClasses.Lists.VOBJList()
                 WorkColor = New VColor(1, Def.Color, "")
                 Dim sTree As TreeView = New TreeView
 

@@ -101,6 +101,7 @@ Namespace Import.Imports
             ' The detector sets m_isFormat; without a match, Import returns Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
+                m_VOBJList = New VOBJClasses.Lists.VOBJList
                 Dim i As Integer
                 Dim arr() As String
                 Dim tmp As String

@@ -216,6 +216,7 @@ Public Class Import_OBJ
         End If
 
         If m_isFormat Then
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             Dim importdata As String()
             Dim NoError As Boolean
             Dim Vnum As Integer

@@ -108,6 +108,7 @@ Namespace Import.Imports
             If isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then m_isFormat = True
 
             If m_isFormat Then
+                m_VOBJList = New VOBJList()
 
                 Dim cnt As Integer
                 Dim line, olline As String

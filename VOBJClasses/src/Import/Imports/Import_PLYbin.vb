@@ -97,6 +97,7 @@ Namespace Import.Imports
                 m_isFormat = True
             End If
             If m_isFormat Then
+                m_VOBJList = New Lists.VOBJList
                 Convert(Nothing)
                 If m_VOBJList.Count > 0 Then
 

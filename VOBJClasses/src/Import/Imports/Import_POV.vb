@@ -128,7 +128,7 @@ Namespace Import.Imports
       If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
 
       If m_isFormat Then
-        If m_VOBJList Is Nothing Then m_VOBJList = New VOBJList
+        m_VOBJList = New VOBJList
 
         Dim tstr As String
 

@@ -172,7 +172,7 @@ Namespace Import.Imports
                 m_isFormat = True
             End If
             If m_isFormat Then
-                If m_VOBJList Is Nothing Then m_VOBJList = New VOBJList
+                m_VOBJList = New VOBJList
                 Convert()
                 If m_VOBJList.Count > 0 Then
                     SetVOBJList(m_VOBJList)

@@ -101,6 +101,7 @@ Friend Class Import_RIB
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                m_VOBJList = New VOBJList
                 ' PointsPolygons [nverts] [vertids] ... "P" [x y z ...] adds its polygons, and
                 ' Polygon ... "P" [x y z ...] one polygon through its points, all into one object.
                 ' Arrays may run over several lines.

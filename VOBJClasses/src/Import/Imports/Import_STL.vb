@@ -152,6 +152,7 @@ Public Class Import_STL
         m_Defaults = Def
         If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
+            m_VOBJList = New Lists.VOBJList
             Convert()
             If Me.m_VOBJList.Count > 0 Then
                 Me.SetVOBJList(Me.m_VOBJList)
@@ -215,6 +216,7 @@ Public Class Import_STL
 
         Dim oIVVertex As New Objects.VVertex(0, 0, 0, 0, "")
         oBin = New BinaryParser(m_Defaults.ImportFileName)
+        iVertexCount = oV.DataCount
         iCount = oBin.size
         ' An empty file stops here before any reads.
         If iCount = 0 Then Exit Sub
@@ -233,9 +235,8 @@ Public Class Import_STL
                     x = oBin.ReadSingle()
                     y = oBin.ReadSingle()
                     z = oBin.ReadSingle()
-                    ' iVertexCount is a field and is never reset, so IDs keep counting up across
-                    ' Convert calls on the same instance. The lookups below depend on ID matching
-                    ' this counter.
+                    ' IDs follow the object's point count, and the lookups below take a point by
+                    ' its position, so ID and position stay equal.
                     Dim oX As Object = New Objects.VVertex(iVertexCount, x, y, z, "")
                     oX.ID = iVertexCount
                     oV.Points.AddByRef(oX)

@@ -98,6 +98,7 @@ Namespace Import.Imports
          If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
 
          If m_isFormat Then
+             m_VOBJList = New VOBJClasses.Lists.VOBJList
             Dim LINE() As String
             Dim _lTemp() As String
             Dim numVertices As Integer

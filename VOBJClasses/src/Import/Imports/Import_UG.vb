@@ -108,6 +108,7 @@ Namespace Import.Imports
             m_isFormat = True
         End If
         If m_isFormat Then
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             Dim VOBJ1 As VOBJ = Nothing
             Dim VertexCount As Integer = 0
             Dim line As String = ""

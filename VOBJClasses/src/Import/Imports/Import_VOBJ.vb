@@ -104,7 +104,7 @@ Inherits VOBJClasses.Import.Imports.ImportBase
             tobj.VOBJOrigin = Enums.VOBJOrigin.From_VOBJ_File
             ' Lets queued UI messages run before the object is added.
             System.Windows.Forms.Application.DoEvents()
-            If m_VOBJList Is Nothing Then m_VOBJList = New VOBJClasses.Lists.VOBJList
+            m_VOBJList = New VOBJClasses.Lists.VOBJList
             m_VOBJList.Add(tobj)
         Else
             ' Unrecognised data returns Nothing; the list field is recreated on the next recognised import.

@@ -99,6 +99,7 @@ Public Class Import_WRL
         ' the comment stripper below treats "#" as a comment marker.
         If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
+            m_VOBJList = New Lists.VOBJList()
 
             WorkColor = New Objects.VColor(1, Def.Color, "")
             Dim TW As New TreeView

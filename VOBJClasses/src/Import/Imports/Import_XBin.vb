@@ -221,6 +221,7 @@ Namespace Import.Imports
 
             If Me.isFormat(CStr(m_Defaults.ImportData)) Is Nothing = False Then m_isFormat = True
             If m_isFormat Then
+                m_VOBJList = New Lists.VOBJList
                 ' Do the conversion process
                 Convert()
 

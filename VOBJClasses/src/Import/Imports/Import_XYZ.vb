@@ -103,6 +103,7 @@ Friend Class Import_XYZ
                 m_isFormat = True
             End If
             If m_isFormat = True Then
+                m_VOBJList = New VOBJList
                 ' Rows r and Columns c, then after Data r*c coordinate lines, row by row, their
                 ' values in the axis order Order names (e.g. XYZ): a grid of (r-1)*(c-1) quads.
                 Dim obj As New Objects.VOBJ

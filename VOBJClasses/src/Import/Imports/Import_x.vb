@@ -264,6 +264,7 @@ Namespace Import.Imports
             End If
 
             If m_isFormat = True Then
+                m_VOBJList = New VOBJClasses.Lists.VOBJList
                 WorkColor = New VColor(1, Def.Color, "")
                 Dim tr As New TreeView
 

@@ -89,6 +89,7 @@ Namespace Import.Imports
 
             If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
+                m_VOBJList = New VOBJList
                 Dim curObj As VOBJ = Nothing
 
                 Dim cmd As String = ""
