@@ -292,6 +292,34 @@ Public Class SaveTests
         CleanForm()
     End Sub
 
+    ''' <summary>
+    ''' Cancel in the BatchProcessing window comes as a window message while the preset batch runs;
+    ''' the batch stops before the next file.
+    ''' </summary>
+    <Fact>
+    Public Sub PresetBatchStopsBeforeTheNextFileOnCancel()
+        Dim f = CleanForm()
+        Dim dir = FolderOf("pyramid.vobj", "vobj_tetra.vobj")
+        Dim saved = SettingsGeneral.oCurrSet
+        SettingsGeneral.sBatchProcFolder = dir
+        Menu.ShowAutoAdjSettings()
+        f.btnStartProcessing.Visible = True
+        Dim h As New VOBJClasses.Support.Messages.InfoMessage(
+            Sub(m) If m.Contains("Files processed") Then f.BeginInvoke(Sub() SettingsGeneral.m_CancelBatchProcessing = True))
+        AddHandler VOBJClasses.Main.sysMessages.InfoMessageAdded, h
+        Try
+            SettingsGeneral.oCurrSet = New VOBJClasses.Structures.VOBJAdjustmentSettings With {.FlipX = True}
+            f.btnStartProcessing.PerformClick()
+        Finally
+            RemoveHandler VOBJClasses.Main.sysMessages.InfoMessageAdded, h
+            SettingsGeneral.oCurrSet = saved
+            For Each w In Application.OpenForms.OfType(Of BatchProcessing)().ToList()
+                w.Close()
+            Next
+        End Try
+        Assert.Single({"pyramid.vobj", "vobj_tetra.vobj"}.Where(Function(n) File.ReadAllText(Path.Combine(dir, n)) <> File.ReadAllText(LibraryTests.Data(n))))
+    End Sub
+
     ''' <summary>Cancel in the BatchProcessing window stops the batch before the next file.</summary>
     <Fact>
     Public Sub BatchStopsBeforeTheNextFileOnCancel()

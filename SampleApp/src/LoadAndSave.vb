@@ -1075,6 +1075,7 @@ Module LoadAndSave
 
                         Exit For
                     End If
+                    Application.DoEvents()
                 Next
                 If m_CancelBatchProcessing = False Then
                     BatchProcessing.Dispose()
