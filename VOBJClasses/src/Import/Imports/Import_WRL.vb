@@ -578,9 +578,9 @@ Public Class Import_WRL
                                     Dim sColData() As String = Split(sLcase & " ", " ")
                                     If sColData.Length = 4 Then
                                         Dim NewCol As New Objects.VColor(1, 255, 255, 255, "")
-                                        NewCol.dR = CDbl(sColData(0))
-                                        NewCol.dG = CDbl(sColData(1))
-                                        NewCol.dB = CDbl(sColData(2))
+                                        NewCol.dR = Val(sColData(0))
+                                        NewCol.dG = Val(sColData(1))
+                                        NewCol.dB = Val(sColData(2))
                                         NewCol.ID = oV.Colors.Count + 1
                                         NewCol.Alpha = WorkColor.Alpha
                                         Dim oC As New VOBJClasses.Objects.VColor(1, 255, 255, 255, "")
@@ -840,7 +840,7 @@ ccont:
         'qui gestiamo anche la trasparenza
         sStr = Trim(Replace(sStr, "transparency ", "", , , CompareMethod.Text))
         If IsNumeric(sStr) Then
-            WRLGetTansp = Math.Abs(Math.Round(CDbl(sStr), 4) - 1) * 255
+            WRLGetTansp = Math.Abs(Math.Round(Val(sStr), 4) - 1) * 255
             WRLGetTansp = Math.Round(CDbl(WRLGetTansp), 0)
 
         Else

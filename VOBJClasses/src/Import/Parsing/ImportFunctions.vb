@@ -69,11 +69,11 @@ Module ImportFunctions
                                 Dim _captures As CaptureCollection = _regex.Match(sLine).Groups(_group).Captures
                                 Select Case _group
                                     Case "VERTX"
-                                        _v.X = _captures(0).Value
+                                        _v.X = Val(_captures(0).Value)
                                     Case "VERTY"
-                                        _v.Y = _captures(0).Value
+                                        _v.Y = Val(_captures(0).Value)
                                     Case "VERTZ"
-                                        _v.Z = _captures(0).Value
+                                        _v.Z = Val(_captures(0).Value)
                                 End Select
                             End If
                         Next
