@@ -222,4 +222,27 @@ Public Class PrimitiveTests
         p.Extra = x
         Assert.Equal(40, p.Generate().PolyCount)
     End Sub
+
+    ''' <summary>
+    ''' A cone with a colour schema alternates its two side colours around the rim; each segment
+    ''' adds its side, then its base wedge.
+    ''' </summary>
+    <Fact>
+    Public Sub ConeSidesAlternateTheirColours()
+        Dim p As PrimitivesCreatorBase = New PrimitivesList(True).Find(Function(g) g.ObjectName = "Cone")
+        p.ColorSchema = 1
+        Dim o = p.Generate()
+        Assert.Equal({1, 2, 1, 2}, Enumerable.Range(0, 4).Select(Function(i) o.Surfaces(2 * i).Color.ID).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Hemisphere.Generate2 closes each ring: with the default 12 segments, the 13th point of a
+    ''' ring lies on its first.
+    ''' </summary>
+    <Fact>
+    Public Sub HemisphereGenerate2ClosesEachRing()
+        Dim o = New VOBJClasses.PrimitivesCreator.Hemisphere().Generate2()
+        Dim a = o.Points(13), b = o.Points(25)
+        Assert.Equal(0, Math.Sqrt((a.X - b.X) ^ 2 + (a.Y - b.Y) ^ 2 + (a.Z - b.Z) ^ 2), 1)
+    End Sub
 End Class

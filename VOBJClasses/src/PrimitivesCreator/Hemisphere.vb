@@ -91,8 +91,8 @@ Namespace PrimitivesCreator
             For i = 1 To hh + 1 + 0
                 For j = 1 To vv + 1 'ring vertices loop
                     'V and H are angles
-                    h = CDbl((-1.5707963267948966 + (CDbl(i) - 1) * incrV).ToString("F6"))
-                    v = (CDbl(j) - 1) * incrH
+                    h = CDbl((-1.5707963267948966 + (CDbl(i) - 1) * incrH).ToString("F6"))
+                    v = (CDbl(j) - 1) * incrV
                     tempVx = VectorScale(OrientationToVector(OrientationInput(0, h, v)), rad)
                     AddData(tempVx.X, tempVx.Y, tempVx.Z, "")
                 Next

@@ -625,6 +625,7 @@ Namespace PrimitivesCreator
                         End If
                         Addpoly(0, IndexVert1, IndexVert2, 0, iColorTheme, "", False, 0, 0)
                         Addpoly(1, IndexVert1, IndexVert2, 1, 3, "", True, 0, 0)
+                        colors += 1
                     End If
                     Windows.Forms.Application.DoEvents()
                 Next
