@@ -211,6 +211,21 @@ Public Class ManipulationTests
         Assert.Equal("AdjTetra", SettingsGeneral.oV.Name)
     End Sub
 
+    ' The first and the last row picked with ctrl-click: both picked objects go, the middle one stays.
+    <Fact>
+    Public Sub DeleteTakesThePickedRowsWhateverTheOrderPicked()
+        Load("adj_tetra.vobj")
+        Load("pyramid.vobj")
+        Load("vobj_tetra.vobj")
+        Dim middle = SettingsGeneral.VOBJList(1).Name
+        SettingsGeneral.VOBJListGrid.ClearSelection()
+        SettingsGeneral.VOBJListGrid.Rows(0).Selected = True
+        SettingsGeneral.VOBJListGrid.Rows(2).Selected = True
+        Menu.VOBJGridDeleteObject()
+        Assert.Equal(1, SettingsGeneral.VOBJList.Count)
+        Assert.Equal(middle, SettingsGeneral.VOBJList(0).Name)
+    End Sub
+
     Private Shared Sub ContextItem(ByVal text As String)
         SettingsGeneral.cms.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = text).PerformClick()
         Application.DoEvents()

@@ -733,10 +733,9 @@ Public Module Menu
                 RenderControls.ClearRenderer()
                 RenderControls.StopRenderer()
             End If
-            ' SelectedRows is walked from last to first. The row index is read from the cell each
-            ' time before that entry is removed.
-            For a As Integer = VOBJListGrid.SelectedRows.Count - 1 To 0 Step -1
-                Dim r As Integer = VOBJListGrid.SelectedRows(a).Cells(0).RowIndex
+            ' SelectedRows need not be in row order, so the rows are removed from the highest index
+            ' down; a removal then shifts no row still to be removed.
+            For Each r As Integer In VOBJListGrid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index).OrderByDescending(Function(i) i).ToList()
                 Try
                     VOBJList.RemoveAt(r)
 
