@@ -41,6 +41,22 @@ Public Class ImportBinaryTests
     End Sub
 
     ''' <summary>
+    ''' A big-endian PLY (double, float and short coordinates, ushort list counts) gives the
+    ''' values it holds.
+    ''' </summary>
+    <Fact>
+    Public Sub PlyBigEndianReadsItsValues()
+        Dim l As New VOBJList
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = LibraryTests.Data("plybin_tetra_be.ply")
+        defs.Autoscale = False
+        Call New VOBJ().AutoLoad(defs, l, 0)
+        Assert.Equal(4, l(0).DataCount)
+        Assert.Equal(4, l(0).PolyCount)
+        Assert.Equal({2.5, 1.5, -3.0}, {l(0).MaxX, l(0).MaxY, l(0).MinZ})
+    End Sub
+
+    ''' <summary>
     ''' Face colours the file gives: B3D vertex colours (after the normals), the colour of an
     ''' LWO surface with a short name.
     ''' </summary>

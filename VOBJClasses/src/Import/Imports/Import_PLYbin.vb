@@ -25,6 +25,7 @@ Namespace Import.Imports
         <System.ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)> Dim m_isFormat As Boolean = False
 
         Dim is64Bit As Boolean = False
+        Dim isBigEndian As Boolean = False
         Dim oBin As BinaryParser
         Public Overrides ReadOnly Property FormatName() As String
             Get
@@ -295,6 +296,8 @@ Namespace Import.Imports
                 ' end_header line. The loop then sees only the ply, format, comment, element and
                 ' property lines.
                 file = Left(file, Len(file) - 12)
+                ' The format line gives the byte order of every multi-byte value ReadValue reads.
+                isBigEndian = InStr(file, "format binary_big_endian", CompareMethod.Text) > 0
 
                 Dim lines As String() = Split(file, vbLf)
                 For i = 0 To UBound(lines)
@@ -776,25 +779,43 @@ Namespace Import.Imports
 
         ''' <summary>
         ''' An unknown type name returns Nothing and reads no bytes, so the position does not move.
+        ''' In a big-endian file multi-byte values are read with their bytes reversed.
         ''' </summary>
         Private Function ReadValue(ByVal sType As String) As Object
             Select Case sType
                 Case "byte"
                     Return oBin.ReadByte
                 Case "word"
+                    If isBigEndian Then Return oBin.ConvertByteArrayToUInt16(ReadBytesRev(2))
                     Return oBin.ReadWord
                 Case "short"
                     ' Reads 16 bits and reinterprets them as signed, so 65535 becomes -1.
+                    If isBigEndian Then Return oBin.ConvertUnsignedInt16ToShort(oBin.ConvertByteArrayToUInt16(ReadBytesRev(2)))
                     Return oBin.ConvertUnsignedInt16ToShort(oBin.ReadWord)
                 Case "dword"
+                    If isBigEndian Then Return CInt(oBin.ConvertByteArrayToInteger(ReadBytesRev(4)))
                     Return oBin.ReadDWord
                 Case "float"
+                    If isBigEndian Then Return oBin.ReadFloat32Rev
                     Return oBin.ReadFloat32
                 Case "float64"
+                    If isBigEndian Then Return BitConverter.ToDouble(ReadBytesRev(8), 0)
                     Return oBin.ReadFloat64
 
             End Select
             Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' Reads numb bytes last to first. Past the end of the file they stay zero and the
+        ''' position still moves on, as in the little-endian readers.
+        ''' </summary>
+        Private Function ReadBytesRev(ByVal numb As Integer) As Byte()
+            Dim rev(numb - 1) As Byte
+            For k As Integer = numb - 1 To 0 Step -1
+                If oBin.CurrentPosition < oBin.size Then rev(k) = oBin.ReadByte Else oBin.CurrentPosition += 1
+            Next
+            Return rev
         End Function
 
     End Class
