@@ -29,6 +29,7 @@ Public Class ImportBinaryTests
     <InlineData("b3d_tetra.b3d", "Blitz Basic Binary", 4, 4)>
     <InlineData("plybin_cube.ply", "Polygon File Format (Binary)", 8, 6)>
     <InlineData("stlbin_tetra.stl", "Stereolithography Binary", 12, 4)>
+    <InlineData("stlbin_solid_tetra.stl", "Stereolithography Binary", 12, 4)>
     <InlineData("xbin_cube.x", "DirectX Mesh (Binary)", 8, 6)>
     <InlineData("gvo_tetra.gvo", "Inertia 3DFx", 4, 4)>
     Public Sub BinaryFileLoadsWithItsCounts(ByVal file As String, ByVal format As String, ByVal points As Integer, ByVal polys As Integer)

@@ -62,7 +62,7 @@ Partial Public Class ImportBase
     End Sub
 
 
-    Public Sub SetDefaults(ByRef Def As VOBJClasses.Import.Definitions.ImportDefaults)
+    Public Overridable Sub SetDefaults(ByRef Def As VOBJClasses.Import.Definitions.ImportDefaults)
         m_Defaults = Def
     End Sub
 

@@ -74,6 +74,15 @@ Public Class Import_STL
             Else
                 If Left(str, "3") = "VCG" Then
                     b = True
+                ElseIf IO.File.Exists(m_Defaults.ImportFileName) Then
+                    ' Any other 80-byte header: the file must be 84 bytes plus 50 per triangle
+                    ' counted. The count is read unsigned, so it cannot overflow.
+                    Using br As New IO.BinaryReader(IO.File.OpenRead(m_Defaults.ImportFileName))
+                        If br.BaseStream.Length >= 84 Then
+                            br.BaseStream.Position = 80
+                            b = (br.BaseStream.Length = 84 + 50 * CLng(br.ReadUInt32()))
+                        End If
+                    End Using
                 End If
             End If
             If b = True Then
@@ -84,6 +93,14 @@ Public Class Import_STL
             End If
         End Get
     End Property
+
+    ''' <summary>
+    ''' The registry sets the defaults before it calls isFormat, which needs the file name.
+    ''' </summary>
+    Public Overrides Sub SetDefaults(ByRef Def As Definitions.ImportDefaults)
+        MyBase.SetDefaults(Def)
+        m_Defaults = Def
+    End Sub
 
     Public Property Defaults() As Object
         Get
@@ -122,7 +139,7 @@ Public Class Import_STL
         m_Defaults.ImportFileName = in3
         Me.m_VOBJList = New Lists.VOBJList
         ' This invokes the default isFormat property. An empty ImportData reuses the earlier
-        ' result, and text starting with "VCG" is accepted.
+        ' result; text starting with "VCG", or a file whose length fits its count, is accepted.
         If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
             Convert()
