@@ -49,6 +49,20 @@ Public Class ImportTextBTests
     End Sub
 
     ''' <summary>
+    ''' A PLG file without header holds two mesh blocks; the first object is kept when the second
+    ''' block starts.
+    ''' </summary>
+    <Fact>
+    Public Sub PlgWithoutHeaderKeepsEachBlock()
+        Dim defs As New VOBJClasses.Import.Definitions.ImportDefaults
+        defs.ImportFileName = LibraryTests.Data("plg_two_blocks_no_header.plg")
+        defs.MergeObjects = False
+        Dim l As New VOBJList
+        Call New VOBJ().AutoLoad(defs, l, 0)
+        Assert.Equal({1, 4}, l.Select(Function(o) o.AnyPolygonCount).ToArray())
+    End Sub
+
+    ''' <summary>
     ''' X3D colours per face (colorPerVertex="false"): face n takes the colour its colorIndex
     ''' entry names, here blue then red.
     ''' </summary>

@@ -270,6 +270,14 @@ Namespace Import.Imports
                                     If Not RegExTest(linearr(_c - 1), "^[0-9]{1,}$", RegexOptions.Multiline) And UBound(dataarr) >= 2 Then
                                         vertdata = False
                                         isVertexCountLine = False
+                                        If elementCount > 0 Then
+                                            If _vobj.Name = "" Then
+                                                _vobj.Name = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & (m_VOBJList.Count + 1)
+                                            End If
+                                            m_VOBJList.Add(_vobj)
+                                        End If
+                                        vertcount = 0
+                                        elementCount = 0
                                         _vobj = New VOBJ
 
                                         _vobj.VOBJOrigin = Enums.VOBJOrigin.From_Other_Mesh
