@@ -88,6 +88,30 @@ Public Class PrimitiveTests
     End Sub
 
     ''' <summary>
+    ''' A change of primitive while a setting is in error keeps the panel's next values out of
+    ''' the primitive that was left.
+    ''' </summary>
+    <Fact>
+    Public Sub ChangeAfterASettingInErrorSavesIntoTheShownPrimitive()
+        Dim f = CleanForm()
+        Dim grid As Integer = IndexOf("Grid")
+        Dim cone As Integer = IndexOf("Cone")
+        Try
+            f.mgrid.PerformClick()
+            f.NewWidth.Text = "abc"
+            f.mcone.PerformClick()
+            f.NewObjectName.Text = "Renamed Cone"
+            f.mbox.PerformClick()
+            Assert.Equal("Grid", SettingsGeneral.PrimitivesList(grid).Name)
+            Assert.Equal("Renamed Cone", SettingsGeneral.PrimitivesList(cone).Name)
+        Finally
+            ResetPrimitive(grid)
+            ResetPrimitive(cone)
+            f.btnObjGenSettClose.PerformClick()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The panel's values, saved as Generate and a change of primitive save them, come back in
     ''' the list the next start restores.
     ''' </summary>

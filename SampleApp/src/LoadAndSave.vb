@@ -1173,16 +1173,16 @@ Module LoadAndSave
                 End If
 
                 ' The panel values of the previous primitive are saved before switching, so its
-                ' edits are not lost. Errors in that save are ignored.
+                ' edits are not lost. Errors in that save are ignored, and the switch goes on.
                 If PrimitivesOldId <> idx Then
                     If PrimitivesOldId <> -1 Then
                         SavePrimitivesSettings(PrimitivesOldId)
                     End If
-                    PrimitivesOldId = idx
                 End If
             Catch ex As Exception
 
             End Try
+            PrimitivesOldId = idx
 
             Try
                 Sample.pObjGenSettings.SettKey = CStr(idx)
