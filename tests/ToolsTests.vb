@@ -349,6 +349,24 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub GalleryQueuesTheRightClickedFile()
+        Dim f = CleanForm()
+        SettingsGeneral.SaveVariousSet("GalleryPath", LibraryTests.Data("gallery"))
+        WithDialog(Of Gallery)(
+            Sub() f.GalleryToolStripMenuItem.PerformClick(),
+            Sub(g)
+                Dim tri = g.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag).EndsWith("tri.vobj"))
+                ' The tree raises NodeMouseClick for a right-click on a node that is not selected.
+                GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                    .Invoke(g.TreeView1, {New TreeNodeMouseClickEventArgs(tri, MouseButtons.Right, 1, 0, 0)})
+                g.LoadIntoMainToolToolStripMenuItem.PerformClick()
+                g.btnClose.PerformClick()
+            End Sub,
+            Function(g) g.TreeView1.Nodes.Count > 0 AndAlso g.TreeView1.Nodes(0).Nodes.Count = 2)
+        Assert.Equal({"Tri"}, SettingsGeneral.VOBJList.Items.Select(Function(o) o.Name).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub GalleryOpensWithAnEmptySavedPath()
         SettingsGeneral.SaveVariousSet("GalleryPath", "")
         Dim g As New Gallery

@@ -110,6 +110,12 @@ Public Class Gallery
 
         e.Node.ImageIndex = 1
     End Sub
+    Private Sub TreeView1_NodeMouseClick(ByVal sender As Object, _
+    ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) _
+    Handles TreeView1.NodeMouseClick
+        ' A right-click selects its node, so the node's menu queues that file.
+        If e.Button = MouseButtons.Right Then TreeView1.SelectedNode = e.Node
+    End Sub
     ''' <summary>
     ''' Kept equal to QueueList.Count. Every add and clear updates both.
     ''' </summary>
