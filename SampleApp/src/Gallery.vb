@@ -232,7 +232,12 @@ Public Class Gallery
     Private Sub ProcessFolders(ByVal sFolder As String)
         Dim sFileName As String = ""
         Dim strFolderName As String = ""
-        ProcessFiles(sFolder)
+        Try
+            ProcessFiles(sFolder)
+        Catch ex As UnauthorizedAccessException
+            ' A folder the user may not read is shown empty.
+            Exit Sub
+        End Try
         '************************************
         Dim strFolders() As String
         strFolders = Directory.GetDirectories(sFolder)
