@@ -15,6 +15,7 @@ Public Class ControlsTests
 
     <Theory>
     <InlineData(Globals.ExtendedCheck.FileExistsNoEmpty, "", True)>
+    <InlineData(Globals.ExtendedCheck.PathExists, "", True)>
     <InlineData(Globals.ExtendedCheck.FolderExists, "/no/such/folder", True)>
     <InlineData(Globals.ExtendedCheck.FolderExists, "TEMP", False)>
     <InlineData(Globals.ExtendedCheck.NonZero, "0", True)>
