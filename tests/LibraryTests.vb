@@ -102,4 +102,39 @@ Public Class LibraryTests
         imp.Import(defs)
         Assert.Equal(points(first.VOBJList), points(imp.Import(defs)))
     End Sub
+    ''' <summary>
+    ''' An importer used for a file, then given text it does not take, gives Nothing, as a new
+    ''' importer does.
+    ''' </summary>
+    <Theory>
+    <InlineData("obj_tetra.obj")>
+    <InlineData("c4d_tetra.c4d")>
+    <InlineData("x3d_triangles.x3d")>
+    <InlineData("asc_tetra.ase")>
+    <InlineData("dae_tetra.xml")>
+    <InlineData("dat_tetra.dat")>
+    <InlineData("mesh_tetra.mesh")>
+    <InlineData("plg_two_objects.plg")>
+    <InlineData("rib_tetra.rib")>
+    <InlineData("stla_tetra.stl")>
+    <InlineData("stlbin_tetra.stl")>
+    <InlineData("plybin_cube.ply")>
+    <InlineData("ug_two_objects.ug")>
+    <InlineData("wrl_tetra_v1.wrl")>
+    <InlineData("x_tetra_ascii.x")>
+    <InlineData("smf_tetra.smf")>
+    <InlineData("lwo_cube.lwo")>
+    <InlineData("b3d_tetra.b3d")>
+    <InlineData("xbin_cube.x")>
+    <InlineData("xyz_grid.xyz")>
+    <InlineData("3d_pyramid.3d")>
+    <InlineData("3ds_tetra.3ds")>
+    <InlineData("iv_cube.iv")>
+    <InlineData("pov_tetra.pov")>
+    <InlineData("poly_tetra.poly")>
+    Public Sub ImporterUsedThenGivenForeignDataGivesNothing(ByVal file As String)
+        Dim imp = New VOBJ().AutoLoad(Data(file))
+        Assert.NotEmpty(imp.VOBJList)
+        Assert.Null(imp.Import(New VOBJClasses.Import.Definitions.ImportDefaults With {.ImportData = "no format"}))
+    End Sub
 End Class

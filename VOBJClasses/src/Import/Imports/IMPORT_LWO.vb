@@ -149,6 +149,7 @@ Namespace Import.Imports
 
         Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
+            m_isFormat = False
             If Not isFormat(m_Defaults.ImportData) Is Nothing Then
                 m_isFormat = True
             End If

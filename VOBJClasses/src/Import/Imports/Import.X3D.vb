@@ -102,7 +102,8 @@ Namespace Import.Imports
   Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
     ' Objects are built from Def.ImportData; the file name supplies default object names.
     m_Defaults = Def                                  'Store for later as needed
-    ' A positive check stays cached in m_isFormat for later calls on this instance.
+    m_isFormat = False
+    ' Each call checks its own data; a match is cached in m_isFormat until the next Import.
     If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
     If m_isFormat Then
         m_VOBJList = New VOBJClasses.Lists.VOBJList()

@@ -124,8 +124,9 @@ Namespace Import.Imports
             m_Defaults = Def
             debugName = "Import"
             debugType = "Method"
-            ' Running the detector on the data sets m_isFormat; with no match now and none
-            ' recorded earlier, Import returns Nothing.
+            m_isFormat = False
+            ' Running the detector on the data sets m_isFormat; with no match, Import returns
+            ' Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
                 m_VOBJList = New VOBJClasses.Lists.VOBJList

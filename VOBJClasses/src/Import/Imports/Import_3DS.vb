@@ -88,7 +88,7 @@ Public Class Import_3DS
             Dim b As Boolean = False
             Dim Ret As String = FormatName
             ' An empty string answers from the remembered result. Once a file is recognised,
-            ' m_isFormat stays True for this instance.
+            ' m_isFormat stays True until the next Import checks new data.
             If str = "" Then
                 b = m_isFormat
             ElseIf Left(str, 2) = "MM" Then
@@ -148,6 +148,7 @@ Public Class Import_3DS
 
     Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
+        m_isFormat = False
         If Not Me.isFormat(m_Defaults.ImportData) Is Nothing Then m_isFormat = True
         If m_isFormat Then
             m_VOBJList = New VOBJClasses.Lists.VOBJList

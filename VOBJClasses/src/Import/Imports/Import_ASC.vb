@@ -114,8 +114,9 @@ Namespace Import.Imports
             Dim ln() As String 'Array with each line
 
             m_Defaults = Def
+            m_isFormat = False
             ' Uses the default isFormat property, which also sets m_isFormat. A True left over
-            ' from an earlier check still lets the import run.
+            ' from an earlier check is cleared first, so only this data decides.
             If Me.isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then
                 m_isFormat = True
             End If

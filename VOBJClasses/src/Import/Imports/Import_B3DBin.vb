@@ -183,6 +183,7 @@ Namespace Import.Imports
 
         Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
+            m_isFormat = False
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
                 m_VOBJList = New VOBJClasses.Lists.VOBJList

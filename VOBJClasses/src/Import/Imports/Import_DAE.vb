@@ -76,7 +76,7 @@ Namespace Import.Imports
     ''' <summary>
     ''' Sniffs content. A non-empty string matches only if it contains "COLLADA", "xml" and
     ''' "library_geometries", compared case-insensitively. An empty string returns the result of an
-    ''' earlier check. Once a match is seen, m_isFormat stays True for this instance.
+    ''' earlier check. Once a match is seen, m_isFormat stays True until the next Import.
     ''' </summary>
     Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
         Get
@@ -101,7 +101,8 @@ Namespace Import.Imports
     End Sub
     Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
-        ' The import runs only if this sniff, or an earlier one, recognised the data. Otherwise
+        m_isFormat = False
+        ' The import runs only if this sniff recognised the data. Otherwise
         ' the function returns Nothing rather than an empty list.
         If Me.isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then m_isFormat = True
         'Für die normalen Zahlen

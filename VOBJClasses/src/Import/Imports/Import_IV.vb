@@ -157,6 +157,7 @@ Namespace Import.Imports
         End Sub
         Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
+            m_isFormat = False
             ' Detection runs on the raw data because the Inventor header line starts with "#", and
             ' the comment stripper below removes it. After that step only the keyword test could
             ' still recognise the text.

@@ -98,6 +98,7 @@ Namespace Import.Imports
 
         Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
+            m_isFormat = False
             ' The detector sets m_isFormat; without a match, Import returns Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then

@@ -208,10 +208,10 @@ Public Class Import_OBJ
         'may need the defaults.
         m_Defaults = Def
 
+        m_isFormat = False
         'Check File
         If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
-            ' Set again because Import goes on to read the flag, which may already be True from an
-            ' earlier call.
+            ' Set here because Import goes on to read the flag, cleared above for this data.
             m_isFormat = True
         End If
 

@@ -478,11 +478,11 @@ Namespace Import.Imports
       ' pass all other defs
       m_Defaults = Def
 
+      m_isFormat = False
       ' assume all data is from this format
       ' check if data has Format tags ' make sure correct format was assigned
       If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
-        ' m_isFormat is never reset in this class, so once any data has passed the test, later
-        ' imports on this instance proceed even without a header.
+        ' m_isFormat is cleared above, so only data that passes the test here is imported.
         m_isFormat = True
       End If
 

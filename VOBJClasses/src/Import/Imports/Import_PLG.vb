@@ -105,6 +105,7 @@ Namespace Import.Imports
         Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJList
             m_Defaults = Def
 
+            m_isFormat = False
             If isFormat(CStr(m_Defaults.ImportData)) IsNot Nothing Then m_isFormat = True
 
             If m_isFormat Then

@@ -94,6 +94,7 @@ Namespace Import.Imports
         Public Overrides Function Import(ByVal Def As ImportDefaults) As Lists.VOBJList
 
             m_Defaults = Def
+            m_isFormat = False
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 m_isFormat = True
             End If

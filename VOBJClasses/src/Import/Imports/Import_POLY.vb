@@ -57,8 +57,8 @@ Friend Class Import_POLY
 
 
         ''' <summary>
-        ''' Returns FormatName on a match and Nothing otherwise. A match sets m_isFormat for good,
-        ''' so a later call with an empty or Nothing argument still reports it.
+        ''' Returns FormatName on a match and Nothing otherwise. A match sets m_isFormat until the
+        ''' next Import, so a later call with an empty or Nothing argument still reports it.
         ''' </summary>
         Public Overrides ReadOnly Property isFormat(Optional ByVal str As String = "") As Object
             Get
@@ -91,8 +91,8 @@ Friend Class Import_POLY
 
         Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
-            ' The flag may already be True from an earlier isFormat call, in which case this data
-            ' does not decide the result.
+            m_isFormat = False
+            ' The flag from an earlier isFormat call is cleared, so this data decides the result.
             If Me.isFormat(m_Defaults.ImportData) Is Nothing = False Then
                 m_isFormat = True
             End If

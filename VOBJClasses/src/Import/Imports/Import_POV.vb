@@ -125,6 +125,7 @@ Namespace Import.Imports
     Public Overrides Function Import(ByVal [Def] As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
       m_Defaults = [Def]
 
+      m_isFormat = False
       If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
 
       If m_isFormat Then

@@ -97,6 +97,7 @@ Friend Class Import_RIB
 
         Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
+            m_isFormat = False
             If Me.isFormat(m_Defaults.ImportData) Is Nothing = False Then
                 m_isFormat = True
             End If

@@ -167,6 +167,7 @@ Public Class Import_STL
 
     Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
         m_Defaults = Def
+        m_isFormat = False
         If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
         If m_isFormat Then
             m_VOBJList = New Lists.VOBJList

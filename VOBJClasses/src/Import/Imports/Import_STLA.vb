@@ -93,7 +93,8 @@ Namespace Import.Imports
       Public Overrides Function Import(ByVal Def As ImportDefaults) As VOBJClasses.Lists.VOBJList
 
          m_Defaults = Def
-         ' m_isFormat is never reset here, so a match from an earlier call still lets this import
+         m_isFormat = False
+         ' m_isFormat is cleared first, so a match from an earlier call does not let this import
          ' run.
          If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
 

@@ -95,6 +95,7 @@ Public Class Import_WRL
 
     Public Overrides Function Import(ByVal Def As Definitions.ImportDefaults) As Lists.VOBJList
         m_Defaults = Def
+        m_isFormat = False
         ' Format detection must see the raw text, because the "#VRML" header starts with "#" and
         ' the comment stripper below treats "#" as a comment marker.
         If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True

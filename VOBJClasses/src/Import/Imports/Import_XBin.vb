@@ -219,6 +219,7 @@ Namespace Import.Imports
             ' Set our values
             m_Defaults = Def ' pass settings data
 
+            m_isFormat = False
             If Me.isFormat(CStr(m_Defaults.ImportData)) Is Nothing = False Then m_isFormat = True
             If m_isFormat Then
                 m_VOBJList = New Lists.VOBJList

@@ -97,8 +97,8 @@ Friend Class Import_XYZ
 
         Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
-            ' The flag may already be True from an earlier isFormat call, and then this data does
-            ' not decide the result.
+            m_isFormat = False
+            ' The flag from an earlier isFormat call is cleared, so this data decides the result.
             If Me.isFormat(m_Defaults.ImportData) Is Nothing = False Then
                 m_isFormat = True
             End If

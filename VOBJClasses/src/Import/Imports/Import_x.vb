@@ -258,6 +258,7 @@ Namespace Import.Imports
         ''' Import Routine for X Format
         Public Overrides Function Import(ByVal Def As VOBJClasses.Import.Definitions.ImportDefaults) As VOBJClasses.Lists.VOBJList
             m_Defaults = Def
+            Me.m_isFormat = False
             ' isFormat returns the format name or Nothing.
             If Me.isFormat(m_Defaults.ImportData) IsNot Nothing Then
                 Me.m_isFormat = True

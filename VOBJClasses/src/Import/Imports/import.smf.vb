@@ -87,6 +87,7 @@ Namespace Import.Imports
         Public Overrides Function Import(Def As ImportDefaults) As Lists.VOBJList
             m_Defaults = Def
 
+            m_isFormat = False
             If isFormat(m_Defaults.ImportData) IsNot Nothing Then m_isFormat = True
             If m_isFormat Then
                 m_VOBJList = New VOBJList
