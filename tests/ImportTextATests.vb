@@ -74,4 +74,16 @@ Public Class ImportTextATests
         Assert.Equal(0, l.Count)
         Assert.Contains("Unknown or unsupported file format: " & LibraryTests.Data(file), VOBJClasses.Main.sysMessages.Errors.Cast(Of String)())
     End Sub
+
+    ''' <summary>
+    ''' A face line "count indices colour" in the simple polygon parsing the OFF definition sets
+    ''' up, here with two parsers: the first gives the indices, the second adds nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub SimplePolyParsersGiveTheIndicesOnce()
+        Dim pps As New VOBJClasses.Import.Parsing.PolyParsers With {.SimpleParse = True}
+        pps.Add(New VOBJClasses.Import.Parsing.PolyParser With {.hasPolyPointCount = True})
+        pps.Add(New VOBJClasses.Import.Parsing.PolyParser With {.hasPolyPointCount = True})
+        Assert.Equal("0,1,2", pps.Parse("3 0 1 2 1 0 0", New VOBJClasses.Import.Definitions.ImportDefaults, New VColor(1, 255, 255, 255), New VColor(1, 255, 255, 255), False, "", "", Nothing, 0, 3))
+    End Sub
 End Class

@@ -354,10 +354,9 @@ Namespace Import.Parsing
 
             Dim tmpPoly As String = ""
 
-            ' In simple mode every parser's indices are appended with no separator between them.
-            ' Later parsers may also overwrite colour channels set by earlier ones. In full mode
-            ' the first parser in the list that matches the line decides the result and the rest
-            ' are skipped. A line that no parser matches gives "".
+            ' In both modes the first parser in the list that yields indices for the line decides
+            ' the result and the rest are skipped; in simple mode its colour checks still run on
+            ' that line first. A line that no parser matches gives "".
             For Each PolyParser In m_PolyParserList
 
                 If m_SimpleParse = True Then
@@ -536,6 +535,7 @@ Namespace Import.Parsing
                             newMat.Alpha = tColor.Alpha
                         End If
                     End If
+                    If tmpPoly <> "" Then Exit For
                 Else
                     'begin PolyParser.parse
                     tmpPoly = FullParse(str, [Def], newMat, WorkMat, AllowsRelativeVertexRef, TranspValConv, CustomMatDefName, CustomMatDef, VertexCountOffset, DataCount, PolyParser)
