@@ -86,4 +86,16 @@ Public Class ImportTextATests
         pps.Add(New VOBJClasses.Import.Parsing.PolyParser With {.hasPolyPointCount = True})
         Assert.Equal("0,1,2", pps.Parse("3 0 1 2 1 0 0", New VOBJClasses.Import.Definitions.ImportDefaults, New VColor(1, 255, 255, 255), New VColor(1, 255, 255, 255), False, "", "", Nothing, 0, 3))
     End Sub
+
+    ' An effect may hold an asset or a newparam before its profile_COMMON: the material's red
+    ' still colours the faces.
+    <Theory>
+    <InlineData("<asset><created>2020-01-01</created></asset>")>
+    <InlineData("<newparam sid=""s""><float>1</float></newparam>")>
+    Public Sub DaeEffectFindsProfileAfterOtherChildren(ByVal before As String)
+        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".dae")
+        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("dae_cube.dae")).Replace("<effect id=""red-fx"">", "<effect id=""red-fx"">" & before))
+        Dim c = Load(src, Nothing)(0).Surfaces(0).Color
+        Assert.Equal({255, 0, 0}, {CInt(c.R), CInt(c.G), CInt(c.B)})
+    End Sub
 End Class

@@ -432,8 +432,9 @@ Namespace Import.Imports
                                                         End If
                                                         If xn.Name = "effect" Then
                                                             If xn.Attributes.GetNamedItem("id").Value = sLibEffectID Then
-                                                                For p As Integer = 0 To xn.ChildNodes.Count - 1
-                                                                    xn = xn.ChildNodes.Item(p)
+                                                                Dim xEffect As XmlNode = xn
+                                                                For p As Integer = 0 To xEffect.ChildNodes.Count - 1
+                                                                    xn = xEffect.ChildNodes.Item(p)
                                                                     If xn.Name = "profile_COMMON" Then
                                                                         For i As Integer = 0 To xn.ChildNodes.Count - 1
                                                                             xPos = xn.ChildNodes.Item(i)
