@@ -98,4 +98,21 @@ Public Class ImportTextATests
         Dim c = Load(src, Nothing)(0).Surfaces(0).Color
         Assert.Equal({255, 0, 0}, {CInt(c.R), CInt(c.G), CInt(c.B)})
     End Sub
+
+    ' Under a comma-decimal locale (de-DE) COLLADA's dotted numbers still read as written: the
+    ' diffuse 1 0.5 0, and corners at z 0.5 give a z extent of 1.5 against an x extent of 2.
+    <Fact>
+    Public Sub DaeReadsDottedNumbersUnderACommaLocale()
+        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".dae")
+        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("dae_cube.dae")).Replace("1 0 0 1", "1 0.5 0 1").Replace("-1 -1 1 1 -1 1 1 1 1 -1 1 1", "-1 -1 0.5 1 -1 0.5 1 1 0.5 -1 1 0.5"))
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim o = Load(src, Nothing)(0)
+            Assert.InRange(o.Surfaces(0).Color.G, 127, 128)
+            Assert.Equal(0.75, (o.MaxV.Z - o.MinV.Z) / (o.MaxV.X - o.MinV.X), 3)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
 End Class

@@ -488,13 +488,13 @@ Namespace Import.Imports
                                 ' default.
                                 If UBound(sFarben) = 2 Then
                                     col1 = New VColor(1, 255, 255, 255, "")
-                                    col1.dR = CDbl(sFarben(0))
-                                    col1.dG = CDbl(sFarben(1))
-                                    col1.dB = CDbl(sFarben(2))
+                                    col1.dR = Double.Parse(sFarben(0), Globalization.CultureInfo.InvariantCulture)
+                                    col1.dG = Double.Parse(sFarben(1), Globalization.CultureInfo.InvariantCulture)
+                                    col1.dB = Double.Parse(sFarben(2), Globalization.CultureInfo.InvariantCulture)
                                     If sFloatTransparentExt <> "" Then
                                         ' A 0..1 transparency is scaled to 0..255, e.g. 0.5 * 255
                                         ' = 127.5, which CInt rounds to 128.
-                                        col1.Alpha = CInt(CDbl(sFloatTransparentExt) * 255)
+                                        col1.Alpha = CInt(Double.Parse(sFloatTransparentExt, Globalization.CultureInfo.InvariantCulture) * 255)
                                         c3.Alpha = col1.Alpha
                                     Else
                                         col1.Alpha = c3.Alpha
@@ -519,17 +519,17 @@ Namespace Import.Imports
                                 If UBound(sFarben) = 3 Then
                                     If sFloatDiffuse <> "" Then
                                         col1 = New VColor(1, 255, 255, 255, "")
-                                        col1.dR = CDbl(sFarben(0))
-                                        col1.dG = CDbl(sFarben(1))
-                                        col1.dB = CDbl(sFarben(2))
-                                        col1.Alpha = CInt(CDbl(sFarben(3)) * 255)
+                                        col1.dR = Double.Parse(sFarben(0), Globalization.CultureInfo.InvariantCulture)
+                                        col1.dG = Double.Parse(sFarben(1), Globalization.CultureInfo.InvariantCulture)
+                                        col1.dB = Double.Parse(sFarben(2), Globalization.CultureInfo.InvariantCulture)
+                                        col1.Alpha = CInt(Double.Parse(sFarben(3), Globalization.CultureInfo.InvariantCulture) * 255)
                                     End If
                                     If sFloatTransparent <> "" Then
                                         col1 = New VColor(1, 255, 255, 255, "")
-                                        col1.dR = CDbl(sFarben(1))
-                                        col1.dG = CDbl(sFarben(2))
-                                        col1.dB = CDbl(sFarben(3))
-                                        col1.Alpha = CInt(sFarben(0))
+                                        col1.dR = Double.Parse(sFarben(1), Globalization.CultureInfo.InvariantCulture)
+                                        col1.dG = Double.Parse(sFarben(2), Globalization.CultureInfo.InvariantCulture)
+                                        col1.dB = Double.Parse(sFarben(3), Globalization.CultureInfo.InvariantCulture)
+                                        col1.Alpha = CInt(Double.Parse(sFarben(0), Globalization.CultureInfo.InvariantCulture))
                                     End If
                                     col1.ID(False) = iColorID + 2
                                     cCurrentColor = vobj.ColorCount
@@ -546,7 +546,7 @@ Namespace Import.Imports
                             End If
                             If sFloatArray <> "" Then
                                 ' Tokens must be separated by single spaces. An empty token, from
-                                ' doubled or leading blanks, makes CDbl throw.
+                                ' doubled or leading blanks, makes Double.Parse throw.
                                 sCoords = Split(sFloatArray, " ")
                                 Dim v As VVertex
                                 ' Positions are taken as X, Y, Z triples, up to the count
@@ -557,7 +557,7 @@ Namespace Import.Imports
                                     ' The vertex number is the object's current DataCount, so the
                                     ' polygon indices from <p> are expected to match the order in
                                     ' which positions are added.
-                                    v = New VVertex(vobj.DataCount, CDbl(sCoords(p)), CDbl(sCoords(p + 1)), CDbl(sCoords(p + 2)), "")
+                                    v = New VVertex(vobj.DataCount, Double.Parse(sCoords(p), Globalization.CultureInfo.InvariantCulture), Double.Parse(sCoords(p + 1), Globalization.CultureInfo.InvariantCulture), Double.Parse(sCoords(p + 2), Globalization.CultureInfo.InvariantCulture), "")
                                     vobj.Points.AddByRef(v)
                                     nPosCount += 1
                                 Next
