@@ -87,6 +87,14 @@ Public Class ImportTextATests
         Assert.Equal("0,1,2", pps.Parse("3 0 1 2 1 0 0", New VOBJClasses.Import.Definitions.ImportDefaults, New VColor(1, 255, 255, 255), New VColor(1, 255, 255, 255), False, "", "", Nothing, 0, 3))
     End Sub
 
+    ' Faces of different colours stay triangles, and each keeps its own Material colour and its
+    ' own number as label, in both objects (merged into one).
+    <Fact>
+    Public Sub AscFacesKeepTheirOwnColourAndLabel()
+        Dim faces = Load("asc_tetra_colours.asc", Nothing)(0).Surfaces.Cast(Of VOBJClasses.Objects.Polygon)()
+        Assert.Equal({"255,0,0 0", "0,255,0 1", "0,0,255 2", "255,0,0 3", "255,0,0 0", "0,255,0 1"}, faces.Select(Function(p) CInt(p.Color.R) & "," & CInt(p.Color.G) & "," & CInt(p.Color.B) & " " & p.Comment.Trim()).ToArray())
+    End Sub
+
     ' An effect may hold an asset or a newparam before its profile_COMMON: the material's red
     ' still colours the faces.
     <Theory>

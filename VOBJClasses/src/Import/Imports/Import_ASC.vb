@@ -284,7 +284,7 @@ Namespace Import.Imports
                                 ' with its held-back triangle.
                                 If HasAmbientLight = False Or FaceCnt > 0 Then 'Found Layer
                                     If FaceCnt > 0 Then
-                                        If A1 <> -1 Then ascObject.Surfaces.AddByRef(New VOBJClasses.Objects.Polygon(ascObject.PolyCount, ascObject.Points(A1, True), ascObject.Points(B1, True), ascObject.Points(C1, True), ascObject.Points(A1, True), CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung))
+                                        If A1 <> -1 Then ascObject.Surfaces.AddByRef(New VOBJClasses.Objects.Polygon(ascObject.PolyCount, ascObject.Points(A1, True), ascObject.Points(B1, True), ascObject.Points(C1, True), ascObject.Points(A1, True), PolyNew.Color, PolyNew.Alpha, m_Defaults.Shadow, PolyNew.Comment))
                                         If ascObject.Name() = "" Then ascObject.Name() = System.IO.Path.GetFileNameWithoutExtension(Def.ImportFileName) & CStr(m_VOBJList.Count + 1)
                                         m_VOBJList.Add(ascObject)
                                     End If
@@ -583,7 +583,7 @@ Namespace Import.Imports
                                                     pVertexD = pVertexA
 
                                                 End If
-                                                Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
+                                                Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, PolyNew.Color, PolyNew.Alpha, m_Defaults.Shadow, PolyNew.Comment)
                                                 ascObject.Surfaces.AddByRef(newPolygon)
                                                 LastPolygonNeededFor += 1
                                                 Anweisung = ""
@@ -640,7 +640,7 @@ Namespace Import.Imports
                     Else
                         pVertexD = pVertexA
                     End If
-                    Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, CurrentColor, CurrentColor.Alpha, m_Defaults.Shadow, Anweisung)
+                    Dim newPolygon As New VOBJClasses.Objects.Polygon(ascObject.PolyCount, pVertexA, pVertexB, pVertexC, pVertexD, PolyNew.Color, PolyNew.Alpha, m_Defaults.Shadow, PolyNew.Comment)
                     ascObject.Surfaces.AddByRef(newPolygon)
 
                     LastPolygonNeededFor += 1
