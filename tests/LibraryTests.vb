@@ -58,6 +58,19 @@ Public Class LibraryTests
         Assert.Equal(New Single() {1.5F, 2.5F}, keys)
         Assert.Equal(New Integer() {1, 0}, pointers)
     End Sub
+
+    ''' <summary>
+    ''' PointSwap exchanges two corners of a quad, or of a triangle whose repeated P4 follows P1.
+    ''' </summary>
+    <Theory>
+    <InlineData("edit_flat.vobj", 2, 2, 3, "1 5 4 2")>
+    <InlineData("edit_flat.vobj", 2, 1, 2, "4 1 5 2")>
+    <InlineData("edit_tris.vobj", 0, 2, 1, "2 1 0 2")>
+    Public Sub PointSwapExchangesTwoCorners(ByVal file As String, ByVal surface As Integer, ByVal a As Integer, ByVal b As Integer, ByVal expected As String)
+        Dim p = Load(Data(file))(0).Surfaces(surface)
+        p.PointSwap(a, b)
+        Assert.Equal(expected, p.P1 & " " & p.P2 & " " & p.P3 & " " & p.P4)
+    End Sub
     ''' <summary>
     ''' An importer used for text it does not take, then twice for a file, gives that file's
     ''' objects alone, as a new importer does.

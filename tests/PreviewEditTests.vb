@@ -142,6 +142,7 @@ Public Class PreviewEditTests
     <InlineData("edit_flat.vobj")>
     <InlineData("edit_tris.vobj")>
     <InlineData("edit_tris3.vobj")>
+    <InlineData("edit_tris4.vobj")>
     Public Sub DeleteEdgeJoinsItsTwoTriangles(ByVal file As String)
         Load(file)
         Dim before As Integer = Obj(0).PolyCount

@@ -105,30 +105,8 @@ Namespace Rendering
         m_Ps(PSA) = m_Ps(PSB)
         m_Ps(PSB) = OrgP2
 
-        ' The polygon's Items list is zero based, hence the minus one. Both vertices are read
-        ' before either slot is written, so the second assignment does not see the first.
-        Dim oldpA As VVertex = m_poly.Items(PSA - 1)
-        Dim oldpB As VVertex = m_poly.Items(PSB - 1)
-        Select Case PSB
-            Case 1
-                m_poly.P1V = oldpA
-            Case 2
-                m_poly.P2V = oldpA
-            Case 3
-                m_poly.P3V = oldpA
-            Case 4
-                m_poly.P4V = oldpA
-        End Select
-        Select Case PSA
-            Case 1
-                m_poly.P1V = oldpB
-            Case 2
-                m_poly.P2V = oldpB
-            Case 3
-                m_poly.P3V = oldpB
-            Case 4
-                m_poly.P4V = oldpB
-        End Select
+        ' Polygon.PointSwap writes both slots before it reorders the corners.
+        m_poly.PointSwap(PSA, PSB)
 
 
 

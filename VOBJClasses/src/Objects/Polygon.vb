@@ -826,8 +826,10 @@ Namespace Objects
         End Sub
         ''' <summary>
         ''' PSA and PSB are 1-based corner numbers. Both points are read before either assignment,
-        ''' so the second assignment still uses the original point. Each assignment goes through a
-        ''' PnV setter, which updates usage counts and reruns UpdatePoly.
+        ''' so the second assignment still uses the original point. Both corners are written to
+        ''' the fields first and UpdatePoly runs once afterwards, so SwapPoly never reorders a
+        ''' half-done swap. A swap keeps every usage count, except that a triangle's P4 follows a
+        ''' swapped P1 through P4V.
         ''' </summary>
         Public Sub PointSwap(ByVal PSA As Integer, ByVal PSB As Integer)
 
@@ -837,35 +839,38 @@ Namespace Objects
             'swap the first point with the second
             Select Case PSB
                 Case 1
-                    P1V = PSA_Point
+                    m_P1 = PSA_Point
 
                 Case 2
-                    P2V = PSA_Point
+                    m_P2 = PSA_Point
 
                 Case 3
-                    P3V = PSA_Point
+                    m_P3 = PSA_Point
 
                 Case 4
-                    P4V = PSA_Point
+                    m_P4 = PSA_Point
 
 
             End Select
 
             Select Case PSA
                 Case 1
-                    P1V = PSB_Point
+                    m_P1 = PSB_Point
 
                 Case 2
-                    P2V = PSB_Point
+                    m_P2 = PSB_Point
 
                 Case 3
-                    P3V = PSB_Point
+                    m_P3 = PSB_Point
 
                 Case 4
-                    P4V = PSB_Point
+                    m_P4 = PSB_Point
 
 
             End Select
+
+            If m_isTriangle = True And (PSA = 1 Or PSB = 1) Then P4V = m_P1
+            UpdatePoly()
 
         End Sub
         ''' <summary>
