@@ -71,6 +71,22 @@ Public Class LibraryTests
         p.PointSwap(a, b)
         Assert.Equal(expected, p.P1 & " " & p.P2 & " " & p.P3 & " " & p.P4)
     End Sub
+
+    ''' <summary>
+    ''' With the intersection check on, the two crossing orders of a square are untangled in the
+    ''' corners themselves, and a quad that is only slightly warped keeps its order.
+    ''' </summary>
+    <Fact>
+    Public Sub IntersectionCheckUntanglesTheCornersOfACrossingQuad()
+        VOBJClasses.Main.SelfIntersectPolyCheck = True
+        Try
+            Dim o = Load(Data("bowties.vobj"))(0)
+            Assert.Equal(New Double() {4, 4, 4}, Enumerable.Range(0, 3).Select(Function(i) Math.Abs(o.Surfaces(i).isPolyClockwise)).ToArray())
+            Assert.Equal("8 9 10 11", o.Surfaces(2).P1 & " " & o.Surfaces(2).P2 & " " & o.Surfaces(2).P3 & " " & o.Surfaces(2).P4)
+        Finally
+            VOBJClasses.Main.SelfIntersectPolyCheck = False
+        End Try
+    End Sub
     ''' <summary>
     ''' An importer used for text it does not take, then twice for a file, gives that file's
     ''' objects alone, as a new importer does.

@@ -1650,8 +1650,9 @@ Namespace Objects
 
         ''' <summary>
         ''' Untangles a quad whose edges cross. It first swaps the second and third entries; if the
-        ''' shape still crosses, it also swaps the first and fourth. The result is logged at debug
-        ''' level.
+        ''' shape still crosses, it also swaps the third and fourth. An order that no longer crosses
+        ''' is copied into the fields and logged at debug level; otherwise the list goes back to
+        ''' the fields' order.
         ''' </summary>
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private Sub FixIntersect()
 
@@ -1669,13 +1670,24 @@ Namespace Objects
                         m_polypoints.Item(1) = m_polypoints.Item(2)
                         m_polypoints.Item(2) = swapPoint
                         If VectorMath.QuadPolyIntersects(m_polypoints) = True Then
-                            swapPoint = m_polypoints.Item(0)
-                            m_polypoints.Item(0) = m_polypoints.Item(3)
+                            swapPoint = m_polypoints.Item(2)
+                            m_polypoints.Item(2) = m_polypoints.Item(3)
                             m_polypoints.Item(3) = swapPoint
 
                         End If
+                        If VectorMath.QuadPolyIntersects(m_polypoints) = True Then
+                            m_polypoints.Item(0) = m_P1
+                            m_polypoints.Item(1) = m_P2
+                            m_polypoints.Item(2) = m_P3
+                            m_polypoints.Item(3) = m_P4
+                        Else
+                            m_P1 = m_polypoints.Item(0)
+                            m_P2 = m_polypoints.Item(1)
+                            m_P3 = m_polypoints.Item(2)
+                            m_P4 = m_polypoints.Item(3)
 
-                        Main.sysMessages.AddDebug(String.Format("Self Intersecting Polygon Fixed. New Poly: {0}, {1}, {2}, {3}", m_polypoints.Item(0).ID, m_polypoints.Item(1).ID, m_polypoints.Item(2).ID, m_polypoints.Item(3).ID))
+                            Main.sysMessages.AddDebug(String.Format("Self Intersecting Polygon Fixed. New Poly: {0}, {1}, {2}, {3}", m_polypoints.Item(0).ID, m_polypoints.Item(1).ID, m_polypoints.Item(2).ID, m_polypoints.Item(3).ID))
+                        End If
                     End If
 
 
