@@ -166,4 +166,22 @@ Public Class LibraryTests
         Assert.NotEmpty(imp.VOBJList)
         Assert.Null(imp.Import(New VOBJClasses.Import.Definitions.ImportDefaults With {.ImportData = "no format"}))
     End Sub
+
+    ''' <summary>
+    ''' A point taken out of the middle of a PointList, by value or by position: the points behind
+    ''' it move down with their IDs and source numbers, so the point added next has an ID of its own.
+    ''' </summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub PointRemovedFromTheMiddleRenumbersThoseBehind(ByVal byPosition As Boolean)
+        Dim l As New PointList
+        Dim pts = Enumerable.Range(1, 4).Select(Function(x) New VVertex(0, x, 0, 0)).ToArray()
+        For i = 0 To 2 : l.AddByRef(pts(i)) : Next
+        If byPosition Then l.RemoveAt(1) Else l.Remove(pts(1))
+        l.AddByRef(pts(3))
+        Assert.Equal({0, 1, 2}, l.Items.Select(Function(v) v.ID))
+        Assert.Same(pts(2), l(2, True))
+        Assert.Same(pts(3), l(3, True))
+    End Sub
 End Class

@@ -553,7 +553,7 @@ Namespace Lists
                 Dim ct As VVertex = innerCol.Item(i)
                 Dim u As New VertexCompare
                 If u.Equals(ct, item) Then
-                    innerCol.RemoveAt(i)
+                    RemoveAt(i)
                     ret = True
                     Exit For
                 End If
@@ -573,6 +573,10 @@ Namespace Lists
                 For i As Integer = idx To innerCol.Count - 1
                     Dim tmp As VVertex = innerCol.Item(i)
                     tmp.ID -= 1
+                Next
+                '--> Source numbers of the points behind idx follow them
+                For i As Integer = 0 To innerColDup.Count - 1
+                    If innerColDup(i) > idx Then innerColDup(i) -= 1
                 Next
                 If m_AutoUpdate Then
                     '--> Re-calculate Minimum and Maximum Values
