@@ -184,4 +184,17 @@ Public Class LibraryTests
         Assert.Same(pts(2), l(2, True))
         Assert.Same(pts(3), l(3, True))
     End Sub
+
+    ''' <summary>
+    ''' A cleared PointList numbers the points added afterwards from 0 again.
+    ''' </summary>
+    <Fact>
+    Public Sub PointListClearedStartsItsSourceNumbersAfresh()
+        Dim l As New PointList
+        For Each x In {1, 1, 2} : l.AddByRef(New VVertex(0, x, 0, 0)) : Next
+        l.Clear()
+        Dim a As New VVertex(0, 5, 0, 0), b As New VVertex(0, 6, 0, 0)
+        l.AddByRef(a) : l.AddByRef(b)
+        Assert.Same(b, l(1, True))
+    End Sub
 End Class

@@ -534,6 +534,7 @@ Namespace Lists
         End Sub
         Public Sub Clear() Implements System.Collections.Generic.ICollection(Of VVertex).Clear
             innerCol.Clear()
+            innerColDup.Clear()
             ClearMinMax()
         End Sub
         Public Sub CopyTo(ByVal array As VVertex(), ByVal arrayIndex As Integer) Implements System.Collections.Generic.ICollection(Of VVertex).CopyTo
