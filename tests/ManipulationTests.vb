@@ -60,6 +60,7 @@ Public Class ManipulationTests
     <InlineData("rotate", "adj_tetra.vobj", "-4 0 0 0 2 6 4")>
     <InlineData("clone", "adj_tetra.vobj", "0 0 0 12 8 6 8")>
     <InlineData("auto scale", "adj_tetra.vobj", "0 0 0 250 500 750 4")>
+    <InlineData("auto scale", "adj_big_tetra.vobj", "0 0 0 250 5000 10000 4")>
     <InlineData("round", "adj_tetra.vobj", "0.3 0 0 2.3 4 6 4")>
     <InlineData("ripple", "adj_tetra.vobj", "0 -1 0 2 4 6 4")>
     Public Sub EachOperationMovesThePointsOfTheSelectedObject(ByVal op As String, ByVal file As String, ByVal expected As String)
@@ -89,7 +90,7 @@ Public Class ManipulationTests
                 Boxes(f.mCloneScaleX, f.mCloneScaleY, f.mCloneScaleZ, "1", "2", "1")
                 f.mCloneScaleZ.PerformClick()
             Case "auto scale"
-                ' The smallest extent, 2, is brought to 250.
+                ' The smallest extent (2; 100 of a largest 4000) is brought to 250.
                 f.mAutoScale.PerformClick()
             Case "round"
                 Boxes(f.mShiftX, f.mShiftY, f.mShiftZ, "0.26", "0", "0")

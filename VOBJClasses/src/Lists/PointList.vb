@@ -346,12 +346,12 @@ Namespace Lists
                 ascale = Math.Round(1000 / m_MaxSize, 6)
                 amin = Me.m_MinSize * ascale
             End If
-            ' A non-zero smallest extent under 255 replaces the factor with one that brings that
-            ' extent to 250, applied to the original size. Example: MinSize 50 and MaxSize 500
-            ' give 5, so the object grows to 250 by 2500. A zero extent, as for a flat object,
+            ' A non-zero smallest extent under 255 (after that shrink) replaces the factor with
+            ' one that brings the original smallest extent to 250. Example: MinSize 50 and MaxSize
+            ' 500 give 5, so the object grows to 250 by 2500. A zero extent, as for a flat object,
             ' skips this step.
             If amin < 255 And amin <> 0 Then
-                ascale = Math.Round(250 / amin, 6)
+                ascale = Math.Round(250 / Me.m_MinSize, 6)
             End If
             If ascale <> 1 Then Me.Scale(ascale, ascale, ascale)
 
