@@ -197,4 +197,19 @@ Public Class LibraryTests
         l.AddByRef(a) : l.AddByRef(b)
         Assert.Same(b, l(1, True))
     End Sub
+
+    ''' <summary>
+    ''' VOBJList.Sort moves each object's code with it, so a code still finds its own object.
+    ''' </summary>
+    <Fact>
+    Public Sub SortedVOBJListKeepsEachCodeWithItsObject()
+        Dim l As New VOBJList
+        For Each n In {"c", "a", "b"} : l.Add(New VOBJ() With {.Name = n}) : Next
+        Dim codes = Enumerable.Range(0, 3).ToDictionary(Function(i) l(i).Name, Function(i) l.GetItemCode(i))
+        l.Sort(Comparer(Of VOBJ).Create(Function(x, y) String.CompareOrdinal(x.Name, y.Name)))
+        Assert.Equal("a", l(0).Name)
+        For Each kv In codes
+            Assert.Equal(kv.Key, l.ItemByCode(kv.Value).Name)
+        Next
+    End Sub
 End Class

@@ -681,7 +681,15 @@ Namespace Lists
         End Class
 
         Public Sub Sort(ByVal sorter As System.Collections.Generic.IComparer(Of VOBJ))
+            Dim oldCol As New List(Of VOBJ)(innerCol)
+            Dim oldCodes As New List(Of String)(innerCodes)
             innerCol.Sort(sorter)
+            ' Each code follows its item, so innerCodes stays parallel to innerCol.
+            For i As Integer = 0 To innerCol.Count - 1
+                Dim j As Integer = oldCol.IndexOf(innerCol(i))
+                innerCodes(i) = oldCodes(j)
+                oldCol(j) = Nothing
+            Next
 
         End Sub
 
