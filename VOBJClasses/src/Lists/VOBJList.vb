@@ -458,6 +458,11 @@ Namespace Lists
         End Function
         Dim innerCodes As List(Of String)
         ''' <summary>
+        ''' One generator for every code: Random objects made in close succession take the same
+        ''' clock seed on .NET Framework and would give the same letters.
+        ''' </summary>
+        Private Shared rnd As New System.Random
+        ''' <summary>
         ''' Nineteen characters: the four-digit year, then month, day, hour, minute and second each
         ''' padded to two digits, then five random lowercase letters.
         ''' </summary>
@@ -465,7 +470,6 @@ Namespace Lists
             Dim sRet As String = ""
             Dim iRand As Integer
             Dim iCount As Integer
-            Dim rnd As New System.Random
             debugName = "GenerateCode"
             debugType = "Method"
 
