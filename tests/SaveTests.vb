@@ -346,7 +346,8 @@ Public Class SaveTests
 #Region "overwrite policy"
     ''' <summary>
     ''' Each Options > Overwrite item sets the policy the writers follow when the output exists:
-    ''' Save As (VOBJ.Output) and the batch (its own Skip check, then the same writer).
+    ''' Save As (VOBJ.Output), Save All (SaveAsMultiObject) and the batch (its own Skip check, then
+    ''' the same writer).
     ''' </summary>
     <Theory>
     <InlineData(OverwriteOptions.Overwrite, False, "off")>
@@ -354,6 +355,8 @@ Public Class SaveTests
     <InlineData(OverwriteOptions.Skip, False, "vobj")>
     <InlineData(OverwriteOptions.AutoRenameNew, False, "off")>
     <InlineData(OverwriteOptions.AutoRenameExisting, False, "off")>
+    <InlineData(OverwriteOptions.Skip, False, "mvobj")>
+    <InlineData(OverwriteOptions.AutoRenameExisting, False, "mvobj")>
     <InlineData(OverwriteOptions.Skip, True, "off")>
     <InlineData(OverwriteOptions.AutoRenameNew, True, "off")>
     Public Sub WritersFollowTheOverwritePolicy(ByVal policy As OverwriteOptions, ByVal viaBatch As Boolean, ByVal ext As String)
@@ -371,7 +374,7 @@ Public Class SaveTests
                 LoadAndSave.BatchVOBJ2Format(inDir, outDir, ext)
             Else
                 LoadAndSave.LoadFile(Path.Combine(inDir, "pyramid.vobj"))
-                SettingsGeneral.oV.Output(target, ext, SettingsGeneral.m_OverW)
+                If ext = "mvobj" Then SettingsGeneral.VOBJList.SaveAsMultiObject(target, SettingsGeneral.m_OverW, False) Else SettingsGeneral.oV.Output(target, ext, SettingsGeneral.m_OverW)
             End If
         Finally
             f.mOverwOver.PerformClick()

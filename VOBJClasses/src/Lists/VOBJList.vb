@@ -1018,7 +1018,7 @@ Namespace Lists
         ''' <param name="forceoverw">Set to true to disable overwrite warning and manually force overwrite of existing file</param>
         ''' <remarks></remarks>
         Public Sub SaveAsMultiObject(ByVal sFileName As String, Optional ByVal overw As VOBJClasses.Enums.OverwriteOptions = VOBJClasses.Enums.OverwriteOptions.Ask, Optional ByVal forceoverw As Boolean = False)
-            Dim bfs As FileStream
+            Dim bfs As MemoryStream
             Dim aBuffer() As Byte
             Dim aWorkBuffer() As Byte
             Dim oV As VOBJ
@@ -1029,8 +1029,9 @@ Namespace Lists
             If innerCol.Count > 0 Then
                 'if there are objects to save
                 'First, see if there is an existing file
-                'does the file already exist? If so, delete
-                If File.Exists(sFileName) Then
+                'does the file already exist? If so, delete when it is to be overwritten; any
+                'other option is dealt with by WriteFile below
+                If File.Exists(sFileName) And (forceoverw Or overw = VOBJClasses.Enums.OverwriteOptions.Overwrite) Then
                     If forceoverw = False Then
                         'the program setting is what tells us to overwrite
                         sysMessages.AddInfo(String.Format("Program Setting '[i]Overwrite Existing Output Files[/i]'. Overwriting existing output file"))
@@ -1042,13 +1043,10 @@ Namespace Lists
 
                     sysMessages.AddInfo(String.Format("at: [b]{0}[/b]", sFileName))
 
-                    ' FileMode.CreateNew below throws if the file exists, so the old file has to
-                    ' be deleted first.
                     File.Delete(sFileName)
                 End If
-                'make sure to use create() rather than 
-                'open() or append() to avoid file-lock problems
-                bfs = New System.IO.FileStream(sFileName, System.IO.FileMode.CreateNew, System.IO.FileAccess.Write)
+                'the objects are gathered in memory and written out in one go below
+                bfs = New MemoryStream
 
 
                 'Outer For Each
@@ -1070,9 +1068,13 @@ Namespace Lists
 
                 Next
 
-                sysMessages.AddInfo("Multi-Object File: [i]" & sFileName & "[/i] written.")
+                'write the buffer out to disk; an existing file is handled as overw says (Ask asks
+                'the user), as VOBJ.Output does
+                Dim OutFInfo() As String = VOBJClasses.Support.StringFn.WriteFile(sFileName, bfs.ToArray(), forceoverw, overw, False, True)
+                If (OutFInfo(0) <> "-4") And (OutFInfo(0) <> "5") And (OutFInfo(0) <> "3") Then
+                    sysMessages.AddInfo("Multi-Object File: [i]" & OutFInfo(1) & "[/i] written.")
+                End If
                 sysMessages.AddInfo("")
-                'write the buffer out to disk
                 bfs.Close()
             Else
                 ' With an empty list no file is created and an existing file is left in place.
