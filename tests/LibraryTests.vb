@@ -212,4 +212,22 @@ Public Class LibraryTests
             Assert.Equal(kv.Key, l.ItemByCode(kv.Value).Name)
         Next
     End Sub
+
+    ''' <summary>
+    ''' A copy made with New VOBJ(source) has lists of its own: scaling it leaves the source alone,
+    ''' and its polygons move with its points.
+    ''' </summary>
+    <Theory>
+    <InlineData("pyramid.vobj")>
+    <InlineData("cube.obj")>
+    <InlineData("anim_pyramid.vobj")>
+    Public Sub CopiedObjectChangesAlone(ByVal file As String)
+        Dim src = Load(Data(file))(0)
+        Dim cornerMaxX = Function(v As VOBJ) v.Surfaces.Items.Max(Function(q) {q.P1V.X, q.P2V.X, q.P3V.X, q.P4V.X}.Max())
+        Dim maxX = src.MaxX
+        Dim copy As New VOBJ(src)
+        copy.Scale(2, 2, 2)
+        Assert.Equal({maxX, maxX}, {src.MaxX, cornerMaxX(src)})
+        Assert.Equal({2 * maxX, 2 * maxX}, {copy.MaxX, cornerMaxX(copy)})
+    End Sub
 End Class

@@ -568,6 +568,16 @@ Namespace Objects
          ' Creating a Full Clone of an Existing Object
          '
          ReplaceMe(oV)
+         ' ReplaceMe takes over the source's lists themselves, so they are copied here, all in one
+         ' pass: the copied polygons, edges and animations then use the copied points and colours.
+         Dim ms As New MemoryStream
+         Dim bf As New BinaryFormatter
+         bf.Serialize(ms, New Object() {m_Colors, m_Points, m_Polygons, m_Edges, m_AnimX, m_AnimY, m_AnimZ, m_Animations, m_AnyPolygons})
+         ms.Position = 0
+         Dim l() As Object = CType(bf.Deserialize(ms), Object())
+         m_Colors = CType(l(0), ColorList) : m_Points = CType(l(1), PointList) : m_Polygons = CType(l(2), PolyList)
+         m_Edges = CType(l(3), EdgeList) : m_AnimX = CType(l(4), AnimXList) : m_AnimY = CType(l(5), AnimYList)
+         m_AnimZ = CType(l(6), AnimZList) : m_Animations = CType(l(7), AnimList) : m_AnyPolygons = CType(l(8), AnyPolygonList)
          ' And pass over settings
          If oV.VOBJOrigin <> VOBJOrigin.Unknown_Origin And Source = VOBJOrigin.Unknown_Origin Then
             ' The source's origin is kept only when the caller passed Unknown_Origin; any explicit
