@@ -95,14 +95,17 @@ Public Class ImportTextATests
         Assert.Equal({"255,0,0 0", "0,255,0 1", "0,0,255 2", "255,0,0 3", "255,0,0 0", "0,255,0 1"}, faces.Select(Function(p) CInt(p.Color.R) & "," & CInt(p.Color.G) & "," & CInt(p.Color.B) & " " & p.Comment.Trim()).ToArray())
     End Sub
 
-    ' An effect may hold an asset or a newparam before its profile_COMMON: the material's red
-    ' still colours the faces.
+    ' An effect may hold an asset or a newparam before its profile_COMMON, a material an asset
+    ' before its instance_effect, a geometry an asset before its mesh: the material's red still
+    ' colours the faces.
     <Theory>
-    <InlineData("<asset><created>2020-01-01</created></asset>")>
-    <InlineData("<newparam sid=""s""><float>1</float></newparam>")>
-    Public Sub DaeEffectFindsProfileAfterOtherChildren(ByVal before As String)
+    <InlineData("<effect id=""red-fx"">", "<asset><created>2020-01-01</created></asset>")>
+    <InlineData("<effect id=""red-fx"">", "<newparam sid=""s""><float>1</float></newparam>")>
+    <InlineData("<material id=""red-mat"" name=""red"">", "<asset><created>2020-01-01</created></asset>")>
+    <InlineData("<geometry id=""cube-mesh"" name=""Cube"">", "<asset><created>2020-01-01</created></asset>")>
+    Public Sub DaeFindsEachPartAfterOtherChildren(ByVal parent As String, ByVal before As String)
         Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".dae")
-        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("dae_cube.dae")).Replace("<effect id=""red-fx"">", "<effect id=""red-fx"">" & before))
+        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("dae_cube.dae")).Replace(parent, parent & before))
         Dim c = Load(src, Nothing)(0).Surfaces(0).Color
         Assert.Equal({255, 0, 0}, {CInt(c.R), CInt(c.G), CInt(c.B)})
     End Sub

@@ -266,9 +266,9 @@ Namespace Import.Imports
                                 End Try
                             End If
                             If xMesh.HasChildNodes = True Then
-                                ' Only the first child of <geometry> is examined, and it has to be
-                                ' <mesh>.
-                                xMesh = xMesh.ChildNodes.Item(0)
+                                ' The <mesh> child is taken, whatever comes before it (e.g. an
+                                ' <asset>); a geometry without one is skipped.
+                                If xMesh.Item("mesh") IsNot Nothing Then xMesh = xMesh.Item("mesh")
                                 If xMesh.Name = "mesh" Then
                                     ' Zugriff auf die notwendigen Informationen
                                     For z As Integer = 0 To xMesh.ChildNodes.Count - 1
@@ -399,17 +399,18 @@ Namespace Import.Imports
                                                         End If
                                                         If xn.Name = "material" Then
                                                             If xn.Attributes.GetNamedItem("id").Value = sLibMaterialInstanceEffectID Then
-                                                                ' Only the first child of a matching <material> is
-                                                                ' checked for <instance_effect>.
-                                                                xn = xn.ChildNodes.Item(0)
-                                                                If xn.Name = "instance_effect" Then
-                                                                    Try
-                                                                        sLibEffectID = xn.Attributes.GetNamedItem("url").Value
-                                                                        sLibEffectID = Right(sLibEffectID, sLibEffectID.Length - 1)
-                                                                    Catch ex As Exception
-                                                                        sLibEffectID = ""
-                                                                    End Try
-                                                                End If
+                                                                Dim xMaterial As XmlNode = xn
+                                                                For p As Integer = 0 To xMaterial.ChildNodes.Count - 1
+                                                                    xn = xMaterial.ChildNodes.Item(p)
+                                                                    If xn.Name = "instance_effect" Then
+                                                                        Try
+                                                                            sLibEffectID = xn.Attributes.GetNamedItem("url").Value
+                                                                            sLibEffectID = Right(sLibEffectID, sLibEffectID.Length - 1)
+                                                                        Catch ex As Exception
+                                                                            sLibEffectID = ""
+                                                                        End Try
+                                                                    End If
+                                                                Next
                                                             End If
                                                         End If
                                                     Next
