@@ -126,4 +126,19 @@ Public Class ImportTextATests
             Threading.Thread.CurrentThread.CurrentCulture = saved
         End Try
     End Sub
+
+    ' COLLADA number lists broken over lines and padded with blanks (positions, vcount, p and
+    ' the colour) read as with single spaces: 8 points and 6 red faces.
+    <Fact>
+    Public Sub DaeReadsNumberListsBrokenOverLines()
+        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".dae")
+        Dim dae = File.ReadAllText(LibraryTests.Data("dae_cube.dae"))
+        For Each list In {"-1 -1 -1 1 -1 -1 1 1 -1 -1 1 -1 -1 -1 1 1 -1 1 1 1 1 -1 1 1", "4 4 4 4 4 4", "0 3 2 1 4 5 6 7 0 1 5 4 1 2 6 5 2 3 7 6 3 0 4 7", "1 0 0 1"}
+            dae = dae.Replace(list, vbLf & "  " & list.Replace(" ", vbLf & "  ") & vbLf)
+        Next
+        File.WriteAllText(src, dae)
+        Dim o = Load(src, Nothing)(0)
+        Dim c = o.Surfaces(0).Color
+        Assert.Equal({8, 6, 255, 0, 0}, {o.DataCount, o.PolyCount, CInt(c.R), CInt(c.G), CInt(c.B)})
+    End Sub
 End Class

@@ -482,8 +482,8 @@ Namespace Import.Imports
                             ' If a diffuse and a transparent colour both exist, the transparent
                             ' one is split last and therefore used.
                             If sFloatDiffuse <> "" Or sFloatTransparent <> "" Then
-                                If sFloatDiffuse <> "" Then sFarben = Split(Trim(sFloatDiffuse), " ")
-                                If sFloatTransparent <> "" Then sFarben = Split(Trim(sFloatTransparent), " ")
+                                If sFloatDiffuse <> "" Then sFarben = sFloatDiffuse.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
+                                If sFloatTransparent <> "" Then sFarben = sFloatTransparent.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
                                 ' Three components are read as R, G, B. The alpha comes from the
                                 ' transparency float if one was found, otherwise from the current
                                 ' default.
@@ -546,9 +546,8 @@ Namespace Import.Imports
                                 End If
                             End If
                             If sFloatArray <> "" Then
-                                ' Tokens must be separated by single spaces. An empty token, from
-                                ' doubled or leading blanks, makes Double.Parse throw.
-                                sCoords = Split(sFloatArray, " ")
+                                ' Tokens may be separated by any run of blanks and line breaks.
+                                sCoords = sFloatArray.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim v As VVertex
                                 ' Positions are taken as X, Y, Z triples, up to the count
                                 ' attribute rather than the number of tokens. For example, count 9
@@ -564,12 +563,12 @@ Namespace Import.Imports
                                 Next
                             End If
                             If sn <> "" Then
-                                sa = Split(sn, " ")
+                                sa = sn.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
                             End If
                             iNormalCount = 0
                             iNormaldataCount = 0
                             If sp <> "" Then
-                                sColors = Split(sp, " ")
+                                sColors = sp.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
                                 Dim sSpline As String = ""
                                 Dim iVertexIndex As Integer
                                 ' The loop walks <p> in groups of iPointdataCount and takes the
