@@ -141,4 +141,47 @@ Public Class ImportTextATests
         Dim c = o.Surfaces(0).Color
         Assert.Equal({8, 6, 255, 0, 0}, {o.DataCount, o.PolyCount, CInt(c.R), CInt(c.G), CInt(c.B)})
     End Sub
+
+    ' Under a comma-decimal locale (de-DE) each text importer still reads dotted numbers as
+    ' written: a coordinate changed to a decimal gives the file's z to x extent ratio (the SMF row
+    ' moves its first object up by 0.5).
+    <Theory>
+    <InlineData("asc_cube.asc", "Z:1", "Z:0.5", 0.75)>
+    <InlineData("ply_cube_ascii.ply", "0 1 1", "0 1 1.5", 1.5)>
+    <InlineData("ma_cube.ma", "0.5 -0.5 -0.5;", "1 -0.5 -0.5;", 0.667)>
+    <InlineData("x3d_cube.xml", "1 1 1,", "1 1 1.5,", 1.5)>
+    <InlineData("mesh_tetra.mesh", "0 0 2 0", "0 0 0.5 0", 0.25)>
+    <InlineData("nff_tetra.wtk", "0 0 2", "0 0 0.5", 0.25)>
+    <InlineData("plg_two_objects.plg", "5 0 1", "5 0 0.5", 0.083)>
+    <InlineData("ug_two_objects.ug", "q4 5 0 1", "q4 5 0 0.5", 0.083)>
+    <InlineData("vobj_tetra.vobj", "Data 0,0,1", "Data 0,0,0.5", 0.5)>
+    <InlineData("smf_two_objects.smf", "#$SMF 1.0", "#$SMF 1.0" & vbLf & "trans 0 0 0.5", 0.25)>
+    Public Sub TextImportersReadDottedCoordinatesUnderACommaLocale(ByVal name As String, ByVal find As String, ByVal repl As String, ByVal ratio As Double)
+        Dim o = LoadUnderACommaLocale(name, find, repl)
+        Assert.Equal(ratio, (o.MaxV.Z - o.MinV.Z) / (o.MaxV.X - o.MinV.X), 3)
+    End Sub
+
+    ' The same for colours: a green of 0.5 gives 127 or 128 on the first face.
+    <Theory>
+    <InlineData("iv_cube.iv", "diffuseColor 0 0 1", "diffuseColor 0 0.5 1")>
+    <InlineData("x_two_frames.x", "1.0;0.0;0.0;1.0;;", "1.0;0.5;0.0;1.0;;")>
+    <InlineData("x3d_cube.xml", "diffuseColor=""0 1 0""", "diffuseColor=""0 0.5 0""")>
+    <InlineData("off_cube.off", "4 0 3 2 1 1 0 0", "4 0 3 2 1 1 0.5 0")>
+    <InlineData("vobj_tetra.vobj", "Color 1,0,0,255", "Color 1,1.0,0.5,0.0")>
+    <InlineData("smf_two_objects.smf", "c 1 0 0", "c 1 0.5 0")>
+    Public Sub TextImportersReadDottedColoursUnderACommaLocale(ByVal name As String, ByVal find As String, ByVal repl As String)
+        Assert.InRange(LoadUnderACommaLocale(name, find, repl).Surfaces(0).Color.G, 127, 128)
+    End Sub
+
+    Private Shared Function LoadUnderACommaLocale(ByVal name As String, ByVal find As String, ByVal repl As String) As VOBJ
+        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & Path.GetExtension(name))
+        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data(name)).Replace(find, repl))
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Return Load(src, Nothing)(0)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Function
 End Class

@@ -184,16 +184,16 @@ Namespace Objects
                                     tmp_id = CInt(m_ColorMatches.ParseResults(0).value) + coloff
                                     '
                                     'floats (0-1)
-                                    f1 = CDbl(m_ColorMatches.ParseResults(1).value)
-                                    f2 = CDbl(m_ColorMatches.ParseResults(2).value)
-                                    f3 = CDbl(m_ColorMatches.ParseResults(3).value)
+                                    f1 = Double.Parse(CStr(m_ColorMatches.ParseResults(1).value), Globalization.CultureInfo.InvariantCulture)
+                                    f2 = Double.Parse(CStr(m_ColorMatches.ParseResults(2).value), Globalization.CultureInfo.InvariantCulture)
+                                    f3 = Double.Parse(CStr(m_ColorMatches.ParseResults(3).value), Globalization.CultureInfo.InvariantCulture)
                                 End If
                             Case 3
                                 If Result = 3 Then
                                     'floats (0-1) <- no ID passed
-                                    f1 = CDbl(m_ColorMatches.ParseResults(0).value)
-                                    f2 = CDbl(m_ColorMatches.ParseResults(1).value)
-                                    f3 = CDbl(m_ColorMatches.ParseResults(2).value)
+                                    f1 = Double.Parse(CStr(m_ColorMatches.ParseResults(0).value), Globalization.CultureInfo.InvariantCulture)
+                                    f2 = Double.Parse(CStr(m_ColorMatches.ParseResults(1).value), Globalization.CultureInfo.InvariantCulture)
+                                    f3 = Double.Parse(CStr(m_ColorMatches.ParseResults(2).value), Globalization.CultureInfo.InvariantCulture)
                                 End If
                         End Select
                     End If

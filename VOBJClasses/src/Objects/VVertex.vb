@@ -305,9 +305,9 @@ Namespace Objects
                     ' Only 3 or 6 parsed values are used. Any other count leaves the position at
                     ' zero.
                     If num = 3 Or num = 6 Then
-                        nx = m_VertexMatches.ParseResults(0).value
-                        ny = m_VertexMatches.ParseResults(1).value
-                        nz = m_VertexMatches.ParseResults(2).value
+                        nx = Double.Parse(CStr(m_VertexMatches.ParseResults(0).value), Globalization.CultureInfo.InvariantCulture)
+                        ny = Double.Parse(CStr(m_VertexMatches.ParseResults(1).value), Globalization.CultureInfo.InvariantCulture)
+                        nz = Double.Parse(CStr(m_VertexMatches.ParseResults(2).value), Globalization.CultureInfo.InvariantCulture)
                     End If
                     If num = 6 Then
                         nball = m_VertexMatches.ParseResults(3).value

@@ -307,16 +307,16 @@ Namespace Import.Imports
                       ' current colour unchanged.
                       ar = Split(nSibling.ChildNodes.Item(mx).Attributes.GetNamedItem("diffuseColor").Value, " ")  '"0 0.2 0"
                       If UBound(ar) = 2 Then
-                        R = CDbl(ar(0))
-                        G = CDbl(ar(1))
-                        B = CDbl(ar(2))
+                        R = Double.Parse(ar(0), Globalization.CultureInfo.InvariantCulture)
+                        G = Double.Parse(ar(1), Globalization.CultureInfo.InvariantCulture)
+                        B = Double.Parse(ar(2), Globalization.CultureInfo.InvariantCulture)
                         c = New VColor(ov.ColorCount + 1, CInt(255 * R), CInt(255 * G), CInt(255 * B))
                         tAlpha = WorkColor.dAlpha
                         Try
                           If nSibling.ChildNodes.Item(mx).Attributes.GetNamedItem("transparency").Value <> "" Then
                             ' Transparency is the inverse of opacity, so 0.25 becomes an alpha of
                             ' 0.75.
-                            tAlpha = 1 - CDbl(nSibling.ChildNodes.Item(mx).Attributes.GetNamedItem("transparency").Value)
+                            tAlpha = 1 - Double.Parse(nSibling.ChildNodes.Item(mx).Attributes.GetNamedItem("transparency").Value, Globalization.CultureInfo.InvariantCulture)
                           End If
                         Catch ex As Exception
                         End Try
@@ -439,13 +439,13 @@ Namespace Import.Imports
             If bColorPerVertex Then
               ' Per-vertex mode keeps "R,G,B" strings in 0 to 255 for the vertex loop below; a
               ' fourth RGBA value is not used here.
-              ar2(iIndexCount) = CInt(255 * CDbl(ar(a1))).ToString & "," & CInt(255 * CDbl(ar(a1 + 1))).ToString & "," & CInt(255 * CDbl(ar(a1 + 2))).ToString
+              ar2(iIndexCount) = CInt(255 * Double.Parse(ar(a1), Globalization.CultureInfo.InvariantCulture)).ToString & "," & CInt(255 * Double.Parse(ar(a1 + 1), Globalization.CultureInfo.InvariantCulture)).ToString & "," & CInt(255 * Double.Parse(ar(a1 + 2), Globalization.CultureInfo.InvariantCulture)).ToString
             Else   '(sColorIndex)
               Dim iCheck As New VColor(1, 255, 255, 255, "")                 'check for current Color in paletor
               ' Per-face mode stores palette IDs instead, with alpha from the fourth RGBA value or
               ' else from the work colour.
-              Dim iCheck2 As New VColor(ov.ColorCount + 1, CInt(255 * CDbl(ar(a1))), CInt(255 * CDbl(ar(a1 + 1))), CInt(255 * CDbl(ar(a1 + 2))), "")
-              If bVertexColor Then iCheck2.Alpha = CInt(255 * CDbl(ar(a1 + 3))) Else iCheck2.Alpha = WorkColor.Alpha
+              Dim iCheck2 As New VColor(ov.ColorCount + 1, CInt(255 * Double.Parse(ar(a1), Globalization.CultureInfo.InvariantCulture)), CInt(255 * Double.Parse(ar(a1 + 1), Globalization.CultureInfo.InvariantCulture)), CInt(255 * Double.Parse(ar(a1 + 2), Globalization.CultureInfo.InvariantCulture)), "")
+              If bVertexColor Then iCheck2.Alpha = CInt(255 * Double.Parse(ar(a1 + 3), Globalization.CultureInfo.InvariantCulture)) Else iCheck2.Alpha = WorkColor.Alpha
               iCheck = ov.Colors.Find(iCheck2)
               If iCheck.ID <> WorkColor.ID Then
                 ov.Colors.AddByRef(iCheck)  'New color gets added to Palette
@@ -464,7 +464,7 @@ Namespace Import.Imports
           For a1 As Integer = 0 To (UBound(ar) + 1) - 3 Step 3
             ' Vertex IDs continue from the object's current point count, so several face sets in
             ' one object get distinct IDs.
-            Dim v As New VVertex(ov.DataCount, CDbl(ar(a1)), CDbl(ar(a1 + 1)), CDbl(ar(a1 + 2)))
+            Dim v As New VVertex(ov.DataCount, Double.Parse(ar(a1), Globalization.CultureInfo.InvariantCulture), Double.Parse(ar(a1 + 1), Globalization.CultureInfo.InvariantCulture), Double.Parse(ar(a1 + 2), Globalization.CultureInfo.InvariantCulture))
             If bColorPerVertex And Not ar2 Is Nothing AndAlso a1 \ 3 <= UBound(ar2) AndAlso ar2(a1 \ 3) IsNot Nothing Then
               ' Vertex i takes colour entry i (a1 \ 3), always fully opaque.
               v.VertexColor = New Base.Color(CInt(Split(ar2(a1 \ 3), ",")(0)), CInt(Split(ar2(a1 \ 3), ",")(1)), CInt(Split(ar2(a1 \ 3), ",")(2)), 255)
@@ -534,7 +534,7 @@ Namespace Import.Imports
             ar = Split(Trim(m_node2.Attributes.GetNamedItem("size").Value), " ")
             ' Fewer than three size values throw on indexing and fall back to the default 2 x 2 x
             ' 2 box, as does a missing size attribute.
-            ov = CreateBox(WorkColor, ar(0), ar(1), ar(2))
+            ov = CreateBox(WorkColor, Double.Parse(ar(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(ar(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(ar(2), Globalization.CultureInfo.InvariantCulture))
           End If
         Catch ex As Exception
           ov = CreateBox(WorkColor)
@@ -545,13 +545,13 @@ Namespace Import.Imports
         Dim h As Double = 2.0
         Try
           If m_node2.Attributes.GetNamedItem("radius").Value <> "" Then
-            r = CDbl(m_node2.Attributes.GetNamedItem("radius").Value)
+            r = Double.Parse(m_node2.Attributes.GetNamedItem("radius").Value, Globalization.CultureInfo.InvariantCulture)
           End If
         Catch ex As Exception
         End Try
         Try
           If m_node2.Attributes.GetNamedItem("height").Value <> "" Then
-            h = CDbl(m_node2.Attributes.GetNamedItem("height").Value)
+            h = Double.Parse(m_node2.Attributes.GetNamedItem("height").Value, Globalization.CultureInfo.InvariantCulture)
           End If
         Catch ex As Exception
         End Try
@@ -564,13 +564,13 @@ Namespace Import.Imports
         Dim h As Double = 2.0
         Try
           If m_node2.Attributes.GetNamedItem("bottomRadius").Value <> "" Then
-            r = CDbl(m_node2.Attributes.GetNamedItem("bottomRadius").Value)
+            r = Double.Parse(m_node2.Attributes.GetNamedItem("bottomRadius").Value, Globalization.CultureInfo.InvariantCulture)
           End If
         Catch ex As Exception
         End Try
         Try
           If m_node2.Attributes.GetNamedItem("height").Value <> "" Then
-            h = CDbl(m_node2.Attributes.GetNamedItem("height").Value)
+            h = Double.Parse(m_node2.Attributes.GetNamedItem("height").Value, Globalization.CultureInfo.InvariantCulture)
           End If
         Catch ex As Exception
         End Try
@@ -580,7 +580,7 @@ Namespace Import.Imports
         Try
           If m_node2.Attributes.GetNamedItem("radius").Value <> "" Then
             ' A missing or unreadable radius falls back to CreateSphere's defaults.
-            ov = CreateSphere(WorkColor, CDbl(m_node2.Attributes.GetNamedItem("radius").Value), 6, 12)
+            ov = CreateSphere(WorkColor, Double.Parse(m_node2.Attributes.GetNamedItem("radius").Value, Globalization.CultureInfo.InvariantCulture), 6, 12)
           End If
         Catch ex As Exception
           ov = CreateSphere(WorkColor)

@@ -248,9 +248,9 @@ Namespace Import.Imports
                                     ' Components are fractions scaled to 0..255 with Math.Round,
                                     ' which rounds halves to even. For example, 0.3 * 255 = 76.5
                                     ' becomes 76.
-                                    subs(0) = Math.Round(255 * CDbl(subs(0)), 0)
-                                    subs(1) = Math.Round(255 * CDbl(subs(1)), 0)
-                                    subs(2) = Math.Round(255 * CDbl(subs(2)), 0)
+                                    subs(0) = Math.Round(255 * Double.Parse(subs(0), Globalization.CultureInfo.InvariantCulture), 0)
+                                    subs(1) = Math.Round(255 * Double.Parse(subs(1), Globalization.CultureInfo.InvariantCulture), 0)
+                                    subs(2) = Math.Round(255 * Double.Parse(subs(2), Globalization.CultureInfo.InvariantCulture), 0)
 
                                     NextSurface = New VOBJClasses.Objects.VColor(ascObject.Colors.Count, CInt(subs(0)), CInt(subs(1)), CInt(subs(2)), "")
                                     NextSurface.Alpha = CurrentColor.Alpha
@@ -395,8 +395,8 @@ Namespace Import.Imports
                                         subs = Split(tmp2, " ")
                                         ' Four fields are required: the index with its colon
                                         ' ("0:") followed by X, Y and Z. The file's own index is
-                                        ' not used. CDbl parses with the current culture's decimal
-                                        ' separator.
+                                        ' not used. The numbers are read with a dot as decimal
+                                        ' separator under any locale.
                                         If UBound(subs) = 3 Then 'Check type
                                             sysMessages.AddDebug("Point " & subs(0) & ": " & subs(1) & "," & subs(2) & "," & subs(3))
                                             NewPoint = New VOBJClasses.Objects.VVertex(0, 0.0, 0.0, 0.0, "")
@@ -404,9 +404,9 @@ Namespace Import.Imports
                                             ' starting at 0. Face indices are looked up against
                                             ' these IDs.
                                             NewPoint.ID = PointCnt
-                                            NewPoint.X = CDbl(subs(1))
-                                            NewPoint.Y = CDbl(subs(2))
-                                            NewPoint.Z = CDbl(subs(3))
+                                            NewPoint.X = Double.Parse(subs(1), Globalization.CultureInfo.InvariantCulture)
+                                            NewPoint.Y = Double.Parse(subs(2), Globalization.CultureInfo.InvariantCulture)
+                                            NewPoint.Z = Double.Parse(subs(3), Globalization.CultureInfo.InvariantCulture)
 
                                             ascObject.Points.AddByRef(NewPoint)
 

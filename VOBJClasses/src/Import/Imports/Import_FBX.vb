@@ -653,7 +653,7 @@ Namespace Import.Imports
         Private Function WRLGetTansp(ByVal sStr As String, Optional ByVal orgtransp As Integer = -1) As Object
             sStr = Trim(Replace(sStr, "transparency ", "", , , CompareMethod.Text))
             If IsNumeric(sStr) Then
-                Return Math.Round(255 * Math.Abs(Math.Round(CDbl(sStr), 4) - 1), 0)   'flip transp to opaque
+                Return Math.Round(255 * Math.Abs(Math.Round(Double.Parse(sStr, nfi), 4) - 1), 0)   'flip transp to opaque
             Else
                 Return orgtransp
             End If

@@ -520,9 +520,9 @@ SkipCase:
                                     If sParts.Length = 4 Then
                                         Dim _ThisColor2 As VColor
                                         _ThisColor = New VColor(1, 255, 255, 255, "")
-                                        _ThisColor.dR = CDbl(sParts(0))
-                                        _ThisColor.dG = CDbl(sParts(1))
-                                        _ThisColor.dB = CDbl(sParts(2))
+                                        _ThisColor.dR = Double.Parse(sParts(0), Globalization.CultureInfo.InvariantCulture)
+                                        _ThisColor.dG = Double.Parse(sParts(1), Globalization.CultureInfo.InvariantCulture)
+                                        _ThisColor.dB = Double.Parse(sParts(2), Globalization.CultureInfo.InvariantCulture)
                                         _ThisColor.ID(False) = oV.Colors.Count + 1
                                         _ThisColor.Alpha = WorkColor.Alpha
                                         _ThisColor2 = New VColor(1, 255, 255, 255, "")
@@ -563,7 +563,7 @@ SkipLine:
         Private Function WRLGetTansp(ByVal sStr As String, Optional ByVal orgtransp As Integer = -1)
             sStr = Trim(Replace(sStr, "transparency ", "", , , CompareMethod.Text))
             If IsNumeric(sStr) Then
-                Return Math.Round(255 * Math.Abs(Math.Round(CDbl(sStr), 4) - 1), 0)
+                Return Math.Round(255 * Math.Abs(Math.Round(Double.Parse(sStr, Globalization.CultureInfo.InvariantCulture), 4) - 1), 0)
             Else
                 Return orgtransp
             End If

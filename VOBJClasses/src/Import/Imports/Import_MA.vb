@@ -297,7 +297,7 @@ Namespace Import.Imports
                             ' Only applied with exactly three values. Otherwise the previous
                             ' pending translation stays.
                             If UBound(line) = 2 Then
-                                frompts = New VOBJClasses.Base.Vertex(line(0), line(1), line(2))
+                                frompts = New VOBJClasses.Base.Vertex(Double.Parse(line(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(line(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(line(2), Globalization.CultureInfo.InvariantCulture))
                             End If
                             foundsomething = True
                         End If
@@ -307,13 +307,13 @@ Namespace Import.Imports
                             If UBound(line) = 2 Then
                                 ' Angles are rounded to whole degrees by CInt, which uses banker's
                                 ' rounding. 130.2155 becomes 130.
-                                int_R0 = CInt(CDbl(line(0)))
+                                int_R0 = CInt(Double.Parse(line(0), Globalization.CultureInfo.InvariantCulture))
                                 ' A negative angle is wrapped once: -90 becomes 270, but -450
                                 ' stays at -90.
                                 If (int_R0 < 0) Then int_R0 = 360 + int_R0
-                                int_R1 = CInt(CDbl(line(1)))
+                                int_R1 = CInt(Double.Parse(line(1), Globalization.CultureInfo.InvariantCulture))
                                 If (int_R1 < 0) Then int_R1 = 360 + int_R1
-                                int_R2 = CInt(CDbl(line(2)))
+                                int_R2 = CInt(Double.Parse(line(2), Globalization.CultureInfo.InvariantCulture))
                                 If (int_R2 < 0) Then int_R2 = 360 + int_R2
                             End If
                             foundsomething = True
@@ -322,7 +322,7 @@ Namespace Import.Imports
                             sstr = Trim(Right(sstr, Len(sstr) - InStrRev(sstr, Chr(34), , CompareMethod.Text)))
                             line = Split(Trim(sstr), " ")
                             If UBound(line) = 2 Then
-                                rotationcenter = New VOBJClasses.Base.Vertex(line(0), line(1), line(2))
+                                rotationcenter = New VOBJClasses.Base.Vertex(Double.Parse(line(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(line(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(line(2), Globalization.CultureInfo.InvariantCulture))
                             End If
                             foundsomething = True
                         End If
@@ -344,7 +344,7 @@ Namespace Import.Imports
                             ' added, but the line still counts as handled.
                             If line.Length = VCount * 3 Then
                                 For j = 0 To line.Length - 3 Step 3
-                                    vc = New VOBJClasses.Objects.VVertex(hmp.DataCount, CDbl(line(j)), CDbl(line(j + 1)), CDbl(line(j + 2)))
+                                    vc = New VOBJClasses.Objects.VVertex(hmp.DataCount, Double.Parse(line(j), Globalization.CultureInfo.InvariantCulture), Double.Parse(line(j + 1), Globalization.CultureInfo.InvariantCulture), Double.Parse(line(j + 2), Globalization.CultureInfo.InvariantCulture))
                                     hmp.Points.AddByRef(vc)
                                     w += 1
                                     ' Runs once per vertex, edge and face so the form stays

@@ -221,12 +221,12 @@ Namespace Import.Imports
                                 dataarr = Split(tmp2, " ")
                                 Dim pnt As New Objects.VVertex(0, 0.0, 0.0, 0.0, "")
                                 pnt.ID = y
-                                pnt.X = CDbl(dataarr(0))
-                                pnt.Y = CDbl(dataarr(1))
+                                pnt.X = Double.Parse(dataarr(0), Globalization.CultureInfo.InvariantCulture)
+                                pnt.Y = Double.Parse(dataarr(1), Globalization.CultureInfo.InvariantCulture)
                                 If is2d Then
                                     pnt.Z = 0.0
                                 Else
-                                    pnt.Z = CDbl(dataarr(2))
+                                    pnt.Z = Double.Parse(dataarr(2), Globalization.CultureInfo.InvariantCulture)
                                 End If
                                 tObj.Points.AddByRef(pnt)
                                 y = y + 1

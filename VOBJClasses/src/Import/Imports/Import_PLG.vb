@@ -306,9 +306,9 @@ Namespace Import.Imports
                                     ' IDs are zero-based and follow file order; polygon index
                                     ' strings refer to them.
                                     _pos1.ID = vertcount
-                                    _pos1.X = CDbl(dataarr(0))
-                                    _pos1.Y = CDbl(dataarr(1))
-                                    _pos1.Z = CDbl(dataarr(2))
+                                    _pos1.X = Double.Parse(dataarr(0), Globalization.CultureInfo.InvariantCulture)
+                                    _pos1.Y = Double.Parse(dataarr(1), Globalization.CultureInfo.InvariantCulture)
+                                    _pos1.Z = Double.Parse(dataarr(2), Globalization.CultureInfo.InvariantCulture)
                                     _vobj.Points.AddByRef(_pos1)
                                     vertcount += 1
                                 End If

@@ -276,11 +276,11 @@ Namespace Import.Imports
                                 PropDef = Element.Props.Item(EleNum)
                                 Select Case PropDef.Name
                                     Case "x"
-                                        tempvertex.X = CDbl(Verticies(EleNum))
+                                        tempvertex.X = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                     Case "y"
-                                        tempvertex.Y = CDbl(Verticies(EleNum))
+                                        tempvertex.Y = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                     Case "z"
-                                        tempvertex.Z = CDbl(Verticies(EleNum))
+                                        tempvertex.Z = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                     Case "red"
                                         PropDef = Element.Props.Item(EleNum)
                                         ' Byte types are read as 0 to 255 values; every other type
@@ -288,7 +288,7 @@ Namespace Import.Imports
                                         If PropDef.Type = "byte" Then
                                             tempcolor.R = CInt(Verticies(EleNum))
                                         Else
-                                            tempcolor.dR = CDbl(Verticies(EleNum))
+                                            tempcolor.dR = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                         ' Only a red column sets hascolor. It is set for the whole
                                         ' object, not per vertex.
@@ -298,21 +298,21 @@ Namespace Import.Imports
                                         If PropDef.Type = "byte" Then
                                             tempcolor.G = CInt(Verticies(EleNum))
                                         Else
-                                            tempcolor.dG = CDbl(Verticies(EleNum))
+                                            tempcolor.dG = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                     Case "blue"
                                         PropDef = Element.Props.Item(EleNum)
                                         If PropDef.Type = "byte" Then
                                             tempcolor.B = CInt(Verticies(EleNum))
                                         Else
-                                            tempcolor.dB = CDbl(Verticies(EleNum))
+                                            tempcolor.dB = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                     Case "alpha"
                                         PropDef = Element.Props.Item(EleNum)
                                         If PropDef.Type = "byte" Then
                                             tempcolor.Alpha = CInt(Verticies(EleNum))
                                         Else
-                                            tempcolor.dAlpha = CDbl(Verticies(EleNum))
+                                            tempcolor.dAlpha = Double.Parse(Verticies(EleNum), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                 End Select
                             Next
@@ -350,7 +350,7 @@ Namespace Import.Imports
                                         If PropDef.Type = "byte" Then
                                             myColor.R = CInt(Verticies(ptr + Element1))
                                         Else
-                                            myColor.dR = CDbl(Verticies(ptr + Element1))
+                                            myColor.dR = Double.Parse(Verticies(ptr + Element1), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                         Validcolor = True
                                     Case "green"
@@ -358,21 +358,21 @@ Namespace Import.Imports
                                         If PropDef.Type = "byte" Then
                                             myColor.G = CInt(Verticies(ptr + Element1))
                                         Else
-                                            myColor.dG = CDbl(Verticies(ptr + Element1))
+                                            myColor.dG = Double.Parse(Verticies(ptr + Element1), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                     Case "blue"
                                         PropDef = Element.Props.Item(Element1)
                                         If PropDef.Type = "byte" Then
                                             myColor.B = CInt(Verticies(ptr + Element1))
                                         Else
-                                            myColor.dB = CDbl(Verticies(ptr + Element1))
+                                            myColor.dB = Double.Parse(Verticies(ptr + Element1), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                     Case "alpha"
                                         PropDef = Element.Props.Item(Element1)
                                         If PropDef.Type = "byte" Then
                                             myColor.Alpha = CInt(Verticies(ptr + Element1))
                                         Else
-                                            myColor.dAlpha = CDbl(Verticies(ptr + Element1))
+                                            myColor.dAlpha = Double.Parse(Verticies(ptr + Element1), Globalization.CultureInfo.InvariantCulture)
                                         End If
                                         hasAlpha = True
                                 End Select

@@ -164,9 +164,9 @@ Namespace Import.Imports
                             ' with FacesCount at "end;".
                             AVert.ID = Vert
                             VertexKeys.Add(seqStrings(0))
-                            AVert.X = CDbl(seqStrings(1))
-                            AVert.Y = CDbl(seqStrings(2))
-                            AVert.Z = CDbl(seqStrings(3))
+                            AVert.X = Double.Parse(seqStrings(1), Globalization.CultureInfo.InvariantCulture)
+                            AVert.Y = Double.Parse(seqStrings(2), Globalization.CultureInfo.InvariantCulture)
+                            AVert.Z = Double.Parse(seqStrings(3), Globalization.CultureInfo.InvariantCulture)
                             VOBJ1.Points.AddByRef(AVert)   ' Add the vertex Object to VOBJ1
                             Vert += 1
                             Ignore = True

@@ -598,12 +598,12 @@ Namespace Import.Imports
                                         ' with any other count add no colour.
                                         If sParam.Length = 5 Then
                                             Dim tmp_Color As New VColor(1, 255, 255, 255, "")
-                                            tmp_Color.dR = CDbl(sParam(0))
-                                            tmp_Color.dG = CDbl(sParam(1))
-                                            tmp_Color.dB = CDbl(sParam(2))
+                                            tmp_Color.dR = Double.Parse(sParam(0), Globalization.CultureInfo.InvariantCulture)
+                                            tmp_Color.dG = Double.Parse(sParam(1), Globalization.CultureInfo.InvariantCulture)
+                                            tmp_Color.dB = Double.Parse(sParam(2), Globalization.CultureInfo.InvariantCulture)
                                             ' Alpha in 0..1 is scaled to 0..255; example 0.5 gives
                                             ' CInt(127.5) = 128 by round-half-to-even.
-                                            tmp_Color.Alpha = CInt(255 * CDbl(sParam(3)))
+                                            tmp_Color.Alpha = CInt(255 * Double.Parse(sParam(3), Globalization.CultureInfo.InvariantCulture))
                                             ' An alpha of 0 is taken as fully opaque.
                                             If tmp_Color.Alpha = 0 Then
                                                 tmp_Color.Alpha = 255

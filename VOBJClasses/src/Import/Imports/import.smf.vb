@@ -296,9 +296,9 @@ Namespace Import.Imports
                             If UBound(tmp) = 2 Then
                                 Dim tmpc As VColor, tmpc1 As VColor
                                 tmpc = New VColor(1, 255, 255, 255, "")
-                                tmpc.dR = tmp(0)
-                                tmpc.dG = tmp(1)
-                                tmpc.dB = tmp(2)
+                                tmpc.dR = Double.Parse(tmp(0), Globalization.CultureInfo.InvariantCulture)
+                                tmpc.dG = Double.Parse(tmp(1), Globalization.CultureInfo.InvariantCulture)
+                                tmpc.dB = Double.Parse(tmp(2), Globalization.CultureInfo.InvariantCulture)
                                 ' The new colour's ID follows on from the colours already in the
                                 ' object.
                                 tmpc.ID(False) = curObj.Colors.Count + 1
@@ -359,8 +359,8 @@ Namespace Import.Imports
                             cmd = Trim(Right(cmd, Len(cmd) - 6))
                             tmp = Split(cmd, " ")
                             If UBound(tmp) = 2 Then
-                                ' CDbl throws on a non-numeric part, which aborts the import.
-                                act_trans = New Vertex(CDbl(tmp(0)), CDbl(tmp(1)), CDbl(tmp(2)))
+                                ' Double.Parse throws on a non-numeric part, which aborts the import.
+                                act_trans = New Vertex(Double.Parse(tmp(0), Globalization.CultureInfo.InvariantCulture), Double.Parse(tmp(1), Globalization.CultureInfo.InvariantCulture), Double.Parse(tmp(2), Globalization.CultureInfo.InvariantCulture))
                                 ' Several trans lines combine into one pending translation. It is
                                 ' applied when the object closes.
                                 act_origin_translate.Add(act_trans)
@@ -374,15 +374,15 @@ Namespace Import.Imports
                             Select Case LCase(Left(cmd, 2))
                                 Case "x "
                                     cmd = Trim(Right(cmd, Len(cmd) - 2))
-                                    ' IsNumeric guards CInt, and CInt rounds fractions ("1.5"
+                                    ' IsNumeric guards the conversion, and CInt rounds fractions ("1.5"
                                     ' becomes 2). Repeated rot lines on the same axis add up.
-                                    If IsNumeric(cmd) Then act_origin_rotate_x += CInt(cmd)
+                                    If IsNumeric(cmd) Then act_origin_rotate_x += CInt(Double.Parse(cmd, Globalization.CultureInfo.InvariantCulture))
                                 Case "y "
                                     cmd = Trim(Right(cmd, Len(cmd) - 2))
-                                    If IsNumeric(cmd) Then act_origin_rotate_y += CInt(cmd)
+                                    If IsNumeric(cmd) Then act_origin_rotate_y += CInt(Double.Parse(cmd, Globalization.CultureInfo.InvariantCulture))
                                 Case "z "
                                     cmd = Trim(Right(cmd, Len(cmd) - 2))
-                                    If IsNumeric(cmd) Then act_origin_rotate_z += CInt(cmd)
+                                    If IsNumeric(cmd) Then act_origin_rotate_z += CInt(Double.Parse(cmd, Globalization.CultureInfo.InvariantCulture))
                             End Select
 
                             cmdProcessed = True

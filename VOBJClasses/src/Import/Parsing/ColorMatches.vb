@@ -42,9 +42,9 @@ Public Class RGBFloatMatches
                 ' position, with R, G and B expected as results 0, 1 and 2.
                 If M.Parsers(i).NamedGroups IsNot Nothing Then
                     Try
-                        r = M("COLRD").value
-                        g = M("COLGD").value
-                        b = M("COLBD").value
+                        r = Double.Parse(CStr(M("COLRD").value), Globalization.CultureInfo.InvariantCulture)
+                        g = Double.Parse(CStr(M("COLGD").value), Globalization.CultureInfo.InvariantCulture)
+                        b = Double.Parse(CStr(M("COLBD").value), Globalization.CultureInfo.InvariantCulture)
                         ' Any failure reading a group or result, such as a missing name or too few
                         ' results, lands in the Catch and leaves the colour as copied.
                         Me.m_success = True
@@ -53,9 +53,9 @@ Public Class RGBFloatMatches
                     End Try
                 Else
                     Try
-                        r = M.ParseResults(0).value
-                        g = M.ParseResults(1).value
-                        b = M.ParseResults(2).value
+                        r = Double.Parse(CStr(M.ParseResults(0).value), Globalization.CultureInfo.InvariantCulture)
+                        g = Double.Parse(CStr(M.ParseResults(1).value), Globalization.CultureInfo.InvariantCulture)
+                        b = Double.Parse(CStr(M.ParseResults(2).value), Globalization.CultureInfo.InvariantCulture)
                         Me.m_success = True
                     Catch ex As Exception
                         Me.m_success = False
@@ -284,14 +284,14 @@ Public Class TranspMatches
             If result > 0 Then
                 If M.Parsers(i).NamedGroups IsNot Nothing Then
                     Try
-                        db = M("ALPHAD").value
+                        db = Double.Parse(CStr(M("ALPHAD").value), Globalization.CultureInfo.InvariantCulture)
                         Me.m_success = True
                     Catch ex As Exception
                         Me.m_success = False
                     End Try
                 Else
                     Try
-                        db = M.ParseResults(0).value
+                        db = Double.Parse(CStr(M.ParseResults(0).value), Globalization.CultureInfo.InvariantCulture)
                         Me.m_success = True
                     Catch ex As Exception
                         Me.m_success = False
@@ -299,7 +299,7 @@ Public Class TranspMatches
                 End If
                 If Me.m_success Then
                     If sEval <> "" Then
-                        Me.m_mat.Alpha() = M.EvaluateAlpha(CStr(db), sEval)
+                        Me.m_mat.Alpha() = M.EvaluateAlpha(db.ToString(Globalization.CultureInfo.InvariantCulture), sEval)
                     Else
                         Me.m_mat.dAlpha() = db
                     End If

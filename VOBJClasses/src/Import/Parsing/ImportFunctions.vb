@@ -408,13 +408,13 @@ Module ImportFunctions
                                     Case "ALPHI"
                                         _c.Alpha = _captures(0).Value
                                     Case "COLRD"
-                                        _c.dR = _captures(0).Value
+                                        _c.dR = Val(_captures(0).Value)
                                     Case "COLGD"
-                                        _c.dG = _captures(0).Value
+                                        _c.dG = Val(_captures(0).Value)
                                     Case "COLBD"
-                                        _c.dB = _captures(0).Value
+                                        _c.dB = Val(_captures(0).Value)
                                     Case "ALPHD"
-                                        _c.dAlpha = _captures(0).Value
+                                        _c.dAlpha = Val(_captures(0).Value)
                                     Case "COLX6"
                                         _failed = _failed & String.Format("ColorParser. Match for {0}, value: '{1}'.", "COLX6", _captures(0).Value) & ControlChars.NewLine
                                         _c = _c.RGB24bitHextoColor(_captures(0).Value) 'Dragonflight VColor

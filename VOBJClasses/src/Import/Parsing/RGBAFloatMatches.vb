@@ -41,20 +41,20 @@ Namespace Import.Parsing
                 If result > 0 Then
                     If M.Parsers(i).NamedGroups IsNot Nothing Then
                         Try
-                            r = M("COLRD").value
-                            g = M("COLGD").value
-                            b = M("COLBD").value
-                            a = M("ALPHD").value
+                            r = Double.Parse(CStr(M("COLRD").value), Globalization.CultureInfo.InvariantCulture)
+                            g = Double.Parse(CStr(M("COLGD").value), Globalization.CultureInfo.InvariantCulture)
+                            b = Double.Parse(CStr(M("COLBD").value), Globalization.CultureInfo.InvariantCulture)
+                            a = Double.Parse(CStr(M("ALPHD").value), Globalization.CultureInfo.InvariantCulture)
                             Me.m_success = True
                         Catch ex As Exception
                             Me.m_success = False
                         End Try
                     Else
                         Try
-                            r = M.ParseResults(0).value
-                            g = M.ParseResults(1).value
-                            b = M.ParseResults(2).value
-                            a = M.ParseResults(3).value
+                            r = Double.Parse(CStr(M.ParseResults(0).value), Globalization.CultureInfo.InvariantCulture)
+                            g = Double.Parse(CStr(M.ParseResults(1).value), Globalization.CultureInfo.InvariantCulture)
+                            b = Double.Parse(CStr(M.ParseResults(2).value), Globalization.CultureInfo.InvariantCulture)
+                            a = Double.Parse(CStr(M.ParseResults(3).value), Globalization.CultureInfo.InvariantCulture)
                             Me.m_success = True
                         Catch ex As Exception
                             Me.m_success = False

@@ -17,18 +17,18 @@ Namespace Import.Parsing
                 If ResultCount > 0 Then
                     If M.Parsers(Item).NamedGroups IsNot Nothing Then
                         Try
-                            x = M("VERTX").value
-                            y = M("VERTY").value
-                            z = M("VERTZ").value
+                            x = Double.Parse(CStr(M("VERTX").value), Globalization.CultureInfo.InvariantCulture)
+                            y = Double.Parse(CStr(M("VERTY").value), Globalization.CultureInfo.InvariantCulture)
+                            z = Double.Parse(CStr(M("VERTZ").value), Globalization.CultureInfo.InvariantCulture)
                             Success = True
                         Catch ex As Exception
                             Success = False
                         End Try
                     Else
                         Try
-                            x = M.ParseResults(0).value
-                            y = M.ParseResults(1).value
-                            z = M.ParseResults(2).value
+                            x = Double.Parse(CStr(M.ParseResults(0).value), Globalization.CultureInfo.InvariantCulture)
+                            y = Double.Parse(CStr(M.ParseResults(1).value), Globalization.CultureInfo.InvariantCulture)
+                            z = Double.Parse(CStr(M.ParseResults(2).value), Globalization.CultureInfo.InvariantCulture)
                             Success = True
                         Catch ex As Exception
                             Success = False
