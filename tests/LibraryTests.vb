@@ -88,8 +88,9 @@ Public Class LibraryTests
         End Try
     End Sub
     ''' <summary>
-    ''' An importer used for text it does not take, then twice for a file, gives that file's
-    ''' objects alone, as a new importer does.
+    ''' An importer used for text it does not take, then for a file, then for that text again
+    ''' gives Nothing, and then twice for the file gives that file's objects alone, as a new
+    ''' importer does.
     ''' </summary>
     <Theory>
     <InlineData("obj_tetra.obj")>
@@ -119,6 +120,7 @@ Public Class LibraryTests
     <InlineData("dxf_faces.dxf")>
     <InlineData("iv_cube.iv")>
     <InlineData("pov_tetra.pov")>
+    <InlineData("poly_tetra.poly")>
     <InlineData("r3d_tetra.r3d")>
     <InlineData("vobj_tetra.vobj")>
     Public Sub ImporterUsedAgainGivesTheFileAlone(ByVal file As String)
@@ -127,44 +129,12 @@ Public Class LibraryTests
         Dim first = New VOBJ().AutoLoad(defs, l, 0)
         Dim points = Function(v As VOBJList) Enumerable.Range(0, v.Count).Sum(Function(i) v(i).DataCount)
         Dim imp = CType(Activator.CreateInstance(first.GetType()), VOBJClasses.Import.Imports.ImportBase)
-        imp.Import(New VOBJClasses.Import.Definitions.ImportDefaults With {.ImportData = "no format"})
+        Dim foreign As New VOBJClasses.Import.Definitions.ImportDefaults With {.ImportData = "no format"}
+        imp.Import(foreign)
+        imp.Import(defs)
+        Assert.Null(imp.Import(foreign))
         imp.Import(defs)
         Assert.Equal(points(first.VOBJList), points(imp.Import(defs)))
-    End Sub
-    ''' <summary>
-    ''' An importer used for a file, then given text it does not take, gives Nothing, as a new
-    ''' importer does.
-    ''' </summary>
-    <Theory>
-    <InlineData("obj_tetra.obj")>
-    <InlineData("c4d_tetra.c4d")>
-    <InlineData("x3d_triangles.x3d")>
-    <InlineData("asc_tetra.ase")>
-    <InlineData("dae_tetra.xml")>
-    <InlineData("dat_tetra.dat")>
-    <InlineData("mesh_tetra.mesh")>
-    <InlineData("plg_two_objects.plg")>
-    <InlineData("rib_tetra.rib")>
-    <InlineData("stla_tetra.stl")>
-    <InlineData("stlbin_tetra.stl")>
-    <InlineData("plybin_cube.ply")>
-    <InlineData("ug_two_objects.ug")>
-    <InlineData("wrl_tetra_v1.wrl")>
-    <InlineData("x_tetra_ascii.x")>
-    <InlineData("smf_tetra.smf")>
-    <InlineData("lwo_cube.lwo")>
-    <InlineData("b3d_tetra.b3d")>
-    <InlineData("xbin_cube.x")>
-    <InlineData("xyz_grid.xyz")>
-    <InlineData("3d_pyramid.3d")>
-    <InlineData("3ds_tetra.3ds")>
-    <InlineData("iv_cube.iv")>
-    <InlineData("pov_tetra.pov")>
-    <InlineData("poly_tetra.poly")>
-    Public Sub ImporterUsedThenGivenForeignDataGivesNothing(ByVal file As String)
-        Dim imp = New VOBJ().AutoLoad(Data(file))
-        Assert.NotEmpty(imp.VOBJList)
-        Assert.Null(imp.Import(New VOBJClasses.Import.Definitions.ImportDefaults With {.ImportData = "no format"}))
     End Sub
 
     ''' <summary>
