@@ -110,23 +110,6 @@ Public Class ImportTextATests
         Assert.Equal({255, 0, 0}, {CInt(c.R), CInt(c.G), CInt(c.B)})
     End Sub
 
-    ' Under a comma-decimal locale (de-DE) COLLADA's dotted numbers still read as written: the
-    ' diffuse 1 0.5 0, and corners at z 0.5 give a z extent of 1.5 against an x extent of 2.
-    <Fact>
-    Public Sub DaeReadsDottedNumbersUnderACommaLocale()
-        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".dae")
-        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("dae_cube.dae")).Replace("1 0 0 1", "1 0.5 0 1").Replace("-1 -1 1 1 -1 1 1 1 1 -1 1 1", "-1 -1 0.5 1 -1 0.5 1 1 0.5 -1 1 0.5"))
-        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            Dim o = Load(src, Nothing)(0)
-            Assert.InRange(o.Surfaces(0).Color.G, 127, 128)
-            Assert.Equal(0.75, (o.MaxV.Z - o.MinV.Z) / (o.MaxV.X - o.MinV.X), 3)
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = saved
-        End Try
-    End Sub
-
     ' COLLADA number lists broken over lines and padded with blanks (positions, vcount, p and
     ' the colour) read as with single spaces: 8 points and 6 red faces.
     <Fact>
@@ -156,6 +139,8 @@ Public Class ImportTextATests
     <InlineData("ug_two_objects.ug", "q4 5 0 1", "q4 5 0 0.5", 0.083)>
     <InlineData("vobj_tetra.vobj", "Data 0,0,1", "Data 0,0,0.5", 0.5)>
     <InlineData("smf_two_objects.smf", "#$SMF 1.0", "#$SMF 1.0" & vbLf & "trans 0 0 0.5", 0.25)>
+    <InlineData("dae_cube.dae", "-1 -1 1 1 -1 1 1 1 1 -1 1 1", "-1 -1 0.5 1 -1 0.5 1 1 0.5 -1 1 0.5", 0.75)>
+    <InlineData("wrl_tetra_v1.wrl", "0 0 1 ]", "0 0 0.5 ]", 0.5)>
     Public Sub TextImportersReadDottedCoordinatesUnderACommaLocale(ByVal name As String, ByVal find As String, ByVal repl As String, ByVal ratio As Double)
         Dim o = LoadUnderACommaLocale(name, find, repl)
         Assert.Equal(ratio, (o.MaxV.Z - o.MinV.Z) / (o.MaxV.X - o.MinV.X), 3)
@@ -169,6 +154,8 @@ Public Class ImportTextATests
     <InlineData("off_cube.off", "4 0 3 2 1 1 0 0", "4 0 3 2 1 1 0.5 0")>
     <InlineData("vobj_tetra.vobj", "Color 1,0,0,255", "Color 1,1.0,0.5,0.0")>
     <InlineData("smf_two_objects.smf", "c 1 0 0", "c 1 0.5 0")>
+    <InlineData("dae_cube.dae", "1 0 0 1", "1 0.5 0 1")>
+    <InlineData("wrl_tetra_v1.wrl", "diffuseColor 1 0 0", "diffuseColor 1 0.5 0")>
     Public Sub TextImportersReadDottedColoursUnderACommaLocale(ByVal name As String, ByVal find As String, ByVal repl As String)
         Assert.InRange(LoadUnderACommaLocale(name, find, repl).Surfaces(0).Color.G, 127, 128)
     End Sub

@@ -118,21 +118,4 @@ Public Class ImportTextBTests
         Dim c = Load(src, importer)(0).Surfaces(3).Color
         Assert.Equal({128, 64, 255}, {c.R, c.G, c.B})
     End Sub
-
-    ' Under a comma-decimal locale (de-DE) VRML's dotted numbers still read as written: the
-    ' colour 1 0.5 0, and a point at z 0.5 gives half the x extent.
-    <Fact>
-    Public Sub WrlReadsDottedNumbersUnderACommaLocale()
-        Dim src = Path.Combine(Path.GetTempPath(), "vobjtest_" & Guid.NewGuid().ToString("N") & ".wrl")
-        File.WriteAllText(src, File.ReadAllText(LibraryTests.Data("wrl_tetra_v1.wrl")).Replace("diffuseColor 1 0 0", "diffuseColor 1 0.5 0").Replace("0 0 1 ]", "0 0 0.5 ]"))
-        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            Dim o = Load(src, Nothing)(0)
-            Assert.InRange(o.Surfaces(0).Color.G, 127, 128)
-            Assert.Equal(0.5, (o.MaxV.Z - o.MinV.Z) / (o.MaxV.X - o.MinV.X), 3)
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = saved
-        End Try
-    End Sub
 End Class
