@@ -169,6 +169,36 @@ Public Class LibraryTests
     End Sub
 
     ''' <summary>
+    ''' A colour removed from the middle of a ColorList renumbers those behind it, so a colour
+    ''' added later gets an ID of its own and source numbers still find their colours.
+    ''' </summary>
+    <Fact>
+    Public Sub ColourRemovedFromTheMiddleRenumbersThoseBehind()
+        Dim l As New ColorList
+        Dim cs = Enumerable.Range(1, 4).Select(Function(i) New VColor(i, 10 * i, 0, 0)).ToArray()
+        For i = 0 To 2 : l.AddByRef(cs(i)) : Next
+        l.Remove(cs(1))
+        l.AddByRef(cs(3))
+        Assert.Equal({1, 2, 3}, l.Items.Select(Function(c) c.ID))
+        Assert.Same(cs(2), l(3, True))
+        Assert.Same(cs(3), l(4, True))
+    End Sub
+
+    ''' <summary>
+    ''' A copy of a VOBJList is made even when a handler of its count event cannot be serialized,
+    ''' and the copy takes no handler with it.
+    ''' </summary>
+    <Fact>
+    Public Sub VOBJListWithAHandlerIsCopiedWithoutIt()
+        Dim l = Load(Data("pyramid.vobj"))
+        Dim calls As Integer = 0
+        AddHandler l.ItemCountChanged, Sub(s, n) calls += 1
+        Dim copy = CType(l.Clone(), VOBJList)
+        copy.Add(New VOBJ())
+        Assert.Equal({2, 0}, {copy.Count, calls})
+    End Sub
+
+    ''' <summary>
     ''' VOBJList.Sort moves each object's code with it, so a code still finds its own object.
     ''' </summary>
     <Fact>

@@ -208,8 +208,7 @@ Public Module AdjObject
         If Not HasObject() Then Exit Sub
         Try
             oV.RemoveUnusedColors()
-            ' Removing colours leaves gaps in their IDs, while a clone looks colours up by
-            ' ID - 1: number them 1, 2, ... again.
+            ' A clone looks colours up by ID - 1: number them 1, 2, ... in list order.
             oV.RenumberColors()
             oV.RemoveUnusedDataPoints()
         Catch ex As Exception

@@ -404,10 +404,9 @@ Namespace Lists
 
         For idx As Integer = 0 To innerCol.Count - 1
             Dim currColor As VColor = innerCol(idx)
-            ' Unlike RemoveAt, the IDs of later entries are left unchanged here. Matching uses RGB
-            ' only, and only the first match is removed.
+            ' Matching uses RGB only, and only the first match is removed, through RemoveAt.
             If New ColorCompare().Equals(currColor, item) Then
-                innerCol.RemoveAt(idx)
+                RemoveAt(idx)
                 returnValue = True
                 Exit For
             End If
@@ -425,6 +424,10 @@ Namespace Lists
             ' positions. For example, removing index 1 from IDs 1,2,3 leaves 1,2.
             For counter As Integer = idx To innerCol.Count - 1
                 innerCol(counter).ID = innerCol(counter).ID - 1
+            Next
+            ' Source numbers of the colors behind it follow them.
+            For counter As Integer = 0 To innerColDup.Count - 1
+                If innerColDup(counter) > idx + 1 Then innerColDup(counter) -= 1
             Next
             Return True
         Else

@@ -977,9 +977,7 @@ Namespace Lists
 #Region "ICloneable Member"
 
         ''' <summary>
-        ''' Deep copy through binary serialization. The ItemCountChanged handler list is a plain
-        ''' field, so its delegates and their targets are serialized too; a target that is not
-        ''' serializable makes this return Nothing after logging.
+        ''' Deep copy through binary serialization. The ItemCountChanged handlers are not copied.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
             debugName = "Clone"
@@ -1180,7 +1178,7 @@ Namespace Lists
 
         Private listChangedHandler As System.ComponentModel.ListChangedEventHandler
 
-        Dim resetEvent As ComponentModel.ListChangedEventArgs = _
+        <NonSerialized()> Dim resetEvent As ComponentModel.ListChangedEventArgs = _
                 New ComponentModel.ListChangedEventArgs(ComponentModel.ListChangedType.Reset, -1)
 
 
@@ -1189,7 +1187,14 @@ Namespace Lists
                     ByVal count As Integer)
 
 
-        Dim ItemCountChangedeventshandlers As New Collections.ArrayList
+        <NonSerialized()> Dim ItemCountChangedeventshandlers As New Collections.ArrayList
+
+        ' Neither field can be serialized: a copy gets them new, and so no handlers of its own.
+        <System.Runtime.Serialization.OnDeserialized()> _
+        Private Sub OnDeserializedList(ByVal context As System.Runtime.Serialization.StreamingContext)
+            resetEvent = New ComponentModel.ListChangedEventArgs(ComponentModel.ListChangedType.Reset, -1)
+            ItemCountChangedeventshandlers = New Collections.ArrayList
+        End Sub
 
         ''' <summary>
         ''' Handlers run in the order they were added. A handler added twice runs twice, and

@@ -1502,8 +1502,8 @@ Namespace Objects
             ' The loop walks backwards so a removal never shifts an entry not yet visited.
             For i = m_Colors.Count() - 1 To 0 Step -1
                iC = m_Colors(i + 1, True)
-               ' Only colours that no polygon uses are removed. IDs are not renumbered;
-               ' RenumberColors does that.
+               ' Only colours that no polygon uses are removed. Remove renumbers the colours
+               ' behind it.
                If iC.PolyUsage = 0 Then
                   If Not m_NoInfoMessages Then
                      sysMessages.AddInfo(String.Format("Unused {0} Removed.", iC.VOBJColorDef(True)))
