@@ -25,6 +25,7 @@ Public Class LibraryTests
         Assert.Equal(5, l(0).DataCount)
         Assert.Equal(5, l(0).PolyCount)
         Assert.Equal(2, l(0).ColorCount)
+        Assert.Equal(50, l(0).Surfaces(4).Shadow)
     End Sub
 
     <Fact>
@@ -197,6 +198,52 @@ Public Class LibraryTests
         copy.Add(New VOBJ())
         Assert.Equal({2, 0}, {copy.Count, calls})
     End Sub
+
+#Region "Polygon"
+    ''' <summary>
+    ''' The face normal of a tilted quad counts the edge from its last corner back to its first.
+    ''' </summary>
+    <Fact>
+    Public Sub FaceNormalOfATiltedQuadCountsItsClosingEdge()
+        Dim v = {New VVertex(0, 0, 0, 0), New VVertex(1, 1, 0, 0), New VVertex(2, 1, 1, 1), New VVertex(3, 0, 1, 1)}
+        Dim n = New Polygon(0, v(0), v(1), v(2), v(3), New VColor()).FaceNormal
+        Assert.Equal({0, -0.7071, 0.7071}, {Math.Round(n.X, 4), Math.Round(n.Y, 4), Math.Round(n.Z, 4)})
+    End Sub
+
+    ''' <summary>
+    ''' A polygon built on points without a colour counts one usage on each, and Destroy gives it
+    ''' back.
+    ''' </summary>
+    <Fact>
+    Public Sub PolygonOnPointsGivesBackTheirUsageOnDestroy()
+        Dim v = Enumerable.Range(0, 4).Select(Function(i) New VVertex(i, i, 0, 0)).ToArray()
+        Dim p As New Polygon(0, v(0), v(1), v(2), v(3))
+        Assert.Equal(1, v(0).PolyUsage)
+        p.Destroy()
+        Assert.Equal(0, v(0).PolyUsage)
+    End Sub
+
+    ''' <summary>
+    ''' WindowsColor takes a named colour as its ARGB value.
+    ''' </summary>
+    <Fact>
+    Public Sub WindowsColorTakesANamedColour()
+        Dim p = Load(Data("pyramid.vobj"))(0).Surfaces(0)
+        p.WindowsColor = Color.Blue
+        Assert.Equal(Color.FromArgb(255, 0, 0, 255), p.WindowsColor)
+    End Sub
+
+    ''' <summary>
+    ''' After RebuildEdges a polygon is found by the ID of each of its new edges.
+    ''' </summary>
+    <Fact>
+    Public Sub RebuiltEdgesFindTheirPolygon()
+        Dim o = Load(Data("pyramid.vobj"))(0)
+        Dim edges As New EdgeList
+        o.Surfaces(4).RebuildEdges(edges, o.Points)
+        Assert.All(edges.Items, Sub(e) Assert.Same(o.Surfaces(4), o.Surfaces(4).FindByEdgeID(e.ID)))
+    End Sub
+#End Region
 
     ''' <summary>
     ''' VOBJList.Sort moves each object's code with it, so a code still finds its own object.

@@ -650,6 +650,8 @@ Namespace Objects
             End Get
             Set(ByVal value As System.Drawing.Color)
                 Try
+                    ' A named or empty colour prints its name, not its fields: take its ARGB value.
+                    value = System.Drawing.Color.FromArgb(value.ToArgb())
                     Dim colredstr As String = Split(Split(value.ToString, ",")(0), "=")(1)
                     Dim colgrnstr As String = Split(Split(value.ToString, ",")(1), "=")(1)
 
@@ -820,6 +822,10 @@ Namespace Objects
                 End Select
 
             Next
+            m_edgelist.Item(0) = m_e1
+            m_edgelist.Item(1) = m_e2
+            m_edgelist.Item(2) = m_e3
+            m_edgelist.Item(3) = m_e4
 
             UpdatePoly()
 
@@ -1125,6 +1131,7 @@ Namespace Objects
                             p4i = CInt(m_PolyMatches.ParseResults.Item(3).value)
                             ci = CInt(m_PolyMatches.ParseResults.Item(4).value)
                             ai = CInt(m_PolyMatches.ParseResults.Item(5).value)
+                            si = CInt(m_PolyMatches.ParseResults.Item(6).value)
 
 
                         End If
@@ -1271,9 +1278,13 @@ Namespace Objects
                 End If
 
                 m_P1 = P1
+                P1.AddPolyUsage()
                 m_P2 = P2
+                P2.AddPolyUsage()
                 m_P3 = P3
+                P3.AddPolyUsage()
                 m_P4 = P4
+                P4.AddPolyUsage()
                 ' A Nothing colour is replaced by a new white colour with ID 1, which is not
                 ' usage-counted.
                 If Color Is Nothing = False Then
@@ -1413,9 +1424,9 @@ Namespace Objects
         End Function
 
         ''' <summary>
-        ''' Sums, over consecutive corner pairs, the product of coordinate differences and
-        ''' coordinate sums, then scales the result to unit length. Only the direction is
-        ''' meaningful. If an error occurs, the partial sum is still normalized and returned.
+        ''' Sums, over consecutive corner pairs and the last corner with the first, the product
+        ''' of coordinate differences and coordinate sums, then scales the result to unit length.
+        ''' Only the direction is meaningful. If an error occurs, the partial sum is still normalized and returned.
         ''' </summary>
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private Function fn_FaceNormal() As Vertex
 
@@ -1435,7 +1446,7 @@ Namespace Objects
                 Dim I As Integer, J As Integer, JJ As Integer
                 I = UBound(po)
 
-                For J = 0 To I - 1
+                For J = 0 To I
                     JJ = (J + 1) Mod (I + 1)
 
 
