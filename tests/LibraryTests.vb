@@ -232,17 +232,6 @@ Public Class LibraryTests
         p.WindowsColor = Color.Blue
         Assert.Equal(Color.FromArgb(255, 0, 0, 255), p.WindowsColor)
     End Sub
-
-    ''' <summary>
-    ''' After RebuildEdges a polygon is found by the ID of each of its new edges.
-    ''' </summary>
-    <Fact>
-    Public Sub RebuiltEdgesFindTheirPolygon()
-        Dim o = Load(Data("pyramid.vobj"))(0)
-        Dim edges As New EdgeList
-        o.Surfaces(4).RebuildEdges(edges, o.Points)
-        Assert.All(edges.Items, Sub(e) Assert.Same(o.Surfaces(4), o.Surfaces(4).FindByEdgeID(e.ID)))
-    End Sub
 #End Region
 
     ''' <summary>

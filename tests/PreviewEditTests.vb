@@ -153,6 +153,8 @@ Public Class PreviewEditTests
         Assert.Equal(before - 1, Obj(0).PolyCount)
         AssertSquare(Obj(0).Surfaces(0))
         Assert.Equal(before - 1, CInt(f.lblPolys.Text))
+        ' The joined face's own edges no longer hold the deleted one.
+        Assert.DoesNotContain(Obj(0).Surfaces(0).EdgeItems, Function(e) (e.P1 = 0 And e.P2 = 2) Or (e.P1 = 2 And e.P2 = 0))
     End Sub
 
     <Fact>
