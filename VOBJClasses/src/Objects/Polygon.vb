@@ -1426,7 +1426,8 @@ Namespace Objects
         ''' <summary>
         ''' Sums, over consecutive corner pairs and the last corner with the first, the product
         ''' of coordinate differences and coordinate sums, then scales the result to unit length.
-        ''' Only the direction is meaningful. If an error occurs, the partial sum is still normalized and returned.
+        ''' Only the direction is meaningful. If an error occurs, the partial sum is still
+        ''' normalized and returned.
         ''' </summary>
         <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> Private Function fn_FaceNormal() As Vertex
 
